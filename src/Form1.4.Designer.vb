@@ -1,0 +1,56 @@
+Partial Class Form1
+    Inherits DevExpress.XtraBars.Ribbon.RibbonForm
+
+    Friend WithEvents BarButtonItem3 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarButtonItem4 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BSI_Status As DevExpress.XtraBars.BarStaticItem
+    Friend WithEvents timer_fehler As System.Windows.Forms.Timer
+    Friend WithEvents TableLayoutPanel1 As TableLayoutPanel
+    Friend WithEvents RepositoryItemButtonEdit1 As DevExpress.XtraEditors.Repository.RepositoryItemButtonEdit
+    Friend WithEvents RibbonPageGroup3 As DevExpress.XtraBars.Ribbon.RibbonPageGroup
+    Friend WithEvents bsi_ekonoauszüge_bank_wählen As DevExpress.XtraBars.BarSubItem
+    Friend WithEvents bsi_ekonoauszüge_Kontowählen As DevExpress.XtraBars.BarSubItem
+    Friend WithEvents BarButtonGroup1 As DevExpress.XtraBars.BarButtonGroup
+    Friend WithEvents bei_ekonoauszüge_bankwählen As DevExpress.XtraBars.BarEditItem
+    Friend WithEvents RepositoryItemComboBox1 As DevExpress.XtraEditors.Repository.RepositoryItemComboBox
+    Friend WithEvents bei_ekonoauszüge_Kontowählen As DevExpress.XtraBars.BarEditItem
+    Friend WithEvents RepositoryItemComboBox2 As DevExpress.XtraEditors.Repository.RepositoryItemComboBox
+    Friend WithEvents BarEditItem1 As DevExpress.XtraBars.BarEditItem
+    Friend WithEvents RepositoryItemComboBox3 As DevExpress.XtraEditors.Repository.RepositoryItemComboBox
+    Friend WithEvents te_kauszug_nr As DevExpress.XtraBars.BarEditItem
+    Friend WithEvents RepositoryItemTextEdit1 As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
+    Friend WithEvents te_eauszug_jahr As DevExpress.XtraBars.BarEditItem
+    Friend WithEvents RepositoryItemTextEdit2 As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
+    Friend WithEvents SimpleButton10 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarButtonItem5 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarEditItem4 As DevExpress.XtraBars.BarEditItem
+    Friend WithEvents RepositoryItemComboBox4 As DevExpress.XtraEditors.Repository.RepositoryItemComboBox
+    Friend WithEvents RibbonPageGroup11 As DevExpress.XtraBars.Ribbon.RibbonPageGroup
+    Friend WithEvents RibbonPageGroup12 As DevExpress.XtraBars.Ribbon.RibbonPageGroup
+    Friend WithEvents bei_kontoauszüge_datum_start As DevExpress.XtraBars.BarEditItem
+    Friend WithEvents RepositoryItemDateEdit5 As DevExpress.XtraEditors.Repository.RepositoryItemDateEdit
+    Friend WithEvents bei_kontoauszüge_datum_ende As DevExpress.XtraBars.BarEditItem
+    Friend WithEvents RepositoryItemDateEdit6 As DevExpress.XtraEditors.Repository.RepositoryItemDateEdit
+    Friend WithEvents bci_kontoauszüge_zeitraum As DevExpress.XtraBars.BarCheckItem
+    Friend WithEvents BarEditItem5 As DevExpress.XtraBars.BarEditItem
+    Friend WithEvents RepositoryItemCheckEdit1 As DevExpress.XtraEditors.Repository.RepositoryItemCheckEdit
+    Friend WithEvents RibbonPageGroup13 As DevExpress.XtraBars.Ribbon.RibbonPageGroup
+    Friend WithEvents NavBarControl1 As DevExpress.XtraNavBar.NavBarControl
+    Friend WithEvents NavBarGroup8 As DevExpress.XtraNavBar.NavBarGroup
+    Friend WithEvents NavBarGroupControlContainer7 As DevExpress.XtraNavBar.NavBarGroupControlContainer
+    Friend WithEvents lbl_rechnung As Label
+    Friend WithEvents NavBarGroupControlContainer8 As DevExpress.XtraNavBar.NavBarGroupControlContainer
+    Friend WithEvents NavBarGroupControlContainer9 As DevExpress.XtraNavBar.NavBarGroupControlContainer
+    Friend WithEvents NavBarGroup9 As DevExpress.XtraNavBar.NavBarGroup
+    Friend WithEvents NavBarGroup10 As DevExpress.XtraNavBar.NavBarGroup
+    Friend WithEvents SimpleButton28 As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents SimpleButton27 As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents SimpleButton26 As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents SimpleButton25 As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents SimpleButton24 As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents SimpleButton23 As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents SimpleButton22 As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents SimpleButton21 As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents SimpleButton11 As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents SimpleButton9 As DevExpress.XtraEditors.SimpleButton
+End Class
