@@ -20,9 +20,9 @@ Public Class Bank_wählen
         Form1.resum_contactname = String.Empty
         gefunden = False
 
-        ' Creates only the folder part of pfad (everything before the last backslash), so the
+        ' Creates only the folder part of pfad (everything before the last path separator), so the
         ' append in Button1_Click has a folder to write to.
-        If Not Directory.Exists(pfad) Then Directory.CreateDirectory(pfad.Remove(pfad.LastIndexOf("\")))
+        If Not Directory.Exists(pfad) Then Directory.CreateDirectory(pfad.Remove(pfad.LastIndexOf(Path.DirectorySeparatorChar)))
 
         Dim text As String = String.Empty
         If File.Exists(pfad) Then

@@ -49,14 +49,14 @@ Partial Public Class Form1
         If gespeichert = True Then
             If MsgBox("Wollen sie die Daten aus der Tablelle löschen?", MsgBoxStyle.YesNo + MsgBoxStyle.SystemModal) = MsgBoxResult.Yes Then
                 Dim sql As String = String.Empty
-                sql = gv10(0)(1)
-                sql = gv10(0)(2)
-                sql = gv10(0)(3)
-                sql = gv10(0)(4)
-                sql = gv10(0)(5)
-                sql = gv10(0)(6)
-                sql = gv10(0)(7)
-                sql = gv10(0)(8)
+                sql = gv10.Rows(0)(1)
+                sql = gv10.Rows(0)(2)
+                sql = gv10.Rows(0)(3)
+                sql = gv10.Rows(0)(4)
+                sql = gv10.Rows(0)(5)
+                sql = gv10.Rows(0)(6)
+                sql = gv10.Rows(0)(7)
+                sql = gv10.Rows(0)(8)
                 For i As Integer = 0 To gv10.Rows.Count - 1
                     ' The table to delete from follows the view being exported: "über", "abbu" and
                     ' "sepa" delete from Bank, while "über_f" and "abbu_f" delete from
@@ -65,15 +65,15 @@ Partial Public Class Form1
                         Case "über"
                             ' OleDb binds "?" placeholders by position, not by name, so the
                             ' parameter name is only a label.
-                            ACCESSAusführen("delete from Bank where id = ?", New System.Data.OleDb.OleDbParameter("@id", gv10(i)(0)))
+                            ACCESSAusführen("delete from Bank where id = ?", New System.Data.OleDb.OleDbParameter("@id", gv10.Rows(i)(0)))
                         Case "über_f"
-                            ACCESSAusführen("delete from Bank_erledigt where id = ?", New System.Data.OleDb.OleDbParameter("@id", gv10(i)(0)))
+                            ACCESSAusführen("delete from Bank_erledigt where id = ?", New System.Data.OleDb.OleDbParameter("@id", gv10.Rows(i)(0)))
                         Case "abbu"
-                            ACCESSAusführen("delete from Bank where id = ?", New System.Data.OleDb.OleDbParameter("@id", gv10(i)(0)))
+                            ACCESSAusführen("delete from Bank where id = ?", New System.Data.OleDb.OleDbParameter("@id", gv10.Rows(i)(0)))
                         Case "abbu_f"
-                            ACCESSAusführen("delete from Bank_erledigt where id = ?", New System.Data.OleDb.OleDbParameter("@id", gv10(i)(0)))
+                            ACCESSAusführen("delete from Bank_erledigt where id = ?", New System.Data.OleDb.OleDbParameter("@id", gv10.Rows(i)(0)))
                         Case "sepa"
-                            ACCESSAusführen("delete from Bank where id = ?", New System.Data.OleDb.OleDbParameter("@id", gv10(i)(0)))
+                            ACCESSAusführen("delete from Bank where id = ?", New System.Data.OleDb.OleDbParameter("@id", gv10.Rows(i)(0)))
                     End Select
                 Next
             End If

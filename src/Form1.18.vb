@@ -267,7 +267,7 @@ Partial Public Class Form1
                     Application.DoEvents()
                     Kontoauszüge_laden()
                 Case "RibbonPage_EKontoauszüge"
-                    XtraTabControlme.SelectedTabPageIndex = 14
+                    XtraTabControlme.SelectedTabPageIndex = 11
                     gv_e_Kontoauszüge_aktualisieren()
                 Case "RibbonPage_Überweisung"
                     ' The completed view is switched off on each visit, so transfers and direct

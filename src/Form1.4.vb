@@ -26,7 +26,7 @@ Partial Public Class Form1
         Me.TableLayoutPanel1.ColumnStyles(0).Width = 0
         Dim sx As String
         sx = Application.StartupPath
-        sx = sx.Remove(sx.LastIndexOf("\"))
+        sx = sx.Remove(sx.LastIndexOf(Path.DirectorySeparatorChar))
 
         ' FinBanks.dat is replaced from the resource on every start. Failures are ignored and
         ' startup continues.
