@@ -251,7 +251,7 @@ Partial Public Class Form1
         uebergabe(3) = Me.gv_über_offen.GetRowCellValue(auswahl(0), "An_BIC")
         uebergabe(4) = Me.gv_über_offen.GetRowCellValue(auswahl(0), "Betrag_in_€")
         uebergabe(5) = Me.gv_über_offen.GetRowCellValue(auswahl(0), "Überwzweck_1")
-        uebergabe(6) = Me.gv_über_offen.GetRowCellValue(auswahl(0), "Überwzweck_2")
+        If Not IsDBNull(Me.gv_über_offen.GetRowCellValue(auswahl(0), "Überwzweck_2")) Then uebergabe(6) = Me.gv_über_offen.GetRowCellValue(auswahl(0), "Überwzweck_2")
         uebergabe(7) = Me.gv_über_offen.GetRowCellValue(auswahl(0), "Von_Kontonummer")
         uebergabe(8) = bankname_b(uebergabe(7))
 
@@ -263,12 +263,12 @@ Partial Public Class Form1
         End Select
         Dim daten As DataTable = ACCESSAusführen("Select * from Bank where ID = ?", New System.Data.OleDb.OleDbParameter("@ID", uebergabe(0)))
         ' This expects exactly the Bank row with this ID. Rows(0) fails if it is missing.
-        uebergabe(10) = daten.Rows(0)("execute_date")
+        If Not IsDBNull(daten.Rows(0)("execute_date")) Then uebergabe(10) = daten.Rows(0)("execute_date")
         uebergabe(11) = daten.Rows(0)("Terminausführung")
         ' A value that converts to the text "00:00:00" carries no date part and is treated as no
         ' execution date.
         If uebergabe(10) = "00:00:00" Then
-            uebergabe(10) = CDate(Nothing)
+            uebergabe(10) = Nothing
         End If
 
 

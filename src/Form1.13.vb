@@ -288,7 +288,7 @@ Partial Public Class Form1
         überweißung_bearbeiten()
     End Sub
 
-    Private Sub GridControl3_DoubleClick(sender As Object, e As EventArgs)
+    Private Sub GridControl3_DoubleClick(sender As Object, e As EventArgs) Handles GridView4.DoubleClick
         lastschrift_bearbeiten()
     End Sub
 
@@ -532,19 +532,19 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub SimpleButton5_Click(sender As Object, e As EventArgs)
+    Private Sub SimpleButton5_Click(sender As Object, e As EventArgs) Handles bbi_übersicht_neueÜberweisung.ItemClick
         RibbonControl1.SelectedPage = RibbonPage_Überweisung
         überweisung.Close()
         überweisung.starten("über")
     End Sub
 
-    Private Sub SimpleButton3_Click(sender As Object, e As EventArgs)
+    Private Sub SimpleButton3_Click(sender As Object, e As EventArgs) Handles bbi_übersicht_neueLastschrift.ItemClick
         RibbonControl1.SelectedPage = RibbonPage_lastschrift
         überweisung.Close()
         überweisung.starten("abbu")
     End Sub
 
-    Private Sub SimpleButton4_Click(sender As Object, e As EventArgs)
+    Private Sub SimpleButton4_Click(sender As Object, e As EventArgs) Handles bbi_übersicht_kontoauszug.ItemClick
         RibbonControl1.SelectedPage = RibbonPage_Kontoauszüge
     End Sub
 

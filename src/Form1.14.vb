@@ -173,7 +173,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub PictureBox14_Click(sender As Object, e As EventArgs)
+    Private Sub PictureBox14_Click(sender As Object, e As EventArgs) Handles SimpleButton34.Click
 
 
         If MsgBox("Wollen sie die Verknüpfungen zwischen Kontonummern und den Standardaccounts zurücksetzen.", MsgBoxStyle.YesNo + MsgBoxStyle.SystemModal) = MsgBoxResult.Yes Then
@@ -189,6 +189,7 @@ Partial Public Class Form1
     End Sub
     Private Sub einstellungen_laden()
         Dim auf As String() = ini_system.INI_ReadSection("Einstellungen", ini_pfad)
+        my_ini_Einstellungen.Kontoeinstellungen = New List(Of String)
         If auf.Length > 0 Then
             If my_ini_Einstellungen.Kontoeinstellungen Is Nothing Then
                 my_ini_Einstellungen.Kontoeinstellungen = New List(Of String)
@@ -236,11 +237,11 @@ Partial Public Class Form1
 
 
     End Sub
-    Private Sub fromDateTimePicker_ValueChanged(sender As Object, e As EventArgs)
+    Private Sub fromDateTimePicker_ValueChanged(sender As Object, e As EventArgs) Handles bei_kontoauszüge_datum_start.EditValueChanged
         Kontoauszüge_laden()
     End Sub
 
-    Private Sub toDateTimePicker_ValueChanged(sender As Object, e As EventArgs)
+    Private Sub toDateTimePicker_ValueChanged(sender As Object, e As EventArgs) Handles bei_kontoauszüge_datum_ende.EditValueChanged
         Kontoauszüge_laden()
     End Sub
 
@@ -357,7 +358,7 @@ Partial Public Class Form1
         End If
 
         te_name.Text = db_accounts.Rows(lbc_mitarbeiter.SelectedIndex)("Anmeldename")
-        Dim x As String = db_accounts.Rows(lbc_mitarbeiter.SelectedIndex)("Passwort")
+        Dim x As String = db_accounts.Rows(lbc_mitarbeiter.SelectedIndex)("Passwort").ToString
         te_passwort1.Text = "leer"
         te_passwort2.Text = "leer"
         ce_recht_b_starten.Checked = db_accounts.Rows(lbc_mitarbeiter.SelectedIndex)("Recht_Banking_starten")

@@ -549,7 +549,7 @@ Partial Public Class Form1
         Kontoauszüge_holen()
     End Sub
 
-    Private Sub BarButtonItem2_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+    Private Sub BarButtonItem2_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles BarButtonItem2.ItemClick
         Depotauszug_anfordern()
     End Sub
 

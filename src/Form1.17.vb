@@ -41,9 +41,11 @@ Partial Public Class Form1
 
         End If
 
-        ' This method runs more than once, so the list is emptied first to avoid duplicate
-        ' categories.
+        ' This method runs more than once, so the lists are emptied first to avoid duplicate
+        ' categories and columns.
         lo_Kategorien.Clear()
+        clbc_Spalten.Items.Clear()
+        cb_kontoauszüge_gruppieren.Items.Clear()
 
         For Each datei As String In Directory.GetFiles(ordner)
             Dim name As String = Path.GetFileName(datei)

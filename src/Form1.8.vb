@@ -62,7 +62,7 @@ Partial Public Class Form1
     ''' Tab 0 exports MT940, tab 1 the grid GridControl10 and tab 2 GridControl9. Any other tab does
     ''' nothing.
     ''' </summary>
-    Private Sub SimpleButton11_Click_1(sender As Object, e As EventArgs)
+    Private Sub SimpleButton11_Click_1(sender As Object, e As EventArgs) Handles BarButtonItem7.ItemClick
 
         Select Case XtraTabControl1.SelectedTabPageIndex
             Case 0
@@ -304,8 +304,8 @@ Partial Public Class Form1
 
 
     ''' <summary>
-    ''' Builds one bulk SEPA transfer from several Bank rows. All rows must use the same account and
-    ''' the same scheduled flag, otherwise nothing is sent. NurSpeichern only saves XML, and
+    ''' Builds one bulk SEPA transfer from several Bank rows. All rows must use the same account,
+    ''' scheduled flag and execution date, otherwise nothing is sent. NurSpeichern only saves XML, and
     ''' NichtUmfüllen keeps the records from being moved after success.
     ''' </summary>
     Private Sub sepa_sammel_überweisung_2013(ids() As String, Optional NichtUmfüllen As Boolean = False, Optional NurSpeichern As Boolean = False)
@@ -429,6 +429,7 @@ Partial Public Class Form1
                     End If
                     If execute_date <> Ausführungsdatum Then
                         MsgBox("Bei einer Sammelüberweisung müssen alle Terminüberweisungen das selbe Ausführungsdatum haben.", MsgBoxStyle.Critical)
+                        Exit Sub
                     End If
                 End If
 
@@ -494,6 +495,8 @@ Partial Public Class Form1
 
         Catch ex As Exception
             MsgBox(ex.Message)
+        Finally
+            Me.Enabled = True
         End Try
     End Sub
 

@@ -21,13 +21,10 @@ Namespace DevExpress.XtraEditors.Controls
     End Enum
 
     Public Class EditorButton
-        Public Property Kind As ButtonPredefines
-
         Public Sub New()
         End Sub
 
         Public Sub New(kind As ButtonPredefines)
-            Me.Kind = kind
         End Sub
     End Class
 

@@ -10,7 +10,6 @@ Namespace DevExpress.XtraEditors.Repository
 
         Public Property Name As String = ""
         Public Property AutoHeight As Boolean = True
-        Public Property [ReadOnly] As Boolean
         Public ReadOnly Property Appearance As New DevExpress.Utils.AppearanceObject
 
         Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
@@ -22,8 +21,6 @@ Namespace DevExpress.XtraEditors.Repository
 
     Public Class RepositoryItemTextEdit
         Inherits RepositoryItem
-        Public Property PasswordChar As Char
-        Public Property MaxLength As Integer
     End Class
 
     Public Class RepositoryItemMemoEdit
@@ -53,7 +50,6 @@ Namespace DevExpress.XtraEditors.Repository
 
     Public Class RepositoryItemCheckEdit
         Inherits RepositoryItem
-        Public Property Caption As String = ""
     End Class
 
     Public Class RepositoryItemPictureEdit

@@ -2,6 +2,7 @@
 ' parsed from their text, with amounts, dates and balances.
 Imports System.Globalization
 Imports System.Text
+Imports System.Text.RegularExpressions
 
 Namespace Subsembly.Swift
 
@@ -90,10 +91,6 @@ Namespace Subsembly.Swift
         Public Shared Function Parse(ByVal s As String) As Decimal
             Return Decimal.Parse(s.Trim().Replace(","c, "."c), NumberStyles.AllowDecimalPoint, CultureInfo.InvariantCulture)
         End Function
-
-        Public Overrides Function ToString() As String
-            Return Format(Value, ","c, 2) & " " & Currency
-        End Function
     End Class
 
     Public Class SwiftBalance
@@ -144,18 +141,13 @@ Namespace Subsembly.Swift
         Public Property EntryDate As SwiftDate
         Public Property DebitCreditMark As String
         Public Property Amount As SwiftAmt
-        Public Property TransactionTypeId As String
-        Public Property CustomerReference As String
-        Public Property BankReference As String
         Public Property ZkaTranCode As String
         Public Property EntryText As String
-        Public Property PrimaNota As String
         Public Property PaymtPurpose As String() = New String() {}
         Public Property PayeePayerBankCode As String
         Public Property PayeePayerAcctNo As String
         Public Property PayeePayerName1 As String
         Public Property PayeePayerName2 As String
-        Public Property TextKeyExt As String
 
         ' Signed amount: + for C and RD, - for D and RC.
         Public ReadOnly Property DecValue As Decimal
@@ -167,11 +159,7 @@ Namespace Subsembly.Swift
 
     ' One MT940 (or MT942) message.
     Public Class Swift9xxBase
-        Public Property MessageType As Integer
-        Public Property TransactionReference As String
-        Public Property RelatedReference As String
         Public Property AccountIdentification As String
-        Public Property StatementNumber As String
         Public Property OpeningBalance As SwiftBalance
         Public Property ClosingBalance As SwiftBalance
         Public Property ClosingAvailableBalance As SwiftBalance
@@ -179,13 +167,137 @@ Namespace Subsembly.Swift
         ' The message as read (":20:" up to the closing "-").
         Public Property Text As String
 
+        ' All messages of the text (each ends with a line "-"); unknown tags are skipped (MT942).
         Public Shared Function ReadAllMessages(ByVal aReader As SwiftStatementReader, ByVal nMsgType As Integer) As Swift9xxBase()
-            Throw New NotImplementedException()
+            Dim aResult As New List(Of Swift9xxBase)
+            For Each aFields As List(Of SwiftField) In SwiftField.SplitMessages(aReader.Text)
+                Dim msg As New Swift9xxBase
+                Dim sb As New StringBuilder
+                Dim aLast As SwiftStatementLine = Nothing
+                For Each f As SwiftField In aFields
+                    sb.Append(":" & f.Tag & ":" & f.Value.Replace(vbLf, vbCrLf) & vbCrLf)
+                    Select Case f.Tag
+                        Case "25" : msg.AccountIdentification = f.Value
+                        Case "60F", "60M" : msg.OpeningBalance = f.ToBalance()
+                        Case "62F", "62M" : msg.ClosingBalance = f.ToBalance()
+                        Case "64" : msg.ClosingAvailableBalance = f.ToBalance()
+                        Case "61"
+                            aLast = f.ToStatementLine()
+                            msg.StatementLines.Add(aLast)
+                        Case "86"
+                            If aLast IsNot Nothing Then f.FillDetails(aLast)
+                            aLast = Nothing
+                    End Select
+                Next
+                If Not aFields.Any(Function(x) x.Tag = "20") Then Throw New SwiftException(2, aFields(0).Line, aFields(0).Value, "Feld :20: fehlt")
+                msg.Text = sb.ToString() & "-"
+                aResult.Add(msg)
+            Next
+            Return aResult.ToArray()
         End Function
 
         Public Overrides Function ToString() As String
             Return Text
         End Function
+    End Class
+
+    ' One field ":TAG:value" of a Swift message (continuation lines joined with LF), with its line number.
+    Friend Class SwiftField
+        Public Tag As String
+        Public Value As String
+        Public Line As Integer
+
+        ' Splits the text into messages (lists of fields); a line "-" ends a message.
+        Public Shared Function SplitMessages(ByVal sText As String) As List(Of List(Of SwiftField))
+            Dim aMsgs As New List(Of List(Of SwiftField))
+            Dim aCur As New List(Of SwiftField)
+            Dim aLines As String() = sText.Replace(vbCrLf, vbLf).Replace(vbCr, vbLf).Replace("@@", vbLf).Split(ChrW(10))
+            For i As Integer = 0 To aLines.Length - 1
+                Dim sLine As String = aLines(i).TrimEnd()
+                Dim m As Match = Regex.Match(sLine, "^:(\d\d[A-Z]?):(.*)$")
+                If m.Success Then
+                    aCur.Add(New SwiftField With {.Tag = m.Groups(1).Value, .Value = m.Groups(2).Value, .Line = i + 1})
+                ElseIf sLine = "-" OrElse sLine = "-}" Then
+                    If aCur.Count > 0 Then aMsgs.Add(aCur)
+                    aCur = New List(Of SwiftField)
+                ElseIf aCur.Count > 0 Then
+                    aCur(aCur.Count - 1).Value &= vbLf & sLine
+                ElseIf sLine.Trim() <> "" Then
+                    Throw New SwiftException(1, i + 1, sLine, "Text außerhalb eines Feldes")
+                End If
+            Next
+            If aCur.Count > 0 Then aMsgs.Add(aCur)
+            Return aMsgs
+        End Function
+
+        Private Function Fail(ByVal sWhat As String) As SwiftException
+            Return New SwiftException(3, Line, ":" & Tag & ":" & Value, "Ungültiges Feld :" & Tag & ": (" & sWhat & ")")
+        End Function
+
+        Public Function ToAmount(ByVal s As String) As Decimal
+            If Not Regex.IsMatch(s, "^\d+(,\d*)?$") Then Throw Fail("Betrag")
+            Return SwiftAmt.Parse(s)
+        End Function
+
+        Private Function ToDate(ByVal y As Integer, ByVal m As Integer, ByVal d As Integer) As SwiftDate
+            If m < 1 OrElse m > 12 OrElse d < 1 OrElse d > Date.DaysInMonth(y, m) Then Throw Fail("Datum")
+            Return New SwiftDate(New Date(y, m, d))
+        End Function
+
+        Private Shared Function Year2(ByVal s As String) As Integer
+            Dim y As Integer = CInt(s)
+            Return If(y < 80, 2000 + y, 1900 + y)
+        End Function
+
+        ' C/D, YYMMDD, currency, amount (:60F: :62F: :64:)
+        Public Function ToBalance() As SwiftBalance
+            Dim m As Match = Regex.Match(Value, "^([CD])(\d\d)(\d\d)(\d\d)([A-Z]{3})(.+)$")
+            If Not m.Success Then Throw Fail("Saldo")
+            Return New SwiftBalance With {.DebitCreditMark = m.Groups(1).Value, .Date = ToDate(Year2(m.Groups(2).Value), CInt(m.Groups(3).Value), CInt(m.Groups(4).Value)), .Currency = m.Groups(5).Value, .Amount = ToAmount(m.Groups(6).Value)}
+        End Function
+
+        ' :61: value date YYMMDD, [entry date MMDD], mark, [funds code], amount, type code (references are not read)
+        Public Function ToStatementLine() As SwiftStatementLine
+            Dim m As Match = Regex.Match(Value, "^(\d\d)(\d\d)(\d\d)(\d{4})?(RC|RD|C|D)([A-Z])?(\d[\d,]*)([A-Z][A-Z0-9]{3})")
+            If Not m.Success Then Throw Fail("Umsatzzeile")
+            Dim aLine As New SwiftStatementLine
+            aLine.ValueDate = ToDate(Year2(m.Groups(1).Value), CInt(m.Groups(2).Value), CInt(m.Groups(3).Value))
+            aLine.EntryDate = aLine.ValueDate
+            If m.Groups(4).Success Then
+                Dim nMonth As Integer = CInt(m.Groups(4).Value.Substring(0, 2))
+                Dim nYear As Integer = aLine.ValueDate.Year
+                If nMonth - aLine.ValueDate.Month > 6 Then nYear -= 1
+                If aLine.ValueDate.Month - nMonth > 6 Then nYear += 1
+                aLine.EntryDate = ToDate(nYear, nMonth, CInt(m.Groups(4).Value.Substring(2)))
+            End If
+            aLine.DebitCreditMark = m.Groups(5).Value
+            aLine.Amount = New SwiftAmt(ToAmount(m.Groups(7).Value), Nothing)
+            Return aLine
+        End Function
+
+        ' :86: GVC with ?NN subfields (DK), or free text as purpose lines.
+        Public Sub FillDetails(ByVal aLine As SwiftStatementLine)
+            Dim s As String = Value.Replace(vbLf, "")
+            If Not Regex.IsMatch(s, "^\d{3}[^A-Za-z0-9 ]") Then
+                aLine.PaymtPurpose = Value.Split(ChrW(10)).Where(Function(x) x.Trim() <> "").ToArray()
+                Return
+            End If
+            aLine.ZkaTranCode = s.Substring(0, 3)
+            Dim aPurpose As New List(Of String)
+            For Each sSub As String In s.Substring(4).Split(s(3))
+                If sSub.Length < 2 Then Continue For
+                Dim sVal As String = sSub.Substring(2)
+                Select Case sSub.Substring(0, 2)
+                    Case "00" : aLine.EntryText = sVal
+                    Case "20" To "29", "60" To "63" : If sVal <> "" Then aPurpose.Add(sVal)
+                    Case "30" : aLine.PayeePayerBankCode = sVal
+                    Case "31" : aLine.PayeePayerAcctNo = sVal
+                    Case "32" : aLine.PayeePayerName1 = sVal
+                    Case "33" : aLine.PayeePayerName2 = sVal
+                End Select
+            Next
+            aLine.PaymtPurpose = aPurpose.ToArray()
+        End Sub
     End Class
 
     Public Enum SwiftStatementOfHoldingsContinuationIndicator
@@ -244,7 +356,78 @@ Namespace Subsembly.Swift
 
         ' Parses the text of one MT535 message.
         Public Shared Function Parse(ByVal sText As String) As SwiftStatementOfHoldings
-            Throw New NotImplementedException()
+            Dim soh As New SwiftStatementOfHoldings
+            Dim fi As SwiftStatementOfHoldingsFinancialInstrument = Nothing
+            Dim bUnit As Boolean
+            For Each aFields As List(Of SwiftField) In SwiftField.SplitMessages(sText)
+                For Each f As SwiftField In aFields
+                    Dim v As String = f.Value
+                    Dim sQual As String = If(v.StartsWith(":") AndAlso v.Contains("//"), v.Substring(1, v.IndexOf("//") - 1), "")
+                    Dim sData As String = If(sQual = "", v, v.Substring(v.IndexOf("//") + 2))
+                    Select Case f.Tag
+                        Case "28E"
+                            Dim a As String() = v.Split("/"c)
+                            soh.PageNumber = CInt(a(0))
+                            soh.ContinuationIndicator = If(a(1) = "MORE", SwiftStatementOfHoldingsContinuationIndicator.More, If(a(1) = "LAST", SwiftStatementOfHoldingsContinuationIndicator.Last, SwiftStatementOfHoldingsContinuationIndicator.Only))
+                        Case "97A"
+                            If sQual = "SAFE" Then
+                                Dim i As Integer = sData.IndexOf("/"c)
+                                soh.SecuritiesBankCode = If(i < 0, Nothing, sData.Substring(0, i))
+                                soh.SecuritiesAccountNumber = sData.Substring(i + 1)
+                            End If
+                        Case "16R"
+                            If v = "FIN" Then fi = New SwiftStatementOfHoldingsFinancialInstrument : bUnit = True
+                        Case "16S"
+                            If v = "FIN" AndAlso fi IsNot Nothing Then
+                                If Not bUnit AndAlso fi.QuantityCurrency Is Nothing Then fi.QuantityCurrency = fi.HoldingCurrency
+                                soh.m_Instruments.Add(fi)
+                                fi = Nothing
+                            End If
+                        Case "35B"
+                            If fi IsNot Nothing Then
+                                For Each sLine As String In v.Split(ChrW(10))
+                                    If sLine.StartsWith("ISIN ") Then
+                                        fi.ISIN = sLine.Substring(5).Trim()
+                                    ElseIf sLine.StartsWith("/DE/") Then
+                                        fi.WKN = sLine.Substring(4).Trim()
+                                    Else
+                                        fi.SecurityName.Lines.Add(sLine)
+                                    End If
+                                Next
+                            End If
+                        Case "93B"
+                            If fi IsNot Nothing AndAlso sQual = "AGGR" Then
+                                ' UNIT/100, (pieces) or FAMT/[EUR]1000, (nominal)
+                                bUnit = sData.StartsWith("UNIT")
+                                Dim sQty As String = sData.Substring(5)
+                                If sQty.Length > 0 AndAlso Char.IsLetter(sQty(0)) Then fi.QuantityCurrency = sQty.Substring(0, 3) : sQty = sQty.Substring(3)
+                                fi.Quantity = f.ToAmount(sQty)
+                            End If
+                        Case "90A", "90B"
+                            If fi IsNot Nothing Then
+                                ' PRCT/101,5 or ACTU/EUR12,34
+                                fi.PriceType = If(sData.StartsWith("PRCT") OrElse sData.StartsWith("YIEL"), SwiftPriceType.Percentage, SwiftPriceType.Amount)
+                                Dim sPrice As String = sData.Substring(5)
+                                If sPrice.Length > 3 AndAlso Char.IsLetter(sPrice(0)) Then fi.PriceCurrency = sPrice.Substring(0, 3) : sPrice = sPrice.Substring(3)
+                                fi.Price = f.ToAmount(sPrice)
+                            End If
+                        Case "19A"
+                            ' [N]EUR1234,56; N = negative
+                            Dim bNeg As Boolean = sData.StartsWith("N")
+                            If bNeg Then sData = sData.Substring(1)
+                            Dim dValue As Decimal = f.ToAmount(sData.Substring(3))
+                            If bNeg Then dValue = -dValue
+                            If fi IsNot Nothing AndAlso sQual = "HOLD" Then
+                                fi.HoldingValue = dValue
+                                fi.HoldingCurrency = sData.Substring(0, 3)
+                            ElseIf fi Is Nothing AndAlso (sQual = "HOLP" OrElse sQual = "HOLS") Then
+                                soh.TotalValue = dValue
+                                soh.TotalValueCurrency = sData.Substring(0, 3)
+                            End If
+                    End Select
+                Next
+            Next
+            Return soh
         End Function
 
         Public Function GetEnumerator() As IEnumerator(Of SwiftStatementOfHoldingsFinancialInstrument) Implements IEnumerable(Of SwiftStatementOfHoldingsFinancialInstrument).GetEnumerator

@@ -1,0 +1,6 @@
+''' <summary>
+''' Opened only by the hidden click sequence in Form1.Panel15_MouseUp, which nothing wires up.
+''' </summary>
+Public Class SQL_BOX
+
+End Class

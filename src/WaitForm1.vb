@@ -1,0 +1,7 @@
+''' <summary>
+''' The wait form Form1 shows while statements are loaded; SplashScreenManager.Default
+''' .SetWaitFormDescription writes into ProgressPanel1.
+''' </summary>
+Public Class WaitForm1
+
+End Class
