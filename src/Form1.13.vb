@@ -176,7 +176,7 @@ Partial Public Class Form1
 
                         ' Each piece of PaymtPurpose gets its own line in the Informationen
                         ' column.
-                        For Each text In vzw
+                        For Each text As String In vzw
                             sb.Append(" "c, 24)
                             sb.Append(text)
                             sb.Append(vbCrLf)

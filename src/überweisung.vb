@@ -1,5 +1,4 @@
 Imports System.Data.OleDb
-Imports System.Text.RegularExpressions
 Imports Subsembly.Sepa
 
 ''' <summary>
@@ -107,8 +106,17 @@ Public Class überweisung
         Dim wer As String = If(art = "abbu", "Zahlungspflichtigen", "Empfängers")
         If kontonummer = String.Empty Then Return "Bitte wählen Sie das Auftraggeberkonto."
         If te_name.Text.Trim = String.Empty OrElse te_name.Text.Trim.Length > 70 Then Return "Bitte geben Sie den Namen des " & wer & " ein (höchstens 70 Zeichen)."
-        If Not iban_gültig(SepaIBAN.Capture(te_iban.Text)) Then Return "Die IBAN des " & wer & " ist ungültig."
-        If te_bic.Text.Trim <> String.Empty AndAlso Not Regex.IsMatch(te_bic.Text.Trim.ToUpper, "^[A-Z]{6}[A-Z0-9]{2}([A-Z0-9]{3})?$") Then Return "Die BIC ist ungültig (8 oder 11 Zeichen)."
+        ' SepaIBAN and SepaBIC refuse what the SEPA code could not send later.
+        Try
+            Dim iban As New SepaIBAN(SepaIBAN.Capture(te_iban.Text))
+        Catch ex As Exception
+            Return "Die IBAN des " & wer & " ist ungültig."
+        End Try
+        Try
+            Dim bic As New SepaBIC(te_bic.Text)
+        Catch ex As Exception
+            Return "Die BIC ist ungültig (8 oder 11 Zeichen)."
+        End Try
         Dim betrag As Decimal
         If Not Decimal.TryParse(te_betrag.Text.Trim, betrag) OrElse betrag <= 0 OrElse Decimal.Round(betrag, 2) <> betrag Then Return "Bitte geben Sie einen gültigen Betrag ein (z.B. 12,50)."
         If te_zweck.Text.Trim.Length > 140 Then Return "Der Verwendungszweck darf höchstens 140 Zeichen lang sein."
@@ -120,17 +128,6 @@ Public Class überweisung
             If dtp_mandat.Value.Date > Date.Today Then Return "Das Mandatsdatum darf nicht in der Zukunft liegen."
         End If
         Return String.Empty
-    End Function
-
-    ' ISO 13616: country code, check digits, then the remainder of the rearranged number mod 97 is 1.
-    Private Function iban_gültig(ByVal iban As String) As Boolean
-        If iban Is Nothing OrElse Not Regex.IsMatch(iban, "^[A-Z]{2}[0-9]{2}[A-Z0-9]{11,30}$") Then Return False
-        Dim rest As Integer = 0
-        For Each c As Char In iban.Substring(4) & iban.Substring(0, 4)
-            Dim wert As Integer = If(Char.IsDigit(c), AscW(c) - 48, AscW(c) - 55)
-            rest = (rest * If(wert > 9, 100, 10) + wert) Mod 97
-        Next
-        Return rest = 1
     End Function
 
     Private Sub sb_speichern_Click(sender As Object, e As EventArgs) Handles sb_speichern.Click

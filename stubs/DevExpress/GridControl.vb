@@ -31,7 +31,7 @@ Namespace DevExpress.XtraGrid
         Private ReadOnly _suchbox As New TextBox With {.Location = New Point(60, 4), .Width = 220}
         Private ReadOnly _gruppenfeld As New Label With {.Dock = DockStyle.Top, .Height = 24, .Visible = False, .TextAlign = ContentAlignment.MiddleLeft, .BackColor = SystemColors.ControlLight}
         Private ReadOnly _fuß As New Label With {.Dock = DockStyle.Bottom, .Height = 22, .Visible = False, .TextAlign = ContentAlignment.MiddleLeft, .BackColor = SystemColors.ControlLight}
-        Private _ds As Object, _sync As Boolean, _gruppenSchrift As Font
+        Private _ds As Object, _sync, _nachholen As Boolean, _gruppenSchrift As Font
         Friend View As BaseView
 
         Public ReadOnly Property ViewCollection As New List(Of BaseView)
@@ -133,12 +133,18 @@ Namespace DevExpress.XtraGrid
 
         ' Focus or selection changed in code; inside a FocusedRowChanged raised by a click the table is updated afterwards.
         Friend Sub AuswahlZeigen()
-            If Ansicht.ImUI AndAlso IsHandleCreated Then BeginInvoke(New MethodInvoker(AddressOf AuswahlSetzen)) Else AuswahlSetzen()
+            If Ansicht.ImUI AndAlso IsHandleCreated Then
+                _nachholen = True
+                BeginInvoke(New MethodInvoker(AddressOf AuswahlSetzen))
+            Else
+                AuswahlSetzen()
+            End If
         End Sub
 
         Private Sub AuswahlSetzen()
             Dim v = Ansicht, i As Integer
             _sync = True
+            _nachholen = False
             Try
                 If Liste.ColumnCount > 0 AndAlso v.ZeileVonHandle(v.FocusedRowHandle, i) AndAlso i < Liste.RowCount Then Liste.CurrentCell = Liste(0, i)
                 Liste.ClearSelection()
@@ -192,7 +198,7 @@ Namespace DevExpress.XtraGrid
         End Sub
 
         Private Sub Liste_SelectionChanged(sender As Object, e As EventArgs)
-            If _sync OrElse Ansicht Is Nothing Then Return
+            If _sync OrElse _nachholen OrElse Ansicht Is Nothing Then Return
             If Not Liste.Focused AndAlso Control.MouseButtons = MouseButtons.None Then
                 ' The table moved its current row by itself (e.g. when shown): the view's focus stays.
                 If IsHandleCreated Then BeginInvoke(New MethodInvoker(AddressOf AuswahlSetzen))
