@@ -66,6 +66,8 @@ Partial Public Class Form1
             Dim acctinfo As FinAcctInfo = bank.UPD.FindAccount(konto)
             Dim builder As New FinAcctMvmtsSpecifiedPeriodBuilder(bank)
             Dim mvmts As FinAcctMvmtsSpecifiedPeriod = builder.Build(acctinfo.Acct, False, ab, New SwiftDate(Date.Today), 0, Nothing)
+            ' Die PIN geht an den Bankdialog, der dann nicht danach fragt.
+            FinDialog.Pin = pin
             _SendOrder(mvmts, bank, konto)
             If mvmts.BookedTrans IsNot Nothing Then
                 Global_aMT940 = Swift9xxBase.ReadAllMessages(mvmts.BookedTrans, 940)

@@ -14,6 +14,7 @@ Public Class OffeneLastschriften
             zeile("zweck") = (zeile("ueberwzweck1").ToString & vbCrLf & zeile("ueberwzweck2").ToString).Trim
         Next
         GridControl1.DataSource = dt
+        GridView1.BestFitColumns()
     End Sub
 
     Private Sub SimpleButton1_Click(sender As Object, e As EventArgs) Handles SimpleButton1.Click

@@ -29,14 +29,14 @@ Partial Class WaitForm1
         Me.ProgressPanel1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.ProgressPanel1.Location = New System.Drawing.Point(0, 0)
         Me.ProgressPanel1.Name = "ProgressPanel1"
-        Me.ProgressPanel1.Size = New System.Drawing.Size(300, 72)
+        Me.ProgressPanel1.Size = New System.Drawing.Size(300, 90)
         Me.ProgressPanel1.TabIndex = 0
         '
         'WaitForm1
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(300, 72)
+        Me.ClientSize = New System.Drawing.Size(300, 90)
         Me.Controls.Add(Me.ProgressPanel1)
         Me.Name = "WaitForm1"
         Me.Text = "Bitte warten"

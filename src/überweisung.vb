@@ -75,7 +75,8 @@ Public Class überweisung
         ce_termin.Visible = Not lastschrift
         dtp_ausführung.Enabled = lastschrift OrElse ce_termin.Checked
         gc_lastschrift.Visible = lastschrift
-        Me.ClientSize = New Size(598, If(lastschrift, 440, 265))
+        ' The buttons are anchored to the bottom and follow the height.
+        Me.ClientSize = New Size(Me.ClientSize.Width, If(lastschrift, gc_lastschrift.Bottom, ce_termin.Bottom) + sb_speichern.Height + 20)
         Me.Show()
         Me.Activate()
     End Sub

@@ -120,12 +120,14 @@ Namespace DevExpress.XtraBars
 
         Friend Sub UpdateLinks()
             For Each l In Links
-                If l.Ctl IsNot Nothing Then UpdateLinkControl(l.Ctl)
+                If l.Ctl Is Nothing Then Continue For
+                UpdateLinkControl(l.Ctl)
+                If l.Ctl.Parent IsNot Nothing Then l.Ctl.Parent.PerformLayout()
             Next
         End Sub
 
         Friend Overridable Function CreateLinkControl(link As BarItemLink) As Control
-            Dim b As New Button With {.AutoSize = True, .FlatStyle = FlatStyle.Flat, .MinimumSize = New Size(0, 24)}
+            Dim b As New Button With {.AutoSize = True, .FlatStyle = FlatStyle.Flat, .MinimumSize = New Size(0, 24), .TextAlign = ContentAlignment.MiddleLeft}
             b.FlatAppearance.BorderSize = 0
             AddHandler b.Click, Sub() If Enabled Then OnUserClick(link)
             Return b

@@ -113,6 +113,7 @@ Namespace DevExpress.XtraGrid
                     d.HeaderText = c.Caption
                     If d.Width <> c.Width AndAlso c.Width > 0 Then d.Width = c.Width
                 Next
+                GruppenBreite()
                 Liste.MultiSelect = v.OptionsSelection.MultiSelect
                 Liste.AllowUserToOrderColumns = v.OptionsCustomization.AllowColumnMoving
                 Liste.AllowUserToResizeColumns = v.OptionsCustomization.AllowColumnResizing
@@ -123,12 +124,23 @@ Namespace DevExpress.XtraGrid
                 If v.OptionsView.RowAutoHeight AndAlso Liste.RowCount <= 500 Then Liste.AutoResizeRows(DataGridViewAutoSizeRowsMode.AllCells)
                 _gruppenfeld.Visible = v.OptionsView.ShowGroupPanel
                 _gruppenfeld.Text = If(v.Gruppen.Count = 0, "Zum Gruppieren eine Spalte wählen", "Gruppiert nach: " & String.Join(", ", v.Gruppen.Select(Function(c) c.Caption)))
-                _fuß.Text = v.FußText()
-                _fuß.Visible = v.OptionsView.ShowFooter AndAlso _fuß.Text <> ""
+                FußZeigen()
             Finally
                 _sync = False
             End Try
             AuswahlSetzen()
+        End Sub
+
+        ' Group rows show their text in the first column, which is widened for it.
+        Private Sub GruppenBreite()
+            Dim v = Ansicht
+            If Liste.ColumnCount = 0 OrElse v.GruppenAnzahl = 0 Then Return
+            Liste.Columns(0).Width = Math.Max(Liste.Columns(0).Width, Math.Min(350, Enumerable.Range(0, Math.Min(v.GruppenAnzahl, 200)).Max(Function(i) TextRenderer.MeasureText(v.GruppenTexte(i), _gruppenSchrift).Width + 8)))
+        End Sub
+
+        Private Sub FußZeigen()
+            _fuß.Text = Ansicht.FußText()
+            _fuß.Visible = Ansicht.OptionsView.ShowFooter AndAlso _fuß.Text <> ""
         End Sub
 
         ' Focus or selection changed in code; inside a FocusedRowChanged raised by a click the table is updated afterwards.
@@ -158,6 +170,7 @@ Namespace DevExpress.XtraGrid
         End Sub
 
         Friend Sub BestFit()
+            FußZeigen()
             If Liste.ColumnCount = 0 Then Return
             _sync = True
             Liste.AutoResizeColumns(If(Liste.RowCount > 500, DataGridViewAutoSizeColumnsMode.DisplayedCells, DataGridViewAutoSizeColumnsMode.AllCells))
@@ -165,6 +178,7 @@ Namespace DevExpress.XtraGrid
                 d.Width = Math.Min(Math.Max(d.Width, 40), 400)
                 CType(d.Tag, GridColumn).Width = d.Width
             Next
+            GruppenBreite()
             _sync = False
             Liste.Invalidate()
         End Sub

@@ -115,7 +115,6 @@ Namespace DevExpress.XtraGrid.Views.Grid
         Public Ebene, Start, Ende As Integer
         Public Spalte As GridColumn
         Public Wert As Object
-        Public Text As String
     End Class
 
     ' Row handles: data rows 0..n-1 in display order, group rows -1, -2, ...; no row is Integer.MinValue.
@@ -337,9 +336,21 @@ Namespace DevExpress.XtraGrid.Views.Grid
         Friend Function ZellText(zeile As Integer, c As GridColumn) As String
             Dim h = Zeilen(zeile)
             If h >= 0 Then Return Text(_daten(h), c)
-            Dim g = _gruppen(-1 - h)
-            Return If(c Is VisibleColumns.FirstOrDefault(), New String(" "c, 4 * g.Ebene) & g.Text, "")
+            Return If(c Is VisibleColumns.FirstOrDefault(), GruppenTexte(-1 - h), "")
         End Function
+
+        ' Group row text with the group summaries (the same summary added twice shows once).
+        Friend Function GruppenTexte(i As Integer) As String
+            Dim g = _gruppen(i)
+            Dim summen = GroupSummary.Select(Function(s) Zusammenfassung(_daten.Skip(g.Start).Take(g.Ende - g.Start), s.FieldName, s.SummaryType, s.DisplayFormat)).Distinct()
+            Return New String(" "c, 4 * g.Ebene) & g.Spalte.Caption & ": " & Text(_daten(g.Start), g.Spalte) & "   " & String.Join("   ", summen)
+        End Function
+
+        Friend ReadOnly Property GruppenAnzahl As Integer
+            Get
+                Return _gruppen.Count
+            End Get
+        End Property
 
         ' Text of the footer: the column summaries over all shown rows.
         Friend Function FußText() As String
@@ -411,10 +422,6 @@ Namespace DevExpress.XtraGrid.Views.Grid
                     For Each g In offen
                         g.Ende = _daten.Count
                     Next
-                Next
-                For Each g In _gruppen
-                    Dim summen = GroupSummary.Select(Function(s) Zusammenfassung(_daten.Skip(g.Start).Take(g.Ende - g.Start), s.FieldName, s.SummaryType, s.DisplayFormat)).Distinct()
-                    g.Text = g.Spalte.Caption & ": " & Text(_daten(g.Start), g.Spalte) & "   " & String.Join("   ", summen)
                 Next
             End If
             Dim neu = KeineZeile

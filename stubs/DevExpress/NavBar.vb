@@ -32,7 +32,9 @@ Namespace DevExpress.XtraNavBar
 
         Protected Overrides Sub OnLayout(e As LayoutEventArgs)
             MyBase.OnLayout(e)
-            Dim w = ClientSize.Width, y = AutoScrollPosition.Y
+            Dim total = Groups.Sum(Function(g) 26 + If(g.Expanded AndAlso g.ControlContainer IsNot Nothing, g.ClientHeight(), 0))
+            Dim w = ClientSize.Width - If(total > ClientSize.Height AndAlso Not VerticalScroll.Visible, SystemInformation.VerticalScrollBarWidth, 0)
+            Dim y = AutoScrollPosition.Y
             Dim shown As New List(Of Control)
             For Each g In Groups
                 g.Header.Text = If(g.Expanded, "– ", "+ ") & g.Caption

@@ -35,7 +35,7 @@ Namespace DevExpress.XtraBars.Ribbon
 
         Public Sub New()
             Dock = DockStyle.Top
-            Height = 125
+            Height = 142
             Controls.Add(_body)
             Controls.Add(_header)
             _header.Controls.Add(_appButton)
@@ -98,12 +98,18 @@ Namespace DevExpress.XtraBars.Ribbon
             ShowGroups()
         End Sub
 
+        Protected Overrides Sub OnHandleCreated(e As EventArgs)
+            MyBase.OnHandleCreated(e)
+            PagesChanged()
+        End Sub
+
         Friend Sub ShowGroups()
             _body.SuspendLayout()
             _body.Controls.Clear()
             If _selected IsNot Nothing Then
                 For Each g In _selected.Groups
                     _body.Controls.Add(g.Panel)
+                    g.Panel.PerformLayout()
                 Next
             End If
             _body.ResumeLayout()
@@ -183,7 +189,7 @@ Namespace DevExpress.XtraBars.Ribbon
         Friend ReadOnly Property Panel As GroupBox
             Get
                 If _panel Is Nothing Then
-                    _panel = New GroupBox With {.Text = _text, .Height = 92, .Margin = New Padding(2, 1, 2, 1)}
+                    _panel = New GroupBox With {.Text = _text, .Height = 94, .Margin = New Padding(2, 1, 2, 1)}
                     AddHandler _panel.Layout, AddressOf ArrangeItems
                     FillPanel()
                 End If

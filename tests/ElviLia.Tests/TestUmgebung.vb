@@ -91,7 +91,12 @@ Public Module TestUmgebung
     ' Form1 hinter der Lizenzprüfung: was Form1_Load vor der Prüfung anlegt (Datenbank aus der
     ' Ressource, Einstellungsordner, Schema), dann die Schritte nach ihr, wie sie der Zweig einer
     ' gültigen Version ausführt.
-    Public Function NeuesForm1() As Form1
+    Public Const Blz As String = "37040044"
+    Public Const Konto As String = "0532013000"
+    Public Const Iban As String = "DE89370400440532013000"
+
+    Public Function NeuesForm1(Optional mitKontakt As Boolean = True) As Form1
+        If mitKontakt Then Bankkontakt("Testbank", Blz, Konto, Iban)
         Dim f As Form1 = ElviLia.My.MyProject.Forms.Form1
         Directory.CreateDirectory(Path.Combine(BankingTools, "db"))
         File.WriteAllBytes(Path.Combine(BankingTools, "db", "Banking.mdb"), ElviLia.My.Resources.Banking)
@@ -102,6 +107,20 @@ Public Module TestUmgebung
         Aufruf(f, "ACCESSPrüfen")
         Aufruf(f, "Bankkonto_synchro")
         Return f
+    End Function
+
+    ' Eine Kontaktdatei des FinTS-Ordners (Format des Stand-ins, siehe README).
+    Public Sub Bankkontakt(name As String, bankleitzahl As String, kontonummer As String, kontoIban As String)
+        Directory.CreateDirectory(FinTsOrdner)
+        File.WriteAllText(Path.Combine(FinTsOrdner, name & ".xml"), "<FinContact ContactName=""" & name & """ BankCode=""" & bankleitzahl &
+            """ UserID=""test"" Synchronised=""true""><Account AcctNo=""" & kontonummer & """ AcctName=""Girokonto"" HolderName=""Max Mustermann"" IBAN=""" &
+            kontoIban & """ BIC=""COBADEFFXXX"" CustID="""" /></FinContact>")
+    End Sub
+
+    Public Function Bankordner(Optional bankleitzahl As String = Blz) As String
+        Dim p = Path.Combine(FinTsOrdner, "Bank", bankleitzahl)
+        Directory.CreateDirectory(p)
+        Return p
     End Function
 
     ' Ruft ein (auch privates) Mitglied von Form1 oder einem anderen Objekt auf.
@@ -116,10 +135,27 @@ Public Module TestUmgebung
     End Function
 
     Public Function Feld(ziel As Object, name As String) As Object
-        Return ziel.GetType.GetField(name, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(ziel)
+        ' WithEvents-Felder sind Eigenschaften über einem Feld "_name".
+        Dim art = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
+        Dim eigenschaft = ziel.GetType.GetProperty(name, art)
+        If eigenschaft IsNot Nothing Then Return eigenschaft.GetValue(ziel)
+        Return ziel.GetType.GetField(name, art).GetValue(ziel)
     End Function
 
-    Public Function Sql(befehl As String, ParamArray parameter() As OleDbParameter) As DataTable
-        Return access.ACCESSAusführen(befehl, parameter)
+    ' SQL über das Modul access des Programms; die Werte werden der Reihe nach an die ? gebunden.
+    ' Das Programm bringt seine eigene Klasse System.Data.OleDb.OleDbParameter mit (src/access.vb),
+    ' die in den Tests neben der des Frameworks steht: darum hier ohne den Typnamen.
+    Public Function Sql(befehl As String, ParamArray werte() As Object) As DataTable
+        Dim parameter = Array.CreateInstance(ParameterTyp, werte.Length)
+        For i = 0 To werte.Length - 1
+            parameter.SetValue(Activator.CreateInstance(ParameterTyp, "p" & i, werte(i)), i)
+        Next
+        Return CType(GetType(access).GetMethod("ACCESSAusführen").Invoke(Nothing, {befehl, parameter}), DataTable)
     End Function
+
+    Public ReadOnly Property ParameterTyp As Type
+        Get
+            Return GetType(access).Assembly.GetType("System.Data.OleDb.OleDbParameter")
+        End Get
+    End Property
 End Module
