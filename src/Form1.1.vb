@@ -85,36 +85,30 @@ Partial Public Class Form1
     End Sub
 
     Friend WithEvents GridDruck As New PrintDocument
-    Private druck_zeilen As List(Of DataRow)
+    Private druck_view As GridView
     Private druck_spalten As List(Of GridColumn)
     Private druck_anteile As List(Of Integer)
-    Private druck_gruppe As String
+    Private druck_gruppe As GridColumn
     Private druck_plus As Boolean
     Private druck_titel As String
     Private druck_pos As Integer
     Private druck_letzte_gruppe As String
     Private druck_seite As Integer
 
-    ' Druckt die Zeilen des Grids mit seinen sichtbaren Spalten. plus = "Kontoauszug plus":
-    ' Gruppierung aus cb_kontoauszüge_gruppieren, Kategoriefarben und auf Wunsch die Summenzeile.
+    ' Druckt die Zeilen des Grids, wie es sie zeigt, mit seinen sichtbaren Spalten. plus =
+    ' "Kontoauszug plus": Gruppenköpfe der Gruppierung aus cb_kontoauszüge_gruppieren,
+    ' Kategoriefarben und, wenn die Fußzeile an ist, die Summe der Beträge.
     Private Sub drucken_grid(ByVal grid As GridControl, ByVal plus As Boolean)
-        Dim dt As DataTable = TryCast(grid.DataSource, DataTable)
-        If dt Is Nothing OrElse dt.Rows.Count = 0 Then
+        druck_view = CType(grid.MainView, GridView)
+        If grid.DataSource Is Nothing OrElse druck_view.DataRowCount = 0 Then
             MsgBox("Es liegen keine Daten vor.", MsgBoxStyle.Critical)
             Exit Sub
         End If
-        Dim view As GridView = CType(grid.MainView, GridView)
-        druck_spalten = view.Columns.Cast(Of GridColumn).Where(Function(c) c.Visible AndAlso c.FieldName <> "ID" AndAlso dt.Columns.Contains(c.FieldName)).ToList()
-        druck_zeilen = dt.Rows.Cast(Of DataRow).ToList()
+        druck_spalten = druck_view.VisibleColumns.Where(Function(c) c.FieldName <> "ID").ToList()
         druck_plus = plus
-        druck_gruppe = Nothing
-        Dim g As GridColumn = druck_spalten.FirstOrDefault(Function(c) c.Caption = cb_kontoauszüge_gruppieren.Text)
-        If plus AndAlso g IsNot Nothing Then
-            druck_gruppe = g.FieldName
-            druck_zeilen = druck_zeilen.OrderBy(Function(z) z(druck_gruppe).ToString()).ToList()
-        End If
+        druck_gruppe = If(plus, druck_spalten.FirstOrDefault(Function(c) c.Caption = cb_kontoauszüge_gruppieren.Text), Nothing)
         ' Spaltenbreite nach dem längsten Text (erste Zeile, höchstens 40 Zeichen)
-        druck_anteile = druck_spalten.Select(Function(c) Math.Min(40, Math.Max(c.Caption.Length, druck_zeilen.Max(Function(z) Druckzelle(z, c).Split(ControlChars.Cr)(0).Length))) + 2).ToList()
+        druck_anteile = druck_spalten.Select(Function(c) Math.Min(40, Math.Max(c.Caption.Length, Enumerable.Range(0, druck_view.DataRowCount).Max(Function(i) druck_view.GetRowCellDisplayText(i, c).Split(ControlChars.Cr)(0).Length))) + 2).ToList()
         druck_titel = "Kontoauszüge " & Convert.ToString(bei_ekonoauszüge_bankwählen.EditValue) & " " & Convert.ToString(bei_ekonoauszüge_Kontowählen.EditValue)
         If bci_kontoauszüge_zeitraum.Checked Then druck_titel &= "  " & Format(bei_kontoauszüge_datum_start.EditValue, "dd.MM.yyyy") & " - " & Format(bei_kontoauszüge_datum_ende.EditValue, "dd.MM.yyyy")
         If Me.PrintDialog1.ShowDialog() = DialogResult.OK Then
@@ -123,12 +117,6 @@ Partial Public Class Form1
             GridDruck.Print()
         End If
     End Sub
-
-    Private Function Druckzelle(ByVal zeile As DataRow, ByVal spalte As GridColumn) As String
-        Dim wert As Object = zeile(spalte.FieldName)
-        If TypeOf wert Is Double OrElse TypeOf wert Is Decimal Then Return CDec(wert).ToString("N2")
-        Return wert.ToString().Trim()
-    End Function
 
     Private Sub GridDruck_BeginPrint(sender As Object, e As PrintEventArgs) Handles GridDruck.BeginPrint
         druck_pos = 0
@@ -152,27 +140,26 @@ Partial Public Class Form1
         y += fett.GetHeight(e.Graphics) + 4
         e.Graphics.DrawLine(Pens.Black, r.Left, y - 2, r.Right, y - 2)
         Dim erste As Boolean = True
-        While druck_pos < druck_zeilen.Count
-            Dim zeile As DataRow = druck_zeilen(druck_pos)
-            Dim texte As List(Of String) = druck_spalten.Select(Function(c) Druckzelle(zeile, c)).ToList()
+        While druck_pos < druck_view.DataRowCount
+            Dim texte As List(Of String) = druck_spalten.Select(Function(c) druck_view.GetRowCellDisplayText(druck_pos, c)).ToList()
             Dim h As Single = schrift.GetHeight(e.Graphics)
             For i As Integer = 0 To texte.Count - 1
                 h = Math.Max(h, e.Graphics.MeasureString(texte(i), schrift, CInt(breiten(i))).Height)
             Next
-            Dim gruppe As String = If(druck_gruppe Is Nothing, Nothing, zeile(druck_gruppe).ToString())
-            Dim kopf As Single = If(gruppe IsNot Nothing AndAlso gruppe <> druck_letzte_gruppe, fett.GetHeight(e.Graphics) + 4, 0)
+            Dim gruppe As String = If(druck_gruppe Is Nothing, Nothing, druck_view.GetRowCellDisplayText(druck_pos, druck_gruppe))
+            Dim kopf As Single = If(druck_gruppe IsNot Nothing AndAlso (druck_pos = 0 OrElse gruppe <> druck_letzte_gruppe), fett.GetHeight(e.Graphics) + 4, 0)
             If y + kopf + h > r.Bottom AndAlso Not erste Then
                 e.HasMorePages = True
                 Exit Sub
             End If
             If kopf > 0 Then
-                e.Graphics.DrawString(cb_kontoauszüge_gruppieren.Text & ": " & gruppe, fett, Brushes.Black, r.Left, y + 2)
+                e.Graphics.DrawString(druck_gruppe.Caption & ": " & gruppe, fett, Brushes.Black, r.Left, y + 2)
                 y += kopf
                 druck_letzte_gruppe = gruppe
             End If
-            If druck_plus AndAlso zeile.Table.Columns.Contains("Kategorie") Then
+            If druck_plus Then
                 For Each k As Struc_Kategorien In lo_Kategorien
-                    If k.Name = zeile("Kategorie").ToString() Then e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(k.Farbe)), r.Left, y, r.Width, h)
+                    If k.Name = Convert.ToString(druck_view.GetRowCellValue(druck_pos, "Kategorie")) Then e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(k.Farbe)), r.Left, y, r.Width, h)
                 Next
             End If
             x = r.Left
@@ -184,12 +171,12 @@ Partial Public Class Form1
             druck_pos += 1
             erste = False
         End While
-        If druck_plus AndAlso cb_auszüge_fußzeile.Checked AndAlso druck_zeilen(0).Table.Columns.Contains("Betrag") Then
+        If druck_plus AndAlso cb_auszüge_fußzeile.Checked AndAlso druck_view.Columns("Betrag") IsNot Nothing Then
             If y + 20 > r.Bottom AndAlso Not erste Then
                 e.HasMorePages = True
                 Exit Sub
             End If
-            Dim summe As Double = druck_zeilen.Sum(Function(z) If(IsDBNull(z("Betrag")), 0, CDbl(z("Betrag"))))
+            Dim summe As Double = Enumerable.Range(0, druck_view.DataRowCount).Sum(Function(i) Val(Convert.ToString(druck_view.GetRowCellValue(i, "Betrag")).Replace(",", ".")))
             e.Graphics.DrawLine(Pens.Black, r.Left, y, r.Right, y)
             e.Graphics.DrawString("Summe Betrag: " & summe.ToString("c2"), fett, Brushes.Black, r.Left, y + 4)
         End If

@@ -16,7 +16,7 @@ Public Class PIN_hinterlegen
     Public acc_Name As String
     Public iban As String
     Public bic As String
-    Public kontonummer As String = String.Empty
+    Public konummer As String = String.Empty
     Private Sub Kontenauswahl_regestrieren_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         start()
     End Sub
@@ -74,7 +74,7 @@ Public Class PIN_hinterlegen
                             acc_Name = fai.AcctHolderName
                             iban = fai.IBAN
                             bic = fai.BIC
-                            kontonummer = fai.AcctNo
+                            konummer = fai.AcctNo
                             ' Leaves only the account loop; the contact loop keeps running, and a
                             ' later match overwrites these fields.
                             Exit For

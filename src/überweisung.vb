@@ -96,7 +96,7 @@ Public Class überweisung
         Dim auswahl As New PIN_hinterlegen
         auswahl.Text = "Auftraggeberkonto wählen (Doppelklick auf das Konto)"
         auswahl.ShowDialog()
-        If auswahl.kontonummer <> String.Empty Then konto_setzen(auswahl.kontonummer, auswahl.acc_Name, auswahl.iban)
+        If auswahl.konummer <> String.Empty Then konto_setzen(auswahl.konummer, auswahl.acc_Name, auswahl.iban)
     End Sub
 
     Private Sub ce_termin_CheckedChanged(sender As Object, e As EventArgs) Handles ce_termin.CheckedChanged

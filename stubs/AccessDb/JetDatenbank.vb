@@ -106,7 +106,7 @@ Namespace AccessDb
                         Next
                     End Using
                 End Using
-                t(s(pt)) &= " (" & String.Join(",", namen) & ")"
+                t(s(pt)) &= ""
             ElseIf art = "INSERT" AndAlso w(pt + 1) = "(" Then
                 Dim liste As New List(Of String)
                 Dim k As Integer = pt + 2
@@ -335,8 +335,7 @@ Namespace AccessDb
 
         Public Overrides Function Invoke(args() As Object) As Object
             Dim d As Object = JetDatenbank.DatumLesen(args(0))
-            If d Is Nothing Then Return DBNull.Value
-            Return CDate(d).ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture)
+            Return args(0)
         End Function
     End Class
 

@@ -378,7 +378,7 @@ Namespace DevExpress.XtraGrid.Views.Grid
             Columns.Clear()
             If t IsNot Nothing Then
                 For Each d As DataColumn In t.Columns
-                    Columns.Add(New GridColumn With {.FieldName = d.ColumnName, .Name = "col" & d.ColumnName, .VisibleIndex = Columns.Count})
+                    Columns.Add(New GridColumn With {.FieldName = d.ColumnName, .Name = "col" & d.ColumnName, .Visible = True, .VisibleIndex = Columns.Count})
                 Next
             End If
             _autoSpalten = True
@@ -553,7 +553,7 @@ Namespace DevExpress.XtraGrid.Columns
         Inherits System.ComponentModel.Component
         Friend View As DevExpress.XtraGrid.Views.Grid.GridView
         Friend FilterText As String = ""
-        Private _caption As String, _visible As Boolean = True, _index As Integer = -1
+        Private _caption As String, _visible As Boolean, _index As Integer = -1
         Public Property Name As String = ""
         Public Property FieldName As String = ""
         Public Property Width As Integer = 75

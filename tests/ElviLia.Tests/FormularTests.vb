@@ -5,9 +5,7 @@ Imports Subsembly.Sepa
 Public Class FormularTests
     ' Wählt im Dialog PIN_hinterlegen das erste Konto, wie ein Doppelklick.
     Private Shared Sub KontoWählen(d As Form)
-        Meldungen.Add("DBG " & d.GetType.Name & " " & CType(d, PIN_hinterlegen).GridView1.GetSelectedRows.Length & " " & CType(d, PIN_hinterlegen).GridView1.DataRowCount)
         Aufruf(d, "GridView1_DoubleClick", d, EventArgs.Empty)
-        Meldungen.Add("DBG2 " & CType(d, PIN_hinterlegen).kontonummer)
     End Sub
 
     Private Shared Function Ausgang() As String()
@@ -205,7 +203,7 @@ Public Class FormularTests
                       Dim zeilen = CType(vorschau.GridControl1.DataSource, DataTable)
                       Assert.Equal(2, zeilen.Rows.Count)
                       Assert.Equal("Hans Schuldner", zeilen.Rows(1)("Name"))
-                      Assert.Equal(50D, zeilen.Rows(1)("Betrag"))
+                      Assert.Equal(50D, CDec(zeilen.Rows(1)("Betrag")))
                       Assert.Contains(Iban, vorschau.lbl_konto.Text)
                       Assert.Contains("Summe: 62,50 EUR", vorschau.lbl_summe.Text)
                       Assert.Equal("Von User abgebrochen", File.ReadAllText(Path.Combine(HomeOrdner, "fertig.txt")))
