@@ -176,7 +176,7 @@ Partial Public Class Form1
                 e.HasMorePages = True
                 Exit Sub
             End If
-            Dim summe As Double = Enumerable.Range(0, druck_view.DataRowCount).Sum(Function(i) Val(Convert.ToString(druck_view.GetRowCellValue(i, "Betrag")).Replace(",", ".")))
+            Dim summe As Double = Enumerable.Range(0, druck_view.DataRowCount).Select(Function(i) druck_view.GetRowCellValue(i, "Betrag")).Where(Function(v) IsNumeric(v)).Sum(Function(v) CDbl(v))
             e.Graphics.DrawLine(Pens.Black, r.Left, y, r.Right, y)
             e.Graphics.DrawString("Summe Betrag: " & summe.ToString("c2"), fett, Brushes.Black, r.Left, y + 4)
         End If

@@ -224,11 +224,34 @@ Partial Public Class Form1
     End Sub
 
     Private Sub dtaus_überweisung(pfad As String, cn As String)
-
+        dtaus_einreichen(pfad, cn, FinDtaBase.DtausType.Gutschrift)
     End Sub
 
     Private Sub dtaus_lastschrift(pfad As String, cn As String)
+        dtaus_einreichen(pfad, cn, FinDtaBase.DtausType.Lastschrift)
+    End Sub
 
+    ' Reicht die DTAUS-Datei pfad vom Konto cn bei dessen Bank ein; wie bei dtaus_sepa steht das
+    ' Ergebnis (Erfolg und Antwort der Bank, oder der Fehler) danach in fertig.txt neben der Datei.
+    Private Sub dtaus_einreichen(pfad As String, cn As String, art As FinDtaBase.DtausType)
+        Dim ret As String
+        Try
+            Dim thisBankname As String = bankname_b(cn)
+            If thisBankname = String.Empty Then Throw New Exception("Das Konto " & cn & " wurde in keinem Bankzugang gefunden.")
+            Dim cont As New FinContact
+            For Each c As FinContact In fcf
+                If c.ContactName = thisBankname Then cont = c
+            Next
+            Dim acctinfo As FinAcctInfo = cont.UPD.FindAccount(cn)
+            Dim order As New FinDtaOrder(acctinfo.Acct, art, IO.File.ReadAllBytes(pfad))
+            Dim sCustID As String = acctinfo.CustID
+            If (sCustID = String.Empty) Then sCustID = Nothing
+            Dim antwort As String = Subsembly.FinTS.Forms.FinScriptSendOrder.Execute(Me, cont, order, sCustID).Trace
+            ret = order.Success.ToString & vbNewLine & antwort
+        Catch ex As Exception
+            ret = ex.Message
+        End Try
+        IO.File.WriteAllText(IO.Path.Combine(IO.Path.GetDirectoryName(pfad), "fertig.txt"), ret, Encoding.Default)
     End Sub
 
 

@@ -2,8 +2,9 @@
 ' the program's Jet SQL on an SQLite file through Mono.Data.Sqlite and returns DataTables typed as Jet
 ' returns them. Only the Jet constructs the program writes are translated: TOP n, #…# date literals,
 ' CDate()/CDbl() on German text, Counter/YesNo/Memo columns, INSERT INTO t SELECT … matched by name.
-' Each column keeps its Jet type as the SQLite declared type (Counter becomes INTEGER, Memo LONGTEXT).
-' Dates are stored as 'yyyy-MM-dd HH:mm:ss', MONEY as a number and YESNO as 0/1.
+' Each column keeps its Jet type as the SQLite declared type (Counter becomes INTEGER, Memo LONGTEXT);
+' text columns compare without case, as in Jet. Dates are stored as 'yyyy-MM-dd HH:mm:ss', MONEY as a
+' number and YESNO as 0/1.
 Imports System.Globalization
 Imports Mono.Data.Sqlite
 
@@ -90,7 +91,10 @@ Namespace AccessDb
                             ' Jet's Yes/No field is never Null.
                             If Not Enumerable.Range(k, ende - k).Any(Function(m) w(m) = "DEFAULT") Then t(s(k)) &= " DEFAULT 0"
                         Case "MEMO"
-                            t(s(k)) = "LONGTEXT"
+                            ' Jet compares text without regard to case.
+                            t(s(k)) = "LONGTEXT COLLATE NOCASE"
+                        Case "TEXT"
+                            t(s(If(w(k + 1) = "(", k + 3, k))) &= " COLLATE NOCASE"
                     End Select
                 Next
             End If
@@ -106,7 +110,7 @@ Namespace AccessDb
                         Next
                     End Using
                 End Using
-                t(s(pt)) &= ""
+                t(s(pt)) &= " (" & String.Join(",", namen) & ")"
             ElseIf art = "INSERT" AndAlso w(pt + 1) = "(" Then
                 Dim liste As New List(Of String)
                 Dim k As Integer = pt + 2
@@ -335,7 +339,8 @@ Namespace AccessDb
 
         Public Overrides Function Invoke(args() As Object) As Object
             Dim d As Object = JetDatenbank.DatumLesen(args(0))
-            Return args(0)
+            If d Is Nothing Then Return DBNull.Value
+            Return CDate(d).ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture)
         End Function
     End Class
 

@@ -1,0 +1,272 @@
+Imports System.Collections
+Imports System.Drawing.Printing
+Imports System.Globalization
+Imports System.Reflection
+Imports System.Text
+Imports DevExpress.XtraGrid
+Imports DevExpress.XtraGrid.Views.Grid
+Imports Subsembly.FinTS
+Imports Subsembly.Swift
+
+' Die ergänzten Mitglieder von Form1 (Form1.1.vb) und die Fehler, die Issue 8 behebt.
+Public Class Form1MemberTests
+
+    ' MT940 der Bank: je Buchung (Tag, Betrag mit Vorzeichen, Zweck, Name) eine Nachricht mit Schlusssaldo; Saldo ab 1000,00.
+    Private Shared Function Mt940(konto As String, ParamArray buchungen() As Tuple(Of Date, Decimal, String, String)) As String
+        Dim sb As New StringBuilder, saldo As Decimal = 1000D
+        Dim dc = Function(x As Decimal) If(x < 0, "D", "C")
+        Dim betrag = Function(x As Decimal) Math.Abs(x).ToString("0.00", CultureInfo.InvariantCulture).Replace(".", ",")
+        For Each bu In buchungen
+            sb.AppendLine(":20:STARTUMS").AppendLine(":25:" & Blz & "/" & konto).AppendLine(":28C:1/1")
+            sb.AppendLine(":60F:" & dc(saldo) & bu.Item1.ToString("yyMMdd") & "EUR" & betrag(saldo))
+            sb.AppendLine(":61:" & bu.Item1.ToString("yyMMddMMdd") & dc(bu.Item2) & betrag(bu.Item2) & "NMSCNONREF")
+            sb.AppendLine(":86:" & If(bu.Item2 < 0, "005?00Lastschrift", "051?00Gutschrift") & "?20" & bu.Item3 & "?30BYLADEM1001?31DE02120300000000202051?32" & bu.Item4)
+            saldo += bu.Item2
+            sb.AppendLine(":62F:" & dc(saldo) & bu.Item1.ToString("yyMMdd") & "EUR" & betrag(saldo)).AppendLine("-")
+        Next
+        Return sb.ToString()
+    End Function
+
+    Private Shared Function B(tag As Date, betrag As Decimal, zweck As String, name As String) As Tuple(Of Date, Decimal, String, String)
+        Return Tuple.Create(tag, betrag, zweck, name)
+    End Function
+
+    Private Shared Function Umsätze(anzahl As Integer) As Tuple(Of Date, Decimal, String, String)()
+        Return Enumerable.Range(0, anzahl).Select(Function(i) B(#1/2/2024#.AddDays(i), If(i Mod 3 = 0, 500D + i, -10.5D - i), "Buchung " & i, "Partner " & i)).ToArray()
+    End Function
+
+    Private Shared Sub Holen(f As Form1, Optional kontonummer As String = Konto)
+        Aufruf(f, "Kontoauszüge_holen", kontonummer, New SwiftDate(#1/1/2024#))
+    End Sub
+
+    Private Shared Function Rechte() As DataTable
+        Dim dt = Sql("Select * from Rechteverwaltung")
+        dt.Rows.Add(0, "default", "leer", True, True, True, True, True, True, True, True, True)
+        Return dt
+    End Function
+
+    ' Wählt Bankzugang und Konto wie der Benutzer und lädt die Auszüge des Tabs.
+    Private Shared Sub Laden(f As Form1, tab As Integer)
+        f.dt_rechte_angemeldet = Rechte()
+        f.bei_ekonoauszüge_bankwählen.EditValue = f.fcf.Cast(Of FinContact).First(Function(c) c.ContactName = "Testbank")
+        f.bei_ekonoauszüge_Kontowählen.EditValue = Konto
+        f.XtraTabControl1.SelectedTabPageIndex = tab
+        Aufruf(f, "Kontoauszüge_laden")
+    End Sub
+
+    Private Shared Function Tabelle(f As Form1, grid As String) As DataTable
+        Return CType(CType(Feld(f, grid), GridControl).DataSource, DataTable)
+    End Function
+
+    ' Ein Drucker für Monos Druckdienst, damit PrintDocument ohne CUPS-Drucker druckt.
+    Private Shared Sub Testdrucker()
+        Dim a = GetType(PrinterSettings).Assembly
+        Dim dienst = a.GetType("System.Drawing.Printing.PrintingServicesUnix")
+        If dienst Is Nothing Then Return
+        Dim drucker = Activator.CreateInstance(a.GetType("System.Drawing.Printing.SysPrn+Printer"), BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic, Nothing, New Object() {"", "", "", ""}, Nothing)
+        Dim liste As New Druckertabelle
+        liste("Testdrucker") = drucker
+        dienst.GetField("installed_printers", BindingFlags.Static Or BindingFlags.NonPublic).SetValue(Nothing, liste)
+        dienst.GetField("default_printer", BindingFlags.Static Or BindingFlags.NonPublic).SetValue(Nothing, "Testdrucker")
+    End Sub
+
+    ' Mono liest die Druckerliste bei jedem Zugriff neu (Clear und CUPS); der Testdrucker bleibt.
+    Private Class Druckertabelle
+        Inherits Hashtable
+        Public Overrides Sub Clear()
+        End Sub
+    End Class
+
+    ' Gibt im Speichern-Dialog (Mono) den Dateinamen ein und klickt "Speichern".
+    Private Shared Sub SpeichernUnter(d As Form, datei As String)
+        Dim flags = BindingFlags.Instance Or BindingFlags.NonPublic
+        Dim dialog = d.GetType.GetField("owner", flags).GetValue(d)
+        CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dialog), ComboBox).Text = datei
+        CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dialog), Button).PerformClick()
+    End Sub
+
+    Private Shared Function Ausgang() As String()
+        Dim ordner = Path.Combine(Bankordner(), "Ausgang")
+        Return If(Directory.Exists(ordner), Directory.GetFiles(ordner), New String() {})
+    End Function
+
+    Private Shared Function Überweisung(ausführung As Date, termin As Boolean) As String
+        Bankordner()
+        Sql("INSERT INTO Bank (empName,empaccnr,empblz,betrag,ueberwzweck1,name,konummer,datum,execute_date,Terminausführung,debit_remitt) VALUES (?,?,?,?,?,?,?,?,?,?,4)",
+            "Erika Musterfrau", "DE02120300000000202051", "BYLADEM1001",
+            20.5D, "Rechnung 1", "Max Mustermann", Konto,
+            Date.Today, ausführung, termin)
+        Return CStr(Sql("Select max(ID) from Bank").Rows(0)(0))
+    End Function
+
+    <Fact>
+    Public Sub Abgeholte_Umsätze_werden_einmal_gespeichert_und_angezeigt()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      File.WriteAllText(Path.Combine(Bankordner(), Konto & ".sta"), Mt940(Konto, B(#3/1/2024#, -50.5D, "Miete März", "Erika Musterfrau"), B(#3/2/2024#, 1234.56D, "Gehalt", "Firma GmbH")))
+                      Holen(f)
+                      Holen(f)
+                      Dim zeilen = Sql("Select * from Kontoauszug where PaymtPurpose <> 'Amount' order by ID")
+                      Assert.Equal(2, zeilen.Rows.Count)
+                      Assert.Equal({"01.03.2024", "01.03.2024", "Lastschrift", "-50,50", "Miete März", Konto, "DE02120300000000202051", "BYLADEM1001", "Erika Musterfrau"},
+                                   {"EntryDate", "ValueDate", "EntryText", "Betrag", "PaymtPurpose", "AccountIdentification", "AcctNo", "BankCode", "Name1"}.Select(Function(s) CStr(zeilen.Rows(0)(s))).ToArray())
+                      Assert.Equal("1234,56", zeilen.Rows(1)("Betrag"))
+
+                      Laden(f, 0)
+                      Dim text = CType(Feld(f, "statementTextBox"), TextBox).Text
+                      Assert.Contains("01.03.2024 01.03.2024   Lastschrift", text)
+                      Assert.Contains("Miete März", text)
+                      Assert.Contains("1234,56", text)
+                      Laden(f, 1)
+                      Dim grid = Tabelle(f, "GridControl10")
+                      Assert.Equal(2, grid.Rows.Count)
+                      Assert.Equal("Miete März", grid.Rows(0)("Verwendungszweck"))
+                      Assert.Equal(-50.5, CDbl(grid.Rows(0)("Betrag")))
+                      Assert.Equal("Firma GmbH", grid.Rows(1)("Name"))
+                      Assert.Same(grid, Tabelle(f, "GridControl9"))
+                  End Sub)
+    End Sub
+
+    ' Frische Installation ohne Einstellungen.sav: die Übersicht zeigt trotzdem jeden Saldo (Issue 8, Fehler 1).
+    <Fact>
+    Public Sub Übersicht_zeigt_je_Konto_den_neuesten_Saldo()
+        Ausführen(Sub()
+                      Bankkontakt("Zweitbank", Blz, "1234567", "DE44370400440001234567")
+                      Dim f = NeuesForm1()
+                      File.WriteAllText(Path.Combine(Bankordner(), Konto & ".sta"), Mt940(Konto, B(#3/1/2024#, -50.5D, "Miete", "Vermieter"), B(#3/4/2024#, 100D, "Gehalt", "Firma")))
+                      File.WriteAllText(Path.Combine(Bankordner(), "1234567.sta"), Mt940("0001234567", B(#2/27/2024#, 20D, "Zins", "Bank"), B(#3/3/2024#, -1500D, "Kauf", "Autohaus")))
+                      Holen(f)
+                      Holen(f, "1234567")
+                      f.lade_frm1("")
+                      Assert.DoesNotContain(Meldungen, Function(m) m.Contains("muss neu synchronisiert werden"))
+                      Dim dt = CType(f.gcKontouebersicht.DataSource, DataTable)
+                      Dim zeile = Function(k As String) dt.Rows.Cast(Of DataRow).Single(Function(r) CStr(r("Kontonummer")) = k)
+                      Assert.Equal("+1049,50", zeile(Konto)("Guthaben"))
+                      Assert.Equal("04.03.2024", zeile(Konto)("Saldo vom"))
+                      Assert.Equal("-480,00", zeile("1234567")("Guthaben"))
+                      Assert.Equal("03.03.2024", zeile("1234567")("Saldo vom"))
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Text_und_Grid_werden_gedruckt()
+        Ausführen(Sub()
+                      Testdrucker()
+                      Dim f = NeuesForm1()
+                      File.WriteAllText(Path.Combine(Bankordner(), Konto & ".sta"), Mt940(Konto, Umsätze(90)))
+                      Holen(f)
+                      BeiDialog = Sub(d) d.DialogResult = DialogResult.OK
+                      Laden(f, 0)
+                      Dim text As New PreviewPrintController
+                      f.PrintDocument1.PrintController = text
+                      Aufruf(f, "bbi_Kontoauszüge_drucken_ItemClick", Nothing, Nothing)
+                      Assert.True(text.GetPreviewPageInfo().Length > 1)
+                      Laden(f, 2)
+                      Dim grid As New PreviewPrintController
+                      f.GridDruck.PrintController = grid
+                      Aufruf(f, "bbi_Kontoauszüge_drucken_ItemClick", Nothing, Nothing)
+                      Assert.True(grid.GetPreviewPageInfo().Length > 1)
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub MT940_Export_ergibt_dieselben_Buchungen()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      Aufruf(f, "export_mt940")
+                      Assert.Contains(Meldungen, Function(m) m.Contains("Es liegen keine Daten vor."))
+                      Dim mt940Text = Mt940(Konto, B(#3/1/2024#, -50.5D, "Miete März", "Erika Musterfrau"), B(#3/2/2024#, 1234.56D, "Gehalt", "Firma GmbH"))
+                      File.WriteAllText(Path.Combine(Bankordner(), Konto & ".sta"), mt940Text)
+                      Holen(f)
+                      Dim datei = Path.Combine(HomeOrdner, "export.sta")
+                      BeiDialog = Sub(d) SpeichernUnter(d, datei)
+                      Aufruf(f, "export_mt940")
+                      Dim buchungen = Function(msgs As Swift9xxBase()) msgs.SelectMany(Function(m) m.StatementLines.Select(Function(l) String.Join("|", m.AccountIdentification, l.EntryDate, l.ValueDate, l.DecValue, l.EntryText, String.Join("/", l.PaymtPurpose), l.PayeePayerName1, l.PayeePayerAcctNo)) _
+                                                                                                .Concat({m.ClosingBalance.Date.ToString() & m.ClosingBalance.DecValue})).ToList()
+                      Dim zurück = Swift9xxBase.ReadAllMessages(New SwiftStatementReader(File.ReadAllText(datei, Encoding.GetEncoding(28591))), 940)
+                      Assert.Equal(buchungen(Swift9xxBase.ReadAllMessages(New SwiftStatementReader(mt940Text), 940)), buchungen(zurück))
+                      Assert.Contains("Miete März", File.ReadAllText(datei, Encoding.GetEncoding(28591)))
+                  End Sub)
+    End Sub
+
+    ' Fehler 2: nach einer Sammelüberweisung bleibt das Hauptfenster nicht gesperrt.
+    <Fact>
+    Public Sub Sammelüberweisung_gibt_das_Fenster_wieder_frei()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      Dim ids = {Überweisung(Date.Today, False), Überweisung(Date.Today, False)}
+                      Aufruf(f, "sepa_sammel_überweisung_2013", ids, False, False)
+                      Assert.Single(Ausgang())
+                      Assert.True(f.Enabled)
+                  End Sub)
+    End Sub
+
+    ' Fehler 3: verschiedene Ausführungsdaten in einer Sammelüberweisung halten sie an.
+    <Fact>
+    Public Sub Sammelüberweisung_mit_verschiedenen_Ausführungsdaten_wird_nicht_gesendet()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      Dim ids = {Überweisung(Date.Today.AddDays(3), True), Überweisung(Date.Today.AddDays(5), True)}
+                      Aufruf(f, "sepa_sammel_überweisung_2013", ids, False, False)
+                      Assert.Contains(Meldungen, Function(m) m.Contains("das selbe Ausführungsdatum"))
+                      Assert.Empty(Ausgang())
+                      Assert.Equal(2, Sql("Select * from Bank").Rows.Count)
+                  End Sub)
+    End Sub
+
+    ' Fehler 4: jedes Neuladen von "Kontoauszug plus" fügt die Spalten nicht noch einmal an.
+    <Fact>
+    Public Sub Spaltenauswahl_wächst_beim_Neuladen_nicht()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      f.dt_rechte_angemeldet = Rechte()
+                      CType(Feld(f, "GridControl9"), GridControl).DataSource = Sql("Select EntryDate, Betrag, Kategorie from Kontoauszug")
+                      Aufruf(f, "erw_kontoauszüge_laden")
+                      Dim spalten = f.clbc_Spalten.Items.Count
+                      Dim gruppen = f.cb_kontoauszüge_gruppieren.Items.Count
+                      Assert.True(spalten > 0)
+                      Aufruf(f, "erw_kontoauszüge_laden")
+                      Assert.Equal(spalten, f.clbc_Spalten.Items.Count)
+                      Assert.Equal(gruppen, f.cb_kontoauszüge_gruppieren.Items.Count)
+                  End Sub)
+    End Sub
+
+    ' Fehler 5: ein ohne Passwort gespeicherter Benutzer lässt sich auswählen.
+    <Fact>
+    Public Sub Benutzer_ohne_Passwort_lässt_sich_auswählen()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      Aufruf(f, "Rechteverwaltung_laden")
+                      Aufruf(f, "SimpleButton6_Click", Nothing, EventArgs.Empty)
+                      f.te_name.Text = "Kasse"
+                      f.te_passwort1.Text = "leer"
+                      f.te_passwort2.Text = "leer"
+                      f.ce_recht_kontostand_einsehen.Checked = True
+                      Aufruf(f, "SimpleButton1_Click", Nothing, EventArgs.Empty)
+                      Assert.True(IsDBNull(Sql("Select Passwort from Rechteverwaltung where Anmeldename = 'Kasse'").Rows(0)(0)))
+                      f.ce_recht_kontostand_einsehen.Checked = False
+                      f.lbc_mitarbeiter.SelectedIndex = f.lbc_mitarbeiter.Items.IndexOf("Kasse")
+                      Assert.Equal("Kasse", f.te_name.Text)
+                      Assert.True(f.ce_recht_kontostand_einsehen.Checked)
+                  End Sub)
+    End Sub
+
+    ' Fehler 6: eine Überweisung ohne zweiten Zweck und ohne Ausführungsdatum lässt sich bearbeiten.
+    <Fact>
+    Public Sub Überweisung_ohne_Zweck2_und_Datum_lässt_sich_bearbeiten()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      Sql("INSERT INTO Bank (empName,empaccnr,empblz,betrag,ueberwzweck1,name,konummer,datum,Terminausführung,debit_remitt) VALUES (?,?,?,?,?,?,?,?,?,4)",
+                          "Erika Musterfrau", "DE02120300000000202051", "BYLADEM1001",
+                          20.5D, "Rechnung 1", "Max Mustermann", Konto,
+                          Date.Today, False)
+                      f.laden()
+                      CType(Feld(f, "gv_über_offen"), GridView).FocusedRowHandle = 0
+                      Aufruf(f, "überweißung_bearbeiten")
+                      Dim ü = ElviLia.My.MyProject.Forms.überweisung
+                      Assert.Equal("Erika Musterfrau", ü.te_name.Text)
+                      Assert.Equal("", ü.te_referenz.Text)
+                      Assert.Equal(Date.Today, ü.dtp_ausführung.Value.Date)
+                  End Sub)
+    End Sub
+End Class
