@@ -683,33 +683,28 @@ Partial Public Class Form1
         Me.NavBarGroup2.Caption = "Kategorien"
         Me.NavBarGroup2.ControlContainer = Me.NavBarGroupControlContainer1
         Me.NavBarGroup2.Expanded = True
-        Me.NavBarGroup2.GroupClientHeight = 184
         Me.NavBarGroup3.Caption = "Kategorie zuordnen"
         Me.NavBarGroup3.ControlContainer = Me.NavBarGroupControlContainer2
         Me.NavBarGroup3.Expanded = True
-        Me.NavBarGroup3.GroupClientHeight = 102
         Me.NavBarGroup4.Caption = "Spalten"
         Me.NavBarGroup4.ControlContainer = Me.NavBarGroupControlContainer3
         Me.NavBarGroup4.GroupClientHeight = 160
         Me.NavBarGroup5.Caption = "Gruppieren"
         Me.NavBarGroup5.ControlContainer = Me.NavBarGroupControlContainer4
-        Me.NavBarGroup5.GroupClientHeight = 78
         Me.NavBarGroup6.Caption = "Ansicht"
         Me.NavBarGroup6.ControlContainer = Me.NavBarGroupControlContainer5
-        Me.NavBarGroup6.GroupClientHeight = 110
         Me.NavBarGroup7.Caption = "Zurücksetzen"
         Me.NavBarGroup7.ControlContainer = Me.NavBarGroupControlContainer6
-        Me.NavBarGroup7.GroupClientHeight = 58
         Me.NavBarGroupControlContainer1.Controls.Add(Me.lbc_kategorien)
         Me.NavBarGroupControlContainer1.Controls.Add(Me.SimpleButton7)
         Me.NavBarGroupControlContainer1.Controls.Add(Me.SimpleButton13)
         Me.lbc_kategorien.Location = New System.Drawing.Point(4, 4)
-        Me.lbc_kategorien.Size = New System.Drawing.Size(180, 120)
+        Me.lbc_kategorien.Size = New System.Drawing.Size(150, 120)
         Me.SimpleButton7.Location = New System.Drawing.Point(4, 128)
-        Me.SimpleButton7.Size = New System.Drawing.Size(180, 24)
+        Me.SimpleButton7.Size = New System.Drawing.Size(150, 24)
         Me.SimpleButton7.Text = "Neue Kategorie"
         Me.SimpleButton13.Location = New System.Drawing.Point(4, 156)
-        Me.SimpleButton13.Size = New System.Drawing.Size(180, 24)
+        Me.SimpleButton13.Size = New System.Drawing.Size(150, 24)
         Me.SimpleButton13.Text = "Kategorie löschen"
         Me.NavBarGroupControlContainer2.Controls.Add(Me.LabelControl5)
         Me.NavBarGroupControlContainer2.Controls.Add(Me.tb_kategorie)
@@ -718,12 +713,12 @@ Partial Public Class Form1
         Me.LabelControl5.Location = New System.Drawing.Point(4, 4)
         Me.LabelControl5.Text = "Kategorie der Buchung (Enter):"
         Me.tb_kategorie.Location = New System.Drawing.Point(4, 22)
-        Me.tb_kategorie.Size = New System.Drawing.Size(180, 20)
+        Me.tb_kategorie.Size = New System.Drawing.Size(150, 20)
         Me.SimpleButton14.Location = New System.Drawing.Point(4, 46)
-        Me.SimpleButton14.Size = New System.Drawing.Size(180, 24)
+        Me.SimpleButton14.Size = New System.Drawing.Size(150, 24)
         Me.SimpleButton14.Text = "Kategorie entfernen"
         Me.SimpleButton15.Location = New System.Drawing.Point(4, 74)
-        Me.SimpleButton15.Size = New System.Drawing.Size(180, 24)
+        Me.SimpleButton15.Size = New System.Drawing.Size(150, 24)
         Me.SimpleButton15.Text = "Automatisch zuordnen"
         Me.NavBarGroupControlContainer3.Controls.Add(Me.clbc_Spalten)
         Me.clbc_Spalten.Dock = System.Windows.Forms.DockStyle.Fill
@@ -735,33 +730,33 @@ Partial Public Class Form1
         Me.Label21.Text = "Gruppieren nach:"
         Me.cb_kontoauszüge_gruppieren.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cb_kontoauszüge_gruppieren.Location = New System.Drawing.Point(4, 22)
-        Me.cb_kontoauszüge_gruppieren.Size = New System.Drawing.Size(180, 21)
+        Me.cb_kontoauszüge_gruppieren.Size = New System.Drawing.Size(150, 21)
         Me.SimpleButton18.Location = New System.Drawing.Point(4, 50)
-        Me.SimpleButton18.Size = New System.Drawing.Size(180, 24)
+        Me.SimpleButton18.Size = New System.Drawing.Size(150, 24)
         Me.SimpleButton18.Text = "Gruppierung aufheben"
         Me.NavBarGroupControlContainer5.Controls.Add(Me.CheckButton1)
         Me.NavBarGroupControlContainer5.Controls.Add(Me.SimpleButton16)
         Me.NavBarGroupControlContainer5.Controls.Add(Me.SimpleButton17)
         Me.NavBarGroupControlContainer5.Controls.Add(Me.cb_auszüge_fußzeile)
         Me.CheckButton1.Location = New System.Drawing.Point(4, 4)
-        Me.CheckButton1.Size = New System.Drawing.Size(180, 24)
+        Me.CheckButton1.Size = New System.Drawing.Size(150, 24)
         Me.CheckButton1.Text = "Gruppierfeld anzeigen"
         Me.SimpleButton16.Location = New System.Drawing.Point(4, 30)
-        Me.SimpleButton16.Size = New System.Drawing.Size(180, 24)
+        Me.SimpleButton16.Size = New System.Drawing.Size(150, 24)
         Me.SimpleButton16.Text = "Suchen"
         Me.SimpleButton17.Location = New System.Drawing.Point(4, 56)
-        Me.SimpleButton17.Size = New System.Drawing.Size(180, 24)
+        Me.SimpleButton17.Size = New System.Drawing.Size(150, 24)
         Me.SimpleButton17.Text = "Filtern"
         Me.cb_auszüge_fußzeile.Location = New System.Drawing.Point(4, 82)
-        Me.cb_auszüge_fußzeile.Size = New System.Drawing.Size(180, 24)
+        Me.cb_auszüge_fußzeile.Size = New System.Drawing.Size(150, 24)
         Me.cb_auszüge_fußzeile.Text = "Summenzeile anzeigen"
         Me.NavBarGroupControlContainer6.Controls.Add(Me.SimpleButton20)
         Me.NavBarGroupControlContainer6.Controls.Add(Me.SimpleButton19)
         Me.SimpleButton20.Location = New System.Drawing.Point(4, 4)
-        Me.SimpleButton20.Size = New System.Drawing.Size(180, 24)
+        Me.SimpleButton20.Size = New System.Drawing.Size(150, 24)
         Me.SimpleButton20.Text = "Kategorien zurücksetzen"
         Me.SimpleButton19.Location = New System.Drawing.Point(4, 30)
-        Me.SimpleButton19.Size = New System.Drawing.Size(180, 24)
+        Me.SimpleButton19.Size = New System.Drawing.Size(150, 24)
         Me.SimpleButton19.Text = "Ansicht zurücksetzen"
         '
         'tlp3 (Seite 5): Auswahl für die Exportdatei, links die Aufträge, rechts die Auswahl
@@ -956,7 +951,7 @@ Partial Public Class Form1
         Me.Saldo_vom.FieldName = "Saldo vom"
         Me.Saldo_vom.Visible = True
         Me.TableLayoutPanel7.ColumnCount = 2
-        Me.TableLayoutPanel7.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 230.0!))
+        Me.TableLayoutPanel7.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 250.0!))
         Me.TableLayoutPanel7.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
         Me.TableLayoutPanel7.Controls.Add(Me.GroupBox3, 0, 0)
         Me.TableLayoutPanel7.Controls.Add(Me.GroupBox4, 0, 1)
@@ -976,14 +971,14 @@ Partial Public Class Form1
         Me.Label14.Location = New System.Drawing.Point(8, 25)
         Me.Label14.Text = "Von:"
         Me.dtp_diagramm_von.Format = System.Windows.Forms.DateTimePickerFormat.Short
-        Me.dtp_diagramm_von.Location = New System.Drawing.Point(50, 21)
-        Me.dtp_diagramm_von.Size = New System.Drawing.Size(160, 20)
+        Me.dtp_diagramm_von.Location = New System.Drawing.Point(45, 21)
+        Me.dtp_diagramm_von.Size = New System.Drawing.Size(140, 20)
         Me.Label15.AutoSize = True
         Me.Label15.Location = New System.Drawing.Point(8, 55)
         Me.Label15.Text = "Bis:"
         Me.dtp_diagramm_bis.Format = System.Windows.Forms.DateTimePickerFormat.Short
-        Me.dtp_diagramm_bis.Location = New System.Drawing.Point(50, 51)
-        Me.dtp_diagramm_bis.Size = New System.Drawing.Size(160, 20)
+        Me.dtp_diagramm_bis.Location = New System.Drawing.Point(45, 51)
+        Me.dtp_diagramm_bis.Size = New System.Drawing.Size(140, 20)
         Me.GroupBox4.Controls.Add(Me.clb_konten)
         Me.GroupBox4.Dock = System.Windows.Forms.DockStyle.Fill
         Me.GroupBox4.Text = "Konten"
@@ -1023,15 +1018,13 @@ Partial Public Class Form1
         Me.NavBarGroup8.Caption = "Taschenrechner"
         Me.NavBarGroup8.ControlContainer = Me.NavBarGroupControlContainer7
         Me.NavBarGroup8.Expanded = True
-        Me.NavBarGroup8.GroupClientHeight = 262
         Me.NavBarGroup9.Caption = "Zinsrechner"
         Me.NavBarGroup9.ControlContainer = Me.NavBarGroupControlContainer8
         Me.NavBarGroup9.Expanded = True
-        Me.NavBarGroup9.GroupClientHeight = 146
         Me.NavBarGroup10.Caption = "Konten"
         Me.NavBarGroup10.ControlContainer = Me.NavBarGroupControlContainer9
         Me.NavBarGroup10.Expanded = True
-        Me.NavBarGroup10.GroupClientHeight = 300
+        Me.NavBarGroup10.GroupClientHeight = 220
         Me.NavBarGroupControlContainer7.Controls.Add(Me.lbl_rechnung)
         Me.NavBarGroupControlContainer7.Controls.Add(Me.Label3)
         Me.NavBarGroupControlContainer7.Controls.Add(Me.tb_ergebnis)
@@ -1155,7 +1148,7 @@ Partial Public Class Form1
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(1200, 760)
+        Me.ClientSize = New System.Drawing.Size(1000, 680)
         Me.Controls.Add(Me.XtraTabControlme)
         Me.Controls.Add(Me.NavBarControl1)
         Me.Controls.Add(Me.RibbonStatusBar1)

@@ -39,6 +39,23 @@ Public Class Form1MemberTests
         Aufruf(f, "Kontoauszüge_holen", kontonummer, New SwiftDate(#1/1/2024#))
     End Sub
 
+    ' Abruf über die Schaltfläche "Abrufen": die Umsätze gehen im BackgroundWorker in die Datenbank.
+    ' Monos WindowsFormsSynchronizationContext stellt über ein statisches Steuerelement des ersten
+    ' UI-Threads zu; RunWorkerCompleted käme sonst nie auf diesem Test-Thread an.
+    Private Shared Sub Abrufen(f As Form1)
+        Dim zusteller = GetType(WindowsFormsSynchronizationContext).GetField("invoke_control", BindingFlags.Static Or BindingFlags.NonPublic)
+        If zusteller IsNot Nothing Then
+            Dim c As New Control
+            c.CreateControl()
+            zusteller.SetValue(Nothing, c)
+        End If
+        Aufruf(f, "bbi_Kontoauszüge_abrufen_ItemClick", Nothing, Nothing)
+        Dim worker = CType(Feld(f, "bgw"), ComponentModel.BackgroundWorker)
+        While worker.IsBusy OrElse Not CBool(Feld(f, "bgw_fertig"))
+            Application.DoEvents()
+        End While
+    End Sub
+
     Private Shared Function Rechte() As DataTable
         Dim dt = Sql("Select * from Rechteverwaltung")
         dt.Rows.Add(0, "default", "leer", True, True, True, True, True, True, True, True, True)
@@ -93,9 +110,7 @@ Public Class Form1MemberTests
     Private Shared Function Überweisung(ausführung As Date, termin As Boolean) As String
         Bankordner()
         Sql("INSERT INTO Bank (empName,empaccnr,empblz,betrag,ueberwzweck1,name,konummer,datum,execute_date,Terminausführung,debit_remitt) VALUES (?,?,?,?,?,?,?,?,?,?,4)",
-            "Erika Musterfrau", "DE02120300000000202051", "BYLADEM1001",
-            20.5D, "Rechnung 1", "Max Mustermann", Konto,
-            Date.Today, ausführung, termin)
+            "Erika Musterfrau", "DE02120300000000202051", "BYLADEM1001", 20.5D, "Rechnung 1", "Max Mustermann", Konto, Date.Today, ausführung, termin)
         Return CStr(Sql("Select max(ID) from Bank").Rows(0)(0))
     End Function
 
@@ -104,8 +119,9 @@ Public Class Form1MemberTests
         Ausführen(Sub()
                       Dim f = NeuesForm1()
                       File.WriteAllText(Path.Combine(Bankordner(), Konto & ".sta"), Mt940(Konto, B(#3/1/2024#, -50.5D, "Miete März", "Erika Musterfrau"), B(#3/2/2024#, 1234.56D, "Gehalt", "Firma GmbH")))
-                      Holen(f)
-                      Holen(f)
+                      Laden(f, 0)
+                      Abrufen(f)
+                      Abrufen(f)
                       Dim zeilen = Sql("Select * from Kontoauszug where PaymtPurpose <> 'Amount' order by ID")
                       Assert.Equal(2, zeilen.Rows.Count)
                       Assert.Equal({"01.03.2024", "01.03.2024", "Lastschrift", "-50,50", "Miete März", Konto, "DE02120300000000202051", "BYLADEM1001", "Erika Musterfrau"},
@@ -148,24 +164,36 @@ Public Class Form1MemberTests
                   End Sub)
     End Sub
 
+    ' Form1 mit 90 abgeholten Buchungen, der Tab geladen, der Druckdialog wird bestätigt.
+    Private Shared Function Druckbereit(tab As Integer) As Form1
+        Testdrucker()
+        Dim f = NeuesForm1()
+        File.WriteAllText(Path.Combine(Bankordner(), Konto & ".sta"), Mt940(Konto, Umsätze(90)))
+        Holen(f)
+        BeiDialog = Sub(d) d.DialogResult = DialogResult.OK
+        Laden(f, tab)
+        Return f
+    End Function
+
     <Fact>
-    Public Sub Text_und_Grid_werden_gedruckt()
+    Public Sub Kontoauszug_als_Text_wird_gedruckt()
         Ausführen(Sub()
-                      Testdrucker()
-                      Dim f = NeuesForm1()
-                      File.WriteAllText(Path.Combine(Bankordner(), Konto & ".sta"), Mt940(Konto, Umsätze(90)))
-                      Holen(f)
-                      BeiDialog = Sub(d) d.DialogResult = DialogResult.OK
-                      Laden(f, 0)
-                      Dim text As New PreviewPrintController
-                      f.PrintDocument1.PrintController = text
+                      Dim f = Druckbereit(0)
+                      Dim vorschau As New PreviewPrintController
+                      f.PrintDocument1.PrintController = vorschau
                       Aufruf(f, "bbi_Kontoauszüge_drucken_ItemClick", Nothing, Nothing)
-                      Assert.True(text.GetPreviewPageInfo().Length > 1)
-                      Laden(f, 2)
-                      Dim grid As New PreviewPrintController
-                      f.GridDruck.PrintController = grid
+                      Assert.True(vorschau.GetPreviewPageInfo().Length > 1)
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Kontoauszug_plus_Grid_wird_gedruckt()
+        Ausführen(Sub()
+                      Dim f = Druckbereit(2)
+                      Dim vorschau As New PreviewPrintController
+                      f.GridDruck.PrintController = vorschau
                       Aufruf(f, "bbi_Kontoauszüge_drucken_ItemClick", Nothing, Nothing)
-                      Assert.True(grid.GetPreviewPageInfo().Length > 1)
+                      Assert.True(vorschau.GetPreviewPageInfo().Length > 1)
                   End Sub)
     End Sub
 
@@ -257,9 +285,7 @@ Public Class Form1MemberTests
         Ausführen(Sub()
                       Dim f = NeuesForm1()
                       Sql("INSERT INTO Bank (empName,empaccnr,empblz,betrag,ueberwzweck1,name,konummer,datum,Terminausführung,debit_remitt) VALUES (?,?,?,?,?,?,?,?,?,4)",
-                          "Erika Musterfrau", "DE02120300000000202051", "BYLADEM1001",
-                          20.5D, "Rechnung 1", "Max Mustermann", Konto,
-                          Date.Today, False)
+                          "Erika Musterfrau", "DE02120300000000202051", "BYLADEM1001", 20.5D, "Rechnung 1", "Max Mustermann", Konto, Date.Today, False)
                       f.laden()
                       CType(Feld(f, "gv_über_offen"), GridView).FocusedRowHandle = 0
                       Aufruf(f, "überweißung_bearbeiten")
