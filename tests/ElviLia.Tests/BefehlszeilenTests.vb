@@ -239,24 +239,24 @@ Public Class BefehlszeilenTests
     End Sub
 
     <Fact>
-    Public Sub Neuladen_lädt_neu_und_neu_startet_das_Programm_erneut()
+    Public Sub Neuladen_lädt_das_laufende_Programm_neu_sonst_endet_es()
         Ausführen(Sub()
                       Dim f = NeuesForm1()
-                      Dim g = CType(Feld(f, "gv_über_offen"), DevExpress.XtraGrid.Views.Grid.GridView)
-                      Meldungen.Add("erst grid:" & (g.GridControl Is f.gc_über_offen) & " cols:" & g.Columns.Count)
-                      f.lade_frm1("neuladen")
-                      Assert.True(f.IsDisposed)
-
-                      f = NeuesForm1()
-                      Meldungen.Add("gleich:" & (f Is ElviLia.My.MyProject.Forms.Form1).ToString & " grid:" & (CType(Feld(f, "gv_über_offen"), DevExpress.XtraGrid.Views.Grid.GridView).GridControl Is f.gc_über_offen) & " cols:" & CType(Feld(f, "gv_über_offen"), DevExpress.XtraGrid.Views.Grid.GridView).Columns.Count)
-                      f.gc_über_offen.DataSource = Sql("Select ID, name as Von_Name from Bank")
-                      Meldungen.Add("cols:" & CType(Feld(f, "gv_über_offen"), DevExpress.XtraGrid.Views.Grid.GridView).Columns.Count)
                       f.lade_fertig = True
                       Auftrag(4, "Erika Musterfrau", "DE02120300000000202051", 12.5D)
                       f.lade_frm1("neuladen")
                       Assert.Equal(1, CType(f.gc_über_offen.DataSource, DataTable).Rows.Count)
+                      f.lade_fertig = False
+                      f.lade_frm1("neuladen")
+                      Assert.True(f.IsDisposed)
+                  End Sub)
+    End Sub
 
-                      ' -neu startet Application.ExecutablePath (argv(0)); hier ein Skript an Stelle des Programms.
+    ' -neu startet Application.ExecutablePath (argv(0)) neu; hier ein Skript an Stelle des Programms.
+    <Fact>
+    Public Sub Neu_startet_das_Programm_erneut_und_schließt_sich()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
                       Dim skript = Path.Combine(Programmordner, Path.GetFileName(HomeOrdner) & ".sh")
                       Dim marke = Path.Combine(HomeOrdner, "gestartet")
                       File.WriteAllText(skript, "#!/bin/sh" & vbLf & "pwd > '" & marke & "'" & vbLf)
@@ -310,7 +310,7 @@ Public Class BefehlszeilenTests
 
     Private Shared Function SyrinexDatei(ParamArray sätze() As String) As String
         Dim pfad = Path.Combine(HomeOrdner, "daten.syrinexB")
-        File.WriteAllText(pfad, String.Join("%", sätze.Select(Function(s) s.Replace("|", "$"))) & "%", System.Text.Encoding.Default)
+        File.WriteAllText(pfad, String.Join("%", sätze.Select(Function(s) s.Replace("|", "$"))) & "%")
         Return pfad
     End Function
 
@@ -344,6 +344,7 @@ Public Class BefehlszeilenTests
                       f.ladeneueinstanz("-abbu")
                       Assert.Equal("abbu", Feld(ü, "art"))
 
+                      f.RibbonControl1.SelectedPage = f.RibbonPage_lastschrift
                       f.ladeneueinstanz("-kontoa")
                       Assert.Equal(10, f.XtraTabControlme.SelectedTabPageIndex)
 

@@ -73,6 +73,8 @@ Public Module TestUmgebung
     End Sub
 
     Private Sub DialogeBeantworten(gesehen As HashSet(Of Form))
+        ' Mono zeigt dasselbe Dialogformular erneut: ein geschlossenes gilt wieder als neu.
+        gesehen.RemoveWhere(Function(f) Not f.Visible)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If Not f.Modal OrElse gesehen.Contains(f) Then Continue For
             gesehen.Add(f)

@@ -1,0 +1,297 @@
+Imports System.Reflection
+Imports DevExpress.XtraGrid.Views.Grid
+Imports Subsembly.FinTS
+
+' Die Ereignisse von Form1, die Issue 6 mit einem Handles verbindet oder neu behandelt: jeweils über das Steuerelement ausgelöst.
+Public Class Form1HandlerTests
+
+    Private Shared Function Lastschrift(tabelle As String, mandat As String) As Integer
+        Sql("INSERT INTO " & tabelle & " (empName,empaccnr,empblz,betrag,ueberwzweck1,ueberwzweck2,name,konummer,datum,execute_date,Terminausführung,debit_remitt,Art,GläubigerID,Mandat,Mandat_Datum,Lastschriftart) VALUES (?,?,?,?,?,?,?,?,?,?,?,5,?,?,?,?,?)",
+            "Hans Schuldner", "DE12500105170648489890", "INGDDEFFXXX", 30D, "Beitrag", "E2E-" & mandat, "Max Mustermann", Konto,
+            New Date(2024, 3, 1), New Date(2024, 3, 5), False, 1, "DE98ZZZ09999999999", mandat, New Date(2020, 1, 15), "Wiederkehrende Lastschrift")
+        Return CInt(Sql("Select max(ID) from " & tabelle).Rows(0)(0))
+    End Function
+
+    Private Shared Sub Buchung(datum As String, betrag As String, zweck As String)
+        Sql("INSERT INTO Kontoauszug (EntryDate,ValueDate,EntryText,Betrag,PaymtPurpose,AccountIdentification,AcctNo,BankCode,Name1,Name2,Geprüft) VALUES (?,?,?,?,?,?,?,?,?,?,?)",
+            datum, datum, "Gutschrift", betrag, zweck, Konto, Konto, Blz, "Firma", "", "")
+    End Sub
+
+    Private Shared Function Zeilen(f As Form1, grid As String) As DataTable
+        Return CType(CType(Feld(f, grid), DevExpress.XtraGrid.GridControl).DataSource, DataTable)
+    End Function
+
+    ' Wählt Bankzugang und Konto in der Kontoauszug-Leiste, die Tabelle ist offen.
+    Private Shared Sub KontoWählen(f As Form1)
+        f.XtraTabControl1.SelectedTabPageIndex = 1
+        f.bei_ekonoauszüge_bankwählen.EditValue = f.fcf.Cast(Of FinContact).First(Function(c) c.ContactName = "Testbank")
+        f.bei_ekonoauszüge_Kontowählen.EditValue = Konto
+    End Sub
+
+    <Fact>
+    Public Sub Timer_close_schließt_das_Fenster()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      f.timer_close.Start()
+                      Dim bis = Date.Now.AddSeconds(5)
+                      While Not f.IsDisposed AndAlso Date.Now < bis
+                          Application.DoEvents()
+                      End While
+                      Assert.True(f.IsDisposed)
+                      Assert.False(f.timer_close.Enabled)
+                  End Sub)
+    End Sub
+
+    ' select_tabcontrol schickt die Seite E-Kontoauszüge auf Tab 11, wo die Auszüge geladen werden (vorher 14).
+    <Fact>
+    Public Sub Seite_EKontoauszüge_zeigt_die_gespeicherten_Auszüge()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      Sql("INSERT INTO e_Kontoauszug (Jahr,Nummer,Abholdatum,Pfad,Kontonummer,Format,Zeitspanne) VALUES (?,?,?,?,?,?,?)", 2024, 3, #3/5/2024#, "/tmp/a.pdf", Konto, "PDF", "01.02.2024 - 29.02.2024")
+                      f.RibbonControl1.SelectedPage = f.RibbonPage_EKontoauszüge
+                      Assert.Same(f.XtraTabPage15, f.XtraTabControlme.SelectedTabPage)
+                      Assert.StartsWith("Speichern unter: ", f.BarButtonItem5.Caption)
+                      Assert.Equal(3, CInt(Zeilen(f, "gc_e_auszüge").Rows(0)("Nummer")))
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Bonusleiste_folgt_dem_Haken_und_wird_gespeichert()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      Dim fenster As New Form
+                      fenster.Controls.Add(f.NavBarControl1)
+                      fenster.Show()
+                      f.BarCheckItem1.Checked = True
+                      Assert.True(f.NavBarControl1.Visible)
+                      f.BarCheckItem1.Checked = False
+                      Assert.False(f.NavBarControl1.Visible)
+                      ElviLia.My.MySettings.Default.Reload()
+                      Assert.False(ElviLia.My.MySettings.Default.Zeige_Bonusleiste)
+                      f.BarCheckItem1.Checked = True
+                      ElviLia.My.MySettings.Default.Reload()
+                      Assert.True(ElviLia.My.MySettings.Default.Zeige_Bonusleiste)
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Taschenrechner_rechnet_mit_Dezimalkomma()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      For Each taste In {f.SimpleButton3, f.SimpleButton32, f.SimpleButton9}
+                          taste.PerformClick()
+                      Next
+                      Assert.Equal("1,5", f.tb_ergebnis.Text)
+                      For Each taste In {f.SimpleButton24, f.SimpleButton4, f.SimpleButton28}
+                          taste.PerformClick()
+                      Next
+                      Assert.Equal("3,5", f.lbl_rechnung.Text)
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Zinsrechner_für_ein_Jahr_und_einen_Monat()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      f.te_zins_kapital.Text = "1000"
+                      f.te_zins_zinssatz.Text = "5"
+                      f.SimpleButton30.PerformClick()
+                      Assert.Equal("50,00", f.te_zins_ergebnis.Text)
+                      f.rb_zins_einMonat.Checked = True
+                      f.SimpleButton30.PerformClick()
+                      Assert.Equal("4,17", f.te_zins_ergebnis.Text)
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Lastschrift_löschen_löscht_die_ausgewählte()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      Lastschrift("Bank", "M-1")
+                      Lastschrift("Bank", "M-2")
+                      Aufruf(f, "laden")
+                      f.GridView4.FocusedRowHandle = 1
+                      Dim id = CInt(f.GridView4.GetRowCellValue(1, "ID"))
+                      Antwort = DialogResult.Yes
+                      f.bbi_lastschrift_löschen.PerformClick()
+                      Assert.Contains(Meldungen, Function(m) m.Contains("wirklich ihre Auswahl löschen"))
+                      Dim rest = Sql("Select ID from Bank where debit_remitt = 5")
+                      Assert.Equal(1, rest.Rows.Count)
+                      Assert.NotEqual(id, CInt(rest.Rows(0)("ID")))
+                      Assert.Equal(1, Zeilen(f, "GridControl3").Rows.Count)
+                  End Sub)
+    End Sub
+
+    ' Die Kopie ist wieder eine offene Lastschrift (5) mit allen Feldern, die sepa_lastschrift_2013 liest.
+    <Fact>
+    Public Sub Abgeschlossene_Lastschrift_wird_in_offene_kopiert()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      Lastschrift("Bank_erledigt", "M-7")
+                      Aufruf(f, "laden")
+                      f.GridView6.FocusedRowHandle = 0
+                      f.bbi_lastschrift_inoffnenekopieren.PerformClick()
+                      Dim kopie = Sql("Select * from Bank where debit_remitt = 5")
+                      Assert.Equal(1, kopie.Rows.Count)
+                      Dim z = kopie.Rows(0)
+                      Assert.Equal({"Hans Schuldner", "DE12500105170648489890", "M-7", "DE98ZZZ09999999999", "Wiederkehrende Lastschrift", "E2E-M-7", Konto},
+                                   {"empName", "empaccnr", "Mandat", "GläubigerID", "Lastschriftart", "ueberwzweck2", "konummer"}.Select(Function(s) CStr(z(s))).ToArray())
+                      Assert.Equal(1, CInt(z("Art")))
+                      Assert.Equal(30D, CDec(z("betrag")))
+                      Assert.Equal(New Date(2020, 1, 15), CDate(z("Mandat_Datum")))
+                      Assert.Equal(New Date(2024, 3, 5), CDate(z("execute_date")))
+                      Assert.Equal(Date.Today, CDate(z("datum")))
+                      Assert.Equal(1, Zeilen(f, "GridControl3").Rows.Count)
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Doppelklick_auf_offene_Lastschrift_öffnet_sie_zum_Bearbeiten()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      Lastschrift("Bank", "M-3")
+                      Aufruf(f, "laden")
+                      f.GridView4.FocusedRowHandle = 0
+                      Dim doppelklick = CType(GetType(GridView).GetField("DoubleClickEvent", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f.GridView4), EventHandler)
+                      doppelklick(f.GridView4, EventArgs.Empty)
+                      Dim ü = ElviLia.My.MyProject.Forms.überweisung
+                      Assert.True(ü.Visible)
+                      Assert.Equal("SEPA-Lastschrift bearbeiten", ü.Text)
+                      Assert.Equal("M-3", ü.te_mandat.Text)
+                  End Sub)
+    End Sub
+
+    ' Zeitraum-Haken und die beiden Datumsfelder laden die Auszüge neu.
+    <Fact>
+    Public Sub Zeitraum_und_Datumsfelder_laden_die_Kontoauszüge_neu()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      Buchung("10.01.2024", "100,00", "Januar")
+                      Buchung("20.02.2024", "200,00", "Februar")
+                      KontoWählen(f)
+                      f.bei_kontoauszüge_datum_start.EditValue = #1/1/2024#
+                      f.bei_kontoauszüge_datum_ende.EditValue = #1/31/2024#
+                      Assert.Equal(2, Zeilen(f, "GridControl10").Rows.Count)
+                      f.bci_kontoauszüge_zeitraum.Checked = True
+                      Assert.Equal({"Januar"}, Zeilen(f, "GridControl10").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Verwendungszweck"))).ToArray())
+                      f.bei_kontoauszüge_datum_ende.EditValue = #2/29/2024#
+                      Assert.Equal(2, Zeilen(f, "GridControl10").Rows.Count)
+                      f.bei_kontoauszüge_datum_start.EditValue = #2/1/2024#
+                      Assert.Equal({"Februar"}, Zeilen(f, "GridControl10").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Verwendungszweck"))).ToArray())
+                      f.bci_kontoauszüge_zeitraum.Checked = False
+                      Assert.Equal(2, Zeilen(f, "GridControl10").Rows.Count)
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Autostart_Verknüpfung_wird_entfernt()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      Dim verknüpfung = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Startup), "ElviLia2019.lnk")
+                      File.WriteAllText(verknüpfung, "")
+                      f.SimpleButton33.PerformClick()
+                      Assert.False(File.Exists(verknüpfung))
+                      Assert.Equal("Programm in " & vbCrLf & "Autostart aufnehmen", f.SimpleButton33.Text)
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Gespeicherte_Kontoauswahl_wird_zurückgesetzt()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      Dim ordner = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "SYRINEX_Banking")
+                      Directory.CreateDirectory(ordner)
+                      File.WriteAllText(Path.Combine(ordner, "konten.sav"), "x")
+                      Antwort = DialogResult.Yes
+                      f.SimpleButton34.PerformClick()
+                      Assert.False(File.Exists(Path.Combine(ordner, "konten.sav")))
+                  End Sub)
+    End Sub
+
+    ' Nur die Konten des Bankzugangs der ausgewählten Zeile bekommen einen neuen Saldo.
+    <Fact>
+    Public Sub Alle_Konten_einer_Bank_werden_aktualisiert()
+        Ausführen(Sub()
+                      Bankkontakt("Zweitbank", "10020030", "1234567", "DE44100200300001234567")
+                      Dim f = NeuesForm1()
+                      Dim mt940 = Function(blz As String, konto As String) ":20:STARTUMS" & vbCrLf & ":25:" & blz & "/" & konto & vbCrLf & ":28C:1/1" & vbCrLf &
+                                      ":60F:C240301EUR1000,00" & vbCrLf & ":61:2403010301C49,50NMSCNONREF" & vbCrLf & ":86:051?00Gutschrift?20Zins" & vbCrLf & ":62F:C240301EUR1049,50" & vbCrLf & "-"
+                      File.WriteAllText(Path.Combine(Bankordner(), Konto & ".sta"), mt940(Blz, Konto))
+                      File.WriteAllText(Path.Combine(Bankordner("10020030"), "1234567.sta"), mt940("10020030", "1234567"))
+                      f.lade_frm1("")
+                      Dim zeile = Enumerable.Range(0, f.gvKontouebersicht.DataRowCount).First(Function(h) CStr(f.gvKontouebersicht.GetRowCellValue(h, "Bankzugang")) = "Testbank")
+                      f.gvKontouebersicht.FocusedRowHandle = zeile
+                      f.bbiAlleKontenEinerBank.PerformClick()
+                      Dim salden = Sql("Select AcctNo, Betrag from Kontoauszug where PaymtPurpose = 'Amount'")
+                      Assert.Equal({Konto & "=+1049,50"}, salden.Rows.Cast(Of DataRow).Select(Function(r) r("AcctNo") & "=" & r("Betrag")).ToArray())
+                      Dim übersicht = CType(f.gcKontouebersicht.DataSource, DataTable).Rows.Cast(Of DataRow)
+                      Assert.Equal("+1049,50", übersicht.Single(Function(r) CStr(r("Kontonummer")) = Konto)("Guthaben"))
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Depotauszug_über_die_Übersicht_speichert_den_Depotwert()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      File.WriteAllText(Path.Combine(Bankordner(), Konto & ".535"), ":16R:GENL" & vbCrLf & ":28E:1/ONLY" & vbCrLf & ":97A::SAFE//" & Blz & "/" & Konto & vbCrLf & ":16S:GENL" & vbCrLf &
+                          ":16R:FIN" & vbCrLf & ":35B:ISIN DE0005140008" & vbCrLf & "Beispiel AG" & vbCrLf & ":93B::AGGR//UNIT/10," & vbCrLf & ":90B::MRKT//ACTU/EUR125," & vbCrLf & ":19A::HOLD//EUR1250," & vbCrLf & ":16S:FIN" & vbCrLf &
+                          ":16R:ADDINFO" & vbCrLf & ":19A::HOLP//EUR1250," & vbCrLf & ":16S:ADDINFO" & vbCrLf & "-")
+                      KontoWählen(f)
+                      f.BarButtonItem2.PerformClick()
+                      Dim depot = Sql("Select Betrag, EntryDate from Kontoauszug where Geprüft = 'Amount' and AcctNo = ?", Konto)
+                      Assert.Equal(1, depot.Rows.Count)
+                      Assert.Equal(1250D, CDec(depot.Rows(0)("Betrag")))
+                      Assert.Equal(Date.Today.ToString("dd.MM.yyyy"), CStr(depot.Rows(0)("EntryDate")))
+                      Assert.Contains("DE0005140008", CType(Feld(f, "statementTextBox"), TextBox).Text)
+                  End Sub)
+    End Sub
+
+    ' BarButtonItem7: der Export der Textansicht als MT940 (SimpleButton11_Click_1).
+    <Fact>
+    Public Sub Export_der_Textansicht_schreibt_MT940()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      File.WriteAllText(Path.Combine(Bankordner(), Konto & ".sta"), ":20:STARTUMS" & vbCrLf & ":25:" & Blz & "/" & Konto & vbCrLf & ":28C:1/1" & vbCrLf &
+                          ":60F:C240301EUR1000,00" & vbCrLf & ":61:2403010301D50,50NMSCNONREF" & vbCrLf & ":86:005?00Lastschrift?20Miete März" & vbCrLf & ":62F:C240301EUR949,50" & vbCrLf & "-")
+                      Aufruf(f, "Kontoauszüge_holen", Konto, New Subsembly.Swift.SwiftDate(#1/1/2024#))
+                      Dim datei = Path.Combine(HomeOrdner, "export.sta")
+                      BeiDialog = Sub(d)
+                                      Dim flags = BindingFlags.Instance Or BindingFlags.NonPublic
+                                      Dim dialog = d.GetType.GetField("owner", flags).GetValue(d)
+                                      CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dialog), ComboBox).Text = datei
+                                      CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dialog), Button).PerformClick()
+                                  End Sub
+                      f.XtraTabControl1.SelectedTabPageIndex = 0
+                      f.BarButtonItem7.PerformClick()
+                      Assert.Contains(":62F:C240301EUR949,50", File.ReadAllText(datei))
+                  End Sub)
+    End Sub
+
+    ' BarButtonItem8: die Auswahl für die .syrinexB-Datei (daten_auswählen "über").
+    <Fact>
+    Public Sub Überweisungen_in_Datei_exportieren_öffnet_die_Auswahl()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      Sql("INSERT INTO Bank (empName,empaccnr,empblz,betrag,ueberwzweck1,name,konummer,datum,debit_remitt) VALUES (?,?,?,?,?,?,?,?,1)",
+                          "Erika Musterfrau", "0532013001", Blz, 12.5D, "Alt", "Max Mustermann", Konto, #3/1/2024#)
+                      f.BarButtonItem8.PerformClick()
+                      Assert.Same(f.XtraTabPage6, f.XtraTabControlme.SelectedTabPage)
+                      Assert.False(f.RibbonControl1.Enabled)
+                      Assert.Equal("Erika Musterfrau", Zeilen(f, "GridControl5").Rows(0)("An_Name"))
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Übersicht_Schnellzugriff_wechselt_die_Seite()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      f.bbi_übersicht_neueÜberweisung.PerformClick()
+                      Assert.Same(f.RibbonPage_Überweisung, f.RibbonControl1.SelectedPage)
+                      Assert.Same(f.XtraTabPage1, f.XtraTabControlme.SelectedTabPage)
+                      Assert.Equal("SEPA-Überweisung erfassen", ElviLia.My.MyProject.Forms.überweisung.Text)
+                      f.bbi_übersicht_kontoauszug.PerformClick()
+                      Assert.Same(f.RibbonPage_Kontoauszüge, f.RibbonControl1.SelectedPage)
+                      Assert.Same(f.XtraTabPage3, f.XtraTabControlme.SelectedTabPage)
+                  End Sub)
+    End Sub
+End Class
