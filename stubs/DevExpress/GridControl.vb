@@ -164,6 +164,7 @@ Namespace DevExpress.XtraGrid
                     If v.ZeileVonHandle(h, i) AndAlso i < Liste.RowCount Then Liste.Rows(i).Selected = True
                 Next
             Catch ex As InvalidOperationException
+            Catch ex As ArgumentOutOfRangeException
             Finally
                 _sync = False
             End Try

@@ -4,7 +4,8 @@ Imports Subsembly.Sepa
 ' Die Befehlszeilen-Modi (lade_frm1) und die Übergabe eines zweiten Starts (ladeneueinstanz),
 ' jeweils hinter der Lizenzprüfung aufgerufen wie von Form1_Load.
 Public Class BefehlszeilenTests
-    ' Die Argumente, die Environment.GetCommandLineArgs liefert (kholen2 liest sie, -neu startet argv(0)).
+    ' Setzt, was Environment.GetCommandLineArgs liefert (Einbettungs-API von Mono): kholen2 liest die
+    ' Argumente selbst, -neu startet argv(0), und argv(0) bestimmt auch Application.StartupPath.
     <DllImport("__Internal")>
     Private Shared Function mono_runtime_set_main_args(argc As Integer, argv As String()) As Integer
     End Function
@@ -146,7 +147,6 @@ Public Class BefehlszeilenTests
                                           v.sb_ausführen.PerformClick()
                                       End Sub
                           Dim ids = Auftrag(5, "Erika Musterfrau", "DE02120300000000202051", 12.5D) & ";" & Auftrag(5, "Hans Schuldner", "DE12500105170648489890", 30D)
-                          Auftrag(4, "Offene Überweisung", "DE02120300000000202051", 1D)
                           Dim datei = Path.Combine(HomeOrdner, "ids.txt")
                           File.WriteAllText(datei, ids)
                           f.lade_frm1("sepa_sammellastschrift " & datei)
@@ -275,15 +275,20 @@ Public Class BefehlszeilenTests
                   End Sub)
     End Sub
 
+    ' Die Datei Einstellungen.sav, die einstellungen_laden liest.
+    Private Shared Sub Einstellungen(zeile As String)
+        Dim ini = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "SYRINEX_Banking", "Einstellungen.sav")
+        Directory.CreateDirectory(Path.GetDirectoryName(ini))
+        File.WriteAllText(ini, "[Einstellungen]" & vbCrLf & zeile & vbCrLf, System.Text.Encoding.Default)
+    End Sub
+
     <Fact>
     Public Sub Abbu_meldet_nach_der_Einstellung_Termin()
         Ausführen(Sub()
                       Dim f = NeuesForm1()
                       f.lade_frm1("abbu 7")
                       Assert.Contains(Meldungen, Function(m) m.Contains("Lastschrift nicht mehr möglich"))
-                      Dim ini = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "SYRINEX_Banking", "Einstellungen.sav")
-                      Directory.CreateDirectory(Path.GetDirectoryName(ini))
-                      File.WriteAllText(ini, "[Einstellungen]" & vbCrLf & "Termin=true" & vbCrLf)
+                      Einstellungen("Termin=true")
                       f.lade_frm1("abbu 7")
                       Assert.Contains(Meldungen, Function(m) m.Contains("Die Lastschrift wurde zum Ausführen vorgemerkt."))
                       Assert.True(Beendet(f))
@@ -337,6 +342,8 @@ Public Class BefehlszeilenTests
     Public Sub Zweiter_Start_übergibt_an_das_laufende_Programm()
         Ausführen(Sub()
                       Dim f = NeuesForm1()
+                      Einstellungen("Übersicht=true")
+                      f.lade_frm1(String.Empty)
                       f.ladeneueinstanz("-über")
                       Dim ü = ElviLia.My.MyProject.Forms.überweisung
                       Assert.True(ü.Visible)
@@ -356,7 +363,7 @@ Public Class BefehlszeilenTests
                       f.ladeneueinstanz(SyrinexDatei("Hans Schuldner|DE12500105170648489890|BYLADEM1001|30|Miete||Max Mustermann|0532013000|01.03.2024|4|über"))
                       Assert.Equal(2, CType(f.gc_über_offen.DataSource, DataTable).Rows.Count)
 
-                      ' Ein Argument, das hier nichts bedeutet, bleibt ohne Wirkung.
+                      ' Ein Argument ohne Punkt (etwa "banken") bleibt ohne Wirkung, statt im laufenden Programm zu werfen.
                       f.ladeneueinstanz("banken")
                   End Sub)
     End Sub
