@@ -217,6 +217,39 @@ Public Class Form1MemberTests
                   End Sub)
     End Sub
 
+    ' Der Export der Tabellenansicht schreibt die gezeigten Buchungen; das Format folgt der Dateiendung.
+    <Fact>
+    Public Sub Export_der_Tabelle_schreibt_die_Buchungen_als_CSV_und_PDF()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      File.WriteAllText(Path.Combine(Bankordner(), Konto & ".sta"), Mt940(Konto, B(#3/1/2024#, -50.5D, "Miete März", "Erika Musterfrau"), B(#3/2/2024#, 1234.56D, "Gehalt", "Firma GmbH")))
+                      Holen(f)
+                      Laden(f, 1)
+                      For Each endung In {"csv", "pdf"}
+                          Dim datei = Path.Combine(HomeOrdner, "export." & endung)
+                          BeiDialog = Sub(d) SpeichernUnter(d, datei)
+                          Aufruf(f, "SimpleButton11_Click_1", Nothing, EventArgs.Empty)
+                          Dim inhalt = If(endung = "csv", File.ReadAllText(datei),
+                                          String.Join(" ", UglyToad.PdfPig.PdfDocument.Open(datei).GetPages().Select(Function(seite) seite.Text)))
+                          Assert.Contains("Miete März", inhalt)
+                          Assert.Contains("Firma GmbH", inhalt)
+                      Next
+                  End Sub)
+    End Sub
+
+    ' Nach Ablauf der Version setzt Form1_Load keine Produktnummer: die Bank nimmt dann keinen Auftrag an.
+    <Fact>
+    Public Sub Abgelaufene_Version_bekommt_keinen_Auftrag_durch()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      Dim id = Überweisung(Date.Today, False)
+                      FinDialog.ProductRegisterNo = ""
+                      Aufruf(f, "sepa_überweisung_2013", id, False)
+                      Assert.Empty(Ausgang())
+                      Assert.Equal(4, CInt(Sql("Select debit_remitt from Bank where ID = ?", CInt(id)).Rows(0)(0)))
+                  End Sub)
+    End Sub
+
     ' Fehler 2: nach einer Sammelüberweisung bleibt das Hauptfenster nicht gesperrt.
     <Fact>
     Public Sub Sammelüberweisung_gibt_das_Fenster_wieder_frei()
