@@ -184,11 +184,14 @@ Public Class Form1HandlerTests
     End Sub
 
     <Fact>
-    Public Sub Autostart_Verknüpfung_wird_entfernt()
+    Public Sub Autostart_Verknüpfung_wird_angelegt_und_entfernt()
         Ausführen(Sub()
                       Dim f = NeuesForm1()
                       Dim verknüpfung = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Startup), "ElviLia2019.lnk")
-                      File.WriteAllText(verknüpfung, "")
+                      If File.Exists(verknüpfung) Then File.Delete(verknüpfung)
+                      f.SimpleButton33.PerformClick()
+                      Assert.Contains("TargetPath=" & Application.ExecutablePath, File.ReadAllText(verknüpfung))
+                      Assert.Equal("Programm aus " & vbCrLf & "Autostart löschen", f.SimpleButton33.Text)
                       f.SimpleButton33.PerformClick()
                       Assert.False(File.Exists(verknüpfung))
                       Assert.Equal("Programm in " & vbCrLf & "Autostart aufnehmen", f.SimpleButton33.Text)
