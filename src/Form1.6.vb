@@ -301,7 +301,7 @@ Partial Public Class Form1
     End Sub
 #End Region
 
-    Private Function _FormatStatementLine(ByVal aStatementLine As Subsembly.Swift.SwiftStatementLine) As String
+    Friend Function _FormatStatementLine(ByVal aStatementLine As Subsembly.Swift.SwiftStatementLine) As String
         ' Output format simmilar to the original MT940 text version
 
         Dim sbBuilder As StringBuilder = New StringBuilder
@@ -366,7 +366,7 @@ Partial Public Class Form1
         End If
         Return etext
     End Function
-    Private Function _FormatBalance(ByVal aBal As Subsembly.Swift.SwiftBalance, ByVal sText As String) As String
+    Friend Function _FormatBalance(ByVal aBal As Subsembly.Swift.SwiftBalance, ByVal sText As String) As String
 
         Dim sbBuilder As StringBuilder = New StringBuilder
 

@@ -24,23 +24,6 @@ Public Class BefehlszeilenTests
         Return CBool(Feld(f, "beenden_nachüb"))
     End Function
 
-    Private Shared Function Ausgang() As String()
-        Dim ordner = Path.Combine(Bankordner(), "Ausgang")
-        Return If(Directory.Exists(ordner), Directory.GetFiles(ordner), New String() {})
-    End Function
-
-    Private Shared Function Eingereicht(text As String) As Boolean
-        Return Ausgang().Any(Function(d) File.ReadAllText(d).Contains(text))
-    End Function
-
-    ' Eine offene Überweisung (4) oder Lastschrift (5) vom Testkonto; gibt die ID zurück.
-    Private Shared Function Auftrag(debit As Integer, name As String, empfängerIban As String, betrag As Decimal) As String
-        Sql("INSERT INTO Bank (empName,empaccnr,empblz,betrag,ueberwzweck1,ueberwzweck2,name,konummer,datum,execute_date,Terminausführung,debit_remitt,Art,GläubigerID,Mandat,Mandat_Datum,Lastschriftart) VALUES (?,?,?,?,?,'',?,?,?,?,False,?,0,?,?,?,?)",
-            name, empfängerIban, "BYLADEM1001", betrag, "Zweck " & name, "Max Mustermann", Konto, Date.Today, Date.Today.AddDays(2),
-            debit, "DE98ZZZ09999999999", "M-" & name, New Date(2020, 1, 15), "Einmal- Lastschrift")
-        Return Sql("Select max(ID) from Bank").Rows(0)(0).ToString
-    End Function
-
     <Fact>
     Public Sub Admin_öffnet_die_Bankverwaltung_und_banken_schreibt_die_Zugänge()
         Ausführen(Sub()
@@ -89,8 +72,8 @@ Public Class BefehlszeilenTests
         Ausführen(Sub()
                       Dim f = NeuesForm1()
                       Bankordner()
-                      Dim über = Auftrag(4, "Erika Musterfrau", "DE02120300000000202051", 12.5D)
-                      Dim last = Auftrag(5, "Hans Schuldner", "DE12500105170648489890", 30D)
+                      Dim über = Auftrag(4, Date.Today.AddDays(2), "Erika Musterfrau", "DE02120300000000202051", 12.5D)
+                      Dim last = Auftrag(5, Date.Today.AddDays(2), "Hans Schuldner", "DE12500105170648489890", 30D, "M-Hans Schuldner")
                       f.lade_frm1("db " & über)
                       f.lade_frm1("db " & last)
                       Assert.Equal(2, Ausgang().Length)
@@ -107,7 +90,7 @@ Public Class BefehlszeilenTests
         Ausführen(Sub()
                       Dim f = NeuesForm1()
                       Bankordner()
-                      Dim ids = Auftrag(4, "Erika Musterfrau", "DE02120300000000202051", 12.5D) & ";" & Auftrag(4, "Hans Schuldner", "DE12500105170648489890", 30D) & ";"
+                      Dim ids = Auftrag(4, Date.Today.AddDays(2), "Erika Musterfrau", "DE02120300000000202051", 12.5D) & ";" & Auftrag(4, Date.Today.AddDays(2), "Hans Schuldner", "DE12500105170648489890", 30D) & ";"
                       Dim datei = Path.Combine(HomeOrdner, "ids.txt")
                       f.lade_frm1("sepa_sammelueberweisung " & datei)
                       Assert.Contains(Meldungen, Function(m) m.Contains("Die SEPA-Datei konnte nicht gefunden werden."))
@@ -146,7 +129,7 @@ Public Class BefehlszeilenTests
                                           vorschau.Add(CType(v.GridControl1.DataSource, DataTable).Rows.Count)
                                           v.sb_ausführen.PerformClick()
                                       End Sub
-                          Dim ids = Auftrag(5, "Erika Musterfrau", "DE02120300000000202051", 12.5D) & ";" & Auftrag(5, "Hans Schuldner", "DE12500105170648489890", 30D)
+                          Dim ids = Auftrag(5, Date.Today.AddDays(2), "Erika Musterfrau", "DE02120300000000202051", 12.5D) & ";" & Auftrag(5, Date.Today.AddDays(2), "Hans Schuldner", "DE12500105170648489890", 30D, "M-Hans Schuldner")
                           Dim datei = Path.Combine(HomeOrdner, "ids.txt")
                           File.WriteAllText(datei, ids)
                           f.lade_frm1("sepa_sammellastschrift " & datei)
@@ -155,8 +138,8 @@ Public Class BefehlszeilenTests
                           Assert.Equal(2, Sql("Select * from Bank_erledigt where debit_remitt = 5").Rows.Count)
                           Assert.True(Beendet(f))
 
-                          Auftrag(5, "Erika Musterfrau", "DE02120300000000202051", 7D)
-                          Auftrag(5, "Hans Schuldner", "DE12500105170648489890", 8D)
+                          Auftrag(5, Date.Today.AddDays(2), "Erika Musterfrau", "DE02120300000000202051", 7D)
+                          Auftrag(5, Date.Today.AddDays(2), "Hans Schuldner", "DE12500105170648489890", 8D)
                           f.lade_frm1("sepa_sammellastschrift_alle")
                           Assert.Equal({2, 2}, vorschau)
                           Assert.Equal(2, Ausgang().Length)
@@ -243,7 +226,7 @@ Public Class BefehlszeilenTests
         Ausführen(Sub()
                       Dim f = NeuesForm1()
                       f.lade_fertig = True
-                      Auftrag(4, "Erika Musterfrau", "DE02120300000000202051", 12.5D)
+                      Auftrag(4, Date.Today.AddDays(2), "Erika Musterfrau", "DE02120300000000202051", 12.5D)
                       f.lade_frm1("neuladen")
                       Assert.Equal(1, CType(f.gc_über_offen.DataSource, DataTable).Rows.Count)
                       f.lade_fertig = False
@@ -299,7 +282,7 @@ Public Class BefehlszeilenTests
     Public Sub OffenPruefen_zeigt_fällige_Lastschriften_sonst_endet_es()
         Ausführen(Sub()
                       Dim f = NeuesForm1()
-                      Auftrag(5, "Hans Schuldner", "DE12500105170648489890", 30D)
+                      Auftrag(5, Date.Today.AddDays(2), "Hans Schuldner", "DE12500105170648489890", 30D, "M-Hans Schuldner")
                       f.lade_frm1("OffenPruefen")
                       Dim offen = Application.OpenForms.OfType(Of OffeneLastschriften).Single()
                       Dim zeilen = CType(offen.GridControl1.DataSource, DataTable)
@@ -355,7 +338,7 @@ Public Class BefehlszeilenTests
                       f.ladeneueinstanz("-kontoa")
                       Assert.Equal(10, f.XtraTabControlme.SelectedTabPageIndex)
 
-                      Auftrag(4, "Erika Musterfrau", "DE02120300000000202051", 12.5D)
+                      Auftrag(4, Date.Today.AddDays(2), "Erika Musterfrau", "DE02120300000000202051", 12.5D)
                       f.ladeneueinstanz("-neu")
                       Assert.Equal(1, CType(f.gc_über_offen.DataSource, DataTable).Rows.Count)
 

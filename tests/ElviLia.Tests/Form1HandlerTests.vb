@@ -6,20 +6,13 @@ Imports Subsembly.FinTS
 Public Class Form1HandlerTests
 
     Private Shared Function Lastschrift(tabelle As String, mandat As String) As Integer
-        Sql("INSERT INTO " & tabelle & " (empName,empaccnr,empblz,betrag,ueberwzweck1,ueberwzweck2,name,konummer,datum,execute_date,Terminausführung,debit_remitt,Art,GläubigerID,Mandat,Mandat_Datum,Lastschriftart) VALUES (?,?,?,?,?,?,?,?,?,?,?,5,?,?,?,?,?)",
-            "Hans Schuldner", "DE12500105170648489890", "INGDDEFFXXX", 30D, "Beitrag", "E2E-" & mandat, "Max Mustermann", Konto,
-            New Date(2024, 3, 1), New Date(2024, 3, 5), False, 1, "DE98ZZZ09999999999", mandat, New Date(2020, 1, 15), "Wiederkehrende Lastschrift")
-        Return CInt(Sql("Select max(ID) from " & tabelle).Rows(0)(0))
+        Return Auftrag(5, New Date(2024, 3, 5), "Hans Schuldner", "DE12500105170648489890", 30D, mandat, "E2E-" & mandat, tabelle, art:=1, lastschriftart:="Wiederkehrende Lastschrift")
     End Function
 
     Private Shared Sub Buchung(datum As String, betrag As String, zweck As String)
         Sql("INSERT INTO Kontoauszug (EntryDate,ValueDate,EntryText,Betrag,PaymtPurpose,AccountIdentification,AcctNo,BankCode,Name1,Name2,Geprüft) VALUES (?,?,?,?,?,?,?,?,?,?,?)",
             datum, datum, "Gutschrift", betrag, zweck, Konto, Konto, Blz, "Firma", "", "")
     End Sub
-
-    Private Shared Function Zeilen(f As Form1, grid As String) As DataTable
-        Return CType(CType(Feld(f, grid), DevExpress.XtraGrid.GridControl).DataSource, DataTable)
-    End Function
 
     ' Wählt Bankzugang und Konto in der Kontoauszug-Leiste, die Tabelle ist offen.
     Private Shared Sub KontoWählen(f As Form1)
@@ -51,7 +44,7 @@ Public Class Form1HandlerTests
                       f.RibbonControl1.SelectedPage = f.RibbonPage_EKontoauszüge
                       Assert.Same(f.XtraTabPage15, f.XtraTabControlme.SelectedTabPage)
                       Assert.StartsWith("Speichern unter: ", f.BarButtonItem5.Caption)
-                      Assert.Equal(3, CInt(Zeilen(f, "gc_e_auszüge").Rows(0)("Nummer")))
+                      Assert.Equal(3, CInt(Tabelle(f, "gc_e_auszüge").Rows(0)("Nummer")))
                   End Sub)
     End Sub
 
@@ -118,7 +111,7 @@ Public Class Form1HandlerTests
                       Dim rest = Sql("Select ID from Bank where debit_remitt = 5")
                       Assert.Equal(1, rest.Rows.Count)
                       Assert.NotEqual(id, CInt(rest.Rows(0)("ID")))
-                      Assert.Equal(1, Zeilen(f, "GridControl3").Rows.Count)
+                      Assert.Equal(1, Tabelle(f, "GridControl3").Rows.Count)
                   End Sub)
     End Sub
 
@@ -141,7 +134,7 @@ Public Class Form1HandlerTests
                       Assert.Equal(New Date(2020, 1, 15), CDate(z("Mandat_Datum")))
                       Assert.Equal(New Date(2024, 3, 5), CDate(z("execute_date")))
                       Assert.Equal(Date.Today, CDate(z("datum")))
-                      Assert.Equal(1, Zeilen(f, "GridControl3").Rows.Count)
+                      Assert.Equal(1, Tabelle(f, "GridControl3").Rows.Count)
                   End Sub)
     End Sub
 
@@ -171,15 +164,15 @@ Public Class Form1HandlerTests
                       KontoWählen(f)
                       f.bei_kontoauszüge_datum_start.EditValue = #1/1/2024#
                       f.bei_kontoauszüge_datum_ende.EditValue = #1/31/2024#
-                      Assert.Equal(2, Zeilen(f, "GridControl10").Rows.Count)
+                      Assert.Equal(2, Tabelle(f, "GridControl10").Rows.Count)
                       f.bci_kontoauszüge_zeitraum.Checked = True
-                      Assert.Equal({"Januar"}, Zeilen(f, "GridControl10").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Verwendungszweck"))).ToArray())
+                      Assert.Equal({"Januar"}, Tabelle(f, "GridControl10").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Verwendungszweck"))).ToArray())
                       f.bei_kontoauszüge_datum_ende.EditValue = #2/29/2024#
-                      Assert.Equal(2, Zeilen(f, "GridControl10").Rows.Count)
+                      Assert.Equal(2, Tabelle(f, "GridControl10").Rows.Count)
                       f.bei_kontoauszüge_datum_start.EditValue = #2/1/2024#
-                      Assert.Equal({"Februar"}, Zeilen(f, "GridControl10").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Verwendungszweck"))).ToArray())
+                      Assert.Equal({"Februar"}, Tabelle(f, "GridControl10").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Verwendungszweck"))).ToArray())
                       f.bci_kontoauszüge_zeitraum.Checked = False
-                      Assert.Equal(2, Zeilen(f, "GridControl10").Rows.Count)
+                      Assert.Equal(2, Tabelle(f, "GridControl10").Rows.Count)
                   End Sub)
     End Sub
 
@@ -280,7 +273,7 @@ Public Class Form1HandlerTests
                       f.BarButtonItem8.PerformClick()
                       Assert.Same(f.XtraTabPage6, f.XtraTabControlme.SelectedTabPage)
                       Assert.False(f.RibbonControl1.Enabled)
-                      Assert.Equal("Erika Musterfrau", Zeilen(f, "GridControl5").Rows(0)("An_Name"))
+                      Assert.Equal("Erika Musterfrau", Tabelle(f, "GridControl5").Rows(0)("An_Name"))
                   End Sub)
     End Sub
 

@@ -71,10 +71,6 @@ Public Class Form1MemberTests
         Aufruf(f, "Kontoauszüge_laden")
     End Sub
 
-    Private Shared Function Tabelle(f As Form1, grid As String) As DataTable
-        Return CType(CType(Feld(f, grid), GridControl).DataSource, DataTable)
-    End Function
-
     ' Ein Drucker für Monos Druckdienst, damit PrintDocument ohne CUPS-Drucker druckt.
     Private Shared Sub Testdrucker()
         Dim a = GetType(PrinterSettings).Assembly
@@ -101,11 +97,6 @@ Public Class Form1MemberTests
         CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dialog), ComboBox).Text = datei
         CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dialog), Button).PerformClick()
     End Sub
-
-    Private Shared Function Ausgang() As String()
-        Dim ordner = Path.Combine(Bankordner(), "Ausgang")
-        Return If(Directory.Exists(ordner), Directory.GetFiles(ordner), New String() {})
-    End Function
 
     Private Shared Function Überweisung(ausführung As Date, termin As Boolean) As String
         Bankordner()

@@ -8,21 +8,6 @@ Public Class FormularTests
         Aufruf(d, "GridView1_DoubleClick", d, EventArgs.Empty)
     End Sub
 
-    Private Shared Function Ausgang() As String()
-        Dim ordner = Path.Combine(Bankordner(), "Ausgang")
-        Return If(Directory.Exists(ordner), Directory.GetFiles(ordner).Select(Function(d) File.ReadAllText(d)).ToArray(), New String() {})
-    End Function
-
-    Private Shared Function NeueZeile(debit As Integer, ausführung As Date) As Integer
-        Sql("INSERT INTO Bank (empName,empaccnr,empblz,betrag,ueberwzweck1,ueberwzweck2,name,konummer,datum,execute_date,Terminausführung,debit_remitt,Art,GläubigerID,Mandat,Mandat_Datum,Lastschriftart) VALUES (?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?)",
-            "Erika Musterfrau", "DE02120300000000202051", "BYLADEM1001",
-            20.5D, "Beitrag", "E2E-1", "Max Mustermann",
-            Konto, Date.Today, ausführung, True,
-            debit, 0, "DE98ZZZ09999999999", "M-1",
-            New Date(2020, 1, 15), "Einmal- Lastschrift")
-        Return CInt(Sql("Select max(ID) from Bank").Rows(0)(0))
-    End Function
-
     <Fact>
     Public Sub Überweisung_und_Lastschrift_werden_erfasst_und_ausgeführt()
         Ausführen(Sub()
@@ -73,7 +58,7 @@ Public Class FormularTests
                       ' Die vorhandene SEPA-Ausführung reicht beide bei der Bank ein.
                       Aufruf(f, "sepa_überweisung_2013", über.Rows(0)("ID").ToString, False)
                       Aufruf(f, "sepa_lastschrift_2013", last.Rows(0)("ID").ToString)
-                      Dim eingereicht = Ausgang()
+                      Dim eingereicht = Ausgang().Select(AddressOf File.ReadAllText)
                       Assert.Contains(eingereicht, Function(x) x.Contains("DE02120300000000202051") AndAlso x.Contains("12.50") AndAlso x.Contains("RE-4711"))
                       Assert.Contains(eingereicht, Function(x) x.Contains("DE12500105170648489890") AndAlso x.Contains("MANDAT-7") AndAlso x.Contains("FRST") AndAlso x.Contains("B2B"))
                       Assert.Equal(0, Sql("Select * from Bank").Rows.Count)
@@ -104,7 +89,7 @@ Public Class FormularTests
     Public Sub Überweisung_bearbeiten_ändert_ihre_Zeile()
         Ausführen(Sub()
                       Dim f = NeuesForm1()
-                      Dim id = NeueZeile(4, Date.Today.AddDays(10))
+                      Dim id = Auftrag(4, Date.Today.AddDays(10), termin:=True)
                       f.laden()
                       Aufruf(f, "bbi_überwei_Überw_bearbeiten_ItemClick", Nothing, Nothing)
                       Dim ü = ElviLia.My.MyProject.Forms.überweisung
@@ -125,7 +110,7 @@ Public Class FormularTests
     Public Sub Lastschrift_bearbeiten_behält_das_Einzugsdatum()
         Ausführen(Sub()
                       Dim f = NeuesForm1()
-                      NeueZeile(5, Date.Today.AddDays(5))
+                      Auftrag(5, Date.Today.AddDays(5), termin:=True)
                       f.laden()
                       Aufruf(f, "bbi_lastschrift_bearbeiten_ItemClick", Nothing, Nothing)
                       Dim ü = ElviLia.My.MyProject.Forms.überweisung
@@ -280,9 +265,9 @@ Public Class FormularTests
     Public Sub OffeneLastschriften_listet_die_fällige_Lastschrift()
         Ausführen(Sub()
                       Dim f = NeuesForm1()
-                      NeueZeile(5, Date.Today.AddDays(2))
-                      NeueZeile(5, Date.Today.AddDays(-3))
-                      NeueZeile(4, Date.Today.AddDays(2))
+                      Auftrag(5, Date.Today.AddDays(2), termin:=True)
+                      Auftrag(5, Date.Today.AddDays(-3), termin:=True)
+                      Auftrag(4, Date.Today.AddDays(2), termin:=True)
                       f.lade_frm1("OffenPruefen")
                       Dim liste = Application.OpenForms.OfType(Of OffeneLastschriften).Single()
                       Dim zeilen = CType(liste.GridControl1.DataSource, DataTable)

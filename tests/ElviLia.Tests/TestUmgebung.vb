@@ -125,6 +125,30 @@ Public Module TestUmgebung
         Return p
     End Function
 
+    ' Ein Auftrag vom Testkonto in Bank oder Bank_erledigt: Überweisung (4) oder Lastschrift (5); gibt die ID zurück.
+    Public Function Auftrag(debit As Integer, ausführung As Date, Optional name As String = "Erika Musterfrau", Optional empfängerIban As String = "DE02120300000000202051",
+                            Optional betrag As Decimal = 20.5D, Optional mandat As String = "M-1", Optional zweck2 As String = "E2E-1", Optional tabelle As String = "Bank",
+                            Optional termin As Boolean = False, Optional art As Integer = 0, Optional lastschriftart As String = "Einmal- Lastschrift") As Integer
+        Sql("INSERT INTO " & tabelle & " (empName,empaccnr,empblz,betrag,ueberwzweck1,ueberwzweck2,name,konummer,datum,execute_date,Terminausführung,debit_remitt,Art,GläubigerID,Mandat,Mandat_Datum,Lastschriftart) VALUES (?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?)",
+            name, empfängerIban, "BYLADEM1001", betrag, "Beitrag", zweck2, "Max Mustermann", Konto, Date.Today, ausführung, termin,
+            debit, art, "DE98ZZZ09999999999", mandat, New Date(2020, 1, 15), lastschriftart)
+        Return CInt(Sql("Select max(ID) from " & tabelle).Rows(0)(0))
+    End Function
+
+    ' Die Dateien, die die Bank im Ordner Ausgang abgelegt hat, und ob eine davon den Text enthält.
+    Public Function Ausgang() As String()
+        Dim ordner = Path.Combine(Bankordner(), "Ausgang")
+        Return If(Directory.Exists(ordner), Directory.GetFiles(ordner), New String() {})
+    End Function
+
+    Public Function Eingereicht(text As String) As Boolean
+        Return Ausgang().Any(Function(d) File.ReadAllText(d).Contains(text))
+    End Function
+
+    Public Function Tabelle(f As Form1, grid As String) As DataTable
+        Return CType(CType(Feld(f, grid), DevExpress.XtraGrid.GridControl).DataSource, DataTable)
+    End Function
+
     ' Ruft ein (auch privates) Mitglied von Form1 oder einem anderen Objekt auf.
     Public Function Aufruf(ziel As Object, name As String, ParamArray argumente() As Object) As Object
         Dim m = ziel.GetType.GetMethods(BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).
