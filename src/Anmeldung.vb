@@ -1,8 +1,6 @@
-''' <summary>
-''' Login before Form1 applies the rights: Mitarbeiter is the Rechteverwaltung ID of the user,
-''' erfolg says whether the password matched. Passwort holds Form1.get_md5 of the password; a
-''' user saved without one has NULL there and logs in with an empty password.
-''' </summary>
+' Login before Form1 applies the rights: Mitarbeiter is the Rechteverwaltung ID of the user,
+' erfolg says whether the password matched. Passwort holds Form1.get_md5 of the password; a
+' user saved without one has NULL there and logs in with an empty password.
 Public Class Anmeldung
     Public erfolg As Boolean = False
     Public Mitarbeiter As String = String.Empty

@@ -16,19 +16,19 @@ Partial Public Class Form1
     ' innerhalb eines Abrufs zählen einzeln, damit zwei gleiche Buchungen beide gespeichert werden.
     Private Sub kontoauszüge_in_db_schreiben(ByVal swifts As Swift9xxBase())
         Dim gezählt As New Dictionary(Of String, Integer)
-        Dim datum = Function(d As SwiftDate) String.Format("{0:D2}.{1:D2}.{2:D4}", d.Day, d.Month, d.Year)
         For Each msg As Swift9xxBase In swifts
             ' :25: ist "BLZ/Kontonummer" oder eine IBAN; gespeichert wird die Kontonummer.
             Dim konto As String = If(msg.AccountIdentification, String.Empty).Split("/"c).Last().Trim()
             If konto.Length = 22 AndAlso Not IsNumeric(konto.Substring(0, 2)) Then konto = konto.Substring(12)
             For Each lne As SwiftStatementLine In msg.StatementLines
-                Dim werte() As String = {datum(lne.EntryDate), datum(lne.ValueDate), _GetEntryText(lne), SwiftAmt.Format(lne.DecValue, ","c, 2), String.Join(vbCrLf, lne.PaymtPurpose), konto,
+                Dim werte() As String = {datum_text(lne.EntryDate), datum_text(lne.ValueDate), _GetEntryText(lne), SwiftAmt.Format(lne.DecValue, ","c, 2), String.Join(vbCrLf, lne.PaymtPurpose), konto,
                                          If(lne.PayeePayerAcctNo, String.Empty), If(lne.PayeePayerBankCode, String.Empty), If(lne.PayeePayerName1, String.Empty), If(lne.PayeePayerName2, String.Empty)}
                 Dim schlüssel As String = String.Join("|", werte)
                 gezählt(schlüssel) = If(gezählt.ContainsKey(schlüssel), gezählt(schlüssel), 0) + 1
-                Dim dt As DataTable = access.ACCESSAusführen("Select count(*) from Kontoauszug where EntryDate = ? and ValueDate = ? and EntryText = ? and Betrag = ? and PaymtPurpose = ? and AccountIdentification = ? and AcctNo = ? and BankCode = ? and Name1 = ? and Name2 = ?", werte.Select(Function(w) New OleDbParameter("@p", w)).ToArray())
+                Dim parameter() As OleDbParameter = werte.Select(Function(w) New OleDbParameter("@p", w)).ToArray()
+                Dim dt As DataTable = access.ACCESSAusführen("Select count(*) from Kontoauszug where EntryDate = ? and ValueDate = ? and EntryText = ? and Betrag = ? and PaymtPurpose = ? and AccountIdentification = ? and AcctNo = ? and BankCode = ? and Name1 = ? and Name2 = ?", parameter)
                 If CInt(dt.Rows(0)(0)) < gezählt(schlüssel) Then
-                    access.ACCESSAusführen("insert into Kontoauszug (EntryDate, ValueDate, EntryText, Betrag, PaymtPurpose, AccountIdentification, AcctNo, BankCode, Name1, Name2, Kategorie) Values (?,?,?,?,?,?,?,?,?,?,'')", werte.Select(Function(w) New OleDbParameter("@p", w)).ToArray())
+                    access.ACCESSAusführen("insert into Kontoauszug (EntryDate, ValueDate, EntryText, Betrag, PaymtPurpose, AccountIdentification, AcctNo, BankCode, Name1, Name2, Kategorie) Values (?,?,?,?,?,?,?,?,?,?,'')", parameter)
                 End If
             Next
             ' Der Schlusssaldo wird der Kontostand dieses Tages (Übersicht und Diagramm lesen nur diese Zeilen).
@@ -39,10 +39,15 @@ Partial Public Class Form1
     ' Wie bbi_übersicht_auswahlaktualisieren: eine 'Amount'-Zeile je Konto und Tag, die neueste gewinnt.
     Private Sub KontostandEintragen(ByVal kontonummer As String, ByVal saldo As SwiftBalance)
         If saldo Is Nothing Then Exit Sub
-        Dim EntryDate As String = String.Format("{0:D2}.{1:D2}.{2:D4}", saldo.Date.Day, saldo.Date.Month, saldo.Date.Year)
+        Dim EntryDate As String = datum_text(saldo.Date)
         access.ACCESSAusführen("delete from Kontoauszug where EntryDate = ? and Geprüft = 'Amount' and AcctNo like ?", New OleDbParameter("@EntryDate", EntryDate), New OleDbParameter("@AcctNo", "%" & kontonummer))
         access.ACCESSAusführen("insert into Kontoauszug ( EntryDate, ValueDate, Betrag, AcctNo, PaymtPurpose, EntryText,AccountIdentification,Geprüft) Values (?,?,?,?,'Amount','Amount',?,'Amount')", New OleDbParameter("@EntryDate", EntryDate), New OleDbParameter("@ValueDate", EntryDate), New OleDbParameter("@Betrag", If(saldo.IsDebit, "-", "+") & SwiftAmt.Format(saldo.Amount, ","c, 2)), New OleDbParameter("@AcctNo", kontonummer), New OleDbParameter("@AccountIdentification", kontonummer))
     End Sub
+
+    ' Das Textformat TT.MM.JJJJ der Datumsspalten von Kontoauszug.
+    Private Function datum_text(ByVal d As SwiftDate) As String
+        Return String.Format("{0:D2}.{1:D2}.{2:D4}", d.Day, d.Month, d.Year)
+    End Function
 #End Region
 
 #Region "Kontoauszüge holen ohne Oberfläche (kholen, kholen2)"

@@ -140,14 +140,10 @@ Partial Public Class Form1
 
     ' Die Exportauswahl (Seite 5) für .syrinexB-Dateien war nur über die alte Navigation erreichbar.
     Private Sub BarButtonItem8_ItemClick(sender As Object, e As ItemClickEventArgs) Handles BarButtonItem8.ItemClick
-        daten_auswählen("über")
-        ausblenden("ID")
-        ausblenden("debit_remitt")
+        NavBarItem5_LinkClicked(sender, Nothing)
     End Sub
 
     Private Sub BarButtonItem9_ItemClick(sender As Object, e As ItemClickEventArgs) Handles BarButtonItem9.ItemClick
-        daten_auswählen("abbu")
-        ausblenden("ID")
-        ausblenden("debit_remitt")
+        NavBarItem15_LinkClicked(sender, Nothing)
     End Sub
 End Class

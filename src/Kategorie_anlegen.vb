@@ -1,10 +1,8 @@
 Imports System.IO
 
-''' <summary>
-''' Creates a category of the "Kontoauszug plus" view: the file
-''' settings_ordner\&lt;Anmeldename&gt;\Kategorien\&lt;Name&gt; holding the colour's ARGB integer
-''' as text, which Form1.erw_kontoauszüge_laden reads.
-''' </summary>
+' Creates a category of the "Kontoauszug plus" view: the file
+' settings_ordner\<Anmeldename>\Kategorien\<Name> holding the colour's ARGB integer
+' as text, which Form1.erw_kontoauszüge_laden reads.
 Public Class Kategorie_anlegen
 
     Private Sub sb_farbe_Click(sender As Object, e As EventArgs) Handles sb_farbe.Click
@@ -18,7 +16,7 @@ Public Class Kategorie_anlegen
             MsgBox("Bitte geben Sie einen gültigen Namen für die Kategorie ein.", MsgBoxStyle.Exclamation)
             Exit Sub
         End If
-        Dim ordner As String = Path.Combine(Path.Combine(Form1.settings_ordner, Form1.dt_rechte_angemeldet.Rows(0)("Anmeldename")), "Kategorien")
+        Dim ordner As String = Path.Combine(Form1.settings_ordner, Form1.dt_rechte_angemeldet.Rows(0)("Anmeldename"), "Kategorien")
         If File.Exists(Path.Combine(ordner, name)) Then
             MsgBox("Die Kategorie " & name & " gibt es bereits.", MsgBoxStyle.Exclamation)
             Exit Sub

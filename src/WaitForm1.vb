@@ -1,7 +1,5 @@
-''' <summary>
-''' The wait form Form1 shows while statements are loaded; SplashScreenManager.Default
-''' .SetWaitFormDescription writes into ProgressPanel1.
-''' </summary>
+' The wait form Form1 shows while statements are loaded; SplashScreenManager.Default
+' .SetWaitFormDescription writes into ProgressPanel1.
 Public Class WaitForm1
 
 End Class

@@ -15,15 +15,8 @@ Public Module access
         SyncLock sperre
             Dim verbindung As New AccessDb.JetDatenbank(Datenbankpfad())
             Try
-                Dim werte As New List(Of Object)
-                If parameter IsNot Nothing Then
-                    For Each p As OleDbParameter In parameter
-                        werte.Add(p.Value)
-                    Next
-                End If
-                Return verbindung.Ausführen(sql, werte.ToArray)
+                Return verbindung.Ausführen(sql, parameter.Select(Function(p) p.Value).ToArray)
             Catch ex As Exception
-                Debug.WriteLine("ACCESSAusführen: " & ex.Message & " (" & sql & ")")
                 Console.Error.WriteLine("ACCESSAusführen: " & ex.Message & " (" & sql & ")")
                 Return New DataTable
             Finally

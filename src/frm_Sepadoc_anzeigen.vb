@@ -1,10 +1,8 @@
 Imports Subsembly.Sepa
 
-''' <summary>
-''' Shows the pain document at pfad_sepadoc before it is sent: the own account, each payment
-''' and the total. "Ausführen" sets ausführen; a file that cannot be read leaves its error text in
-''' hab_fehler, which the caller writes to fertig.txt.
-''' </summary>
+' Shows the pain document at pfad_sepadoc before it is sent: the own account, each payment
+' and the total. "Ausführen" sets ausführen; a file that cannot be read leaves its error text in
+' hab_fehler, which the caller writes to fertig.txt.
 Public Class frm_Sepadoc_anzeigen
     Public pfad_sepadoc As String = String.Empty
     Public ausführen As Boolean = False

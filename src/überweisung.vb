@@ -1,17 +1,15 @@
 Imports System.Data.OleDb
 Imports Subsembly.Sepa
 
-''' <summary>
-''' Entry form for one open SEPA order in Bank: "über" is a transfer (debit_remitt 4), "abbu" a
-''' direct debit (debit_remitt 5). It is used through its default instance and shown non-modal.
-''' </summary>
+' Entry form for one open SEPA order in Bank: "über" is a transfer (debit_remitt 4), "abbu" a
+' direct debit (debit_remitt 5). It is used through its default instance and shown non-modal.
 Public Class überweisung
     Private art As String = "über"
     ' ID of the Bank row being edited; empty while a new order is entered.
     Private id As String = String.Empty
     ' The ordering account as FinTS AcctNo (Bank.konummer) and its holder (Bank.name).
-    Friend kontonummer As String = String.Empty
-    Friend von_name As String = String.Empty
+    Private kontonummer As String = String.Empty
+    Private von_name As String = String.Empty
 
     Public Sub starten(ByVal auftragsart As String)
         art = auftragsart
@@ -20,11 +18,9 @@ Public Class überweisung
         ansicht()
     End Sub
 
-    ''' <summary>
-    ''' Transfers pass 12 values, direct debits 16 (Form1.überweißung_bearbeiten and
-    ''' lastschrift_bearbeiten). For debits index 10 is the entry date, so the collection date is
-    ''' read again from the row.
-    ''' </summary>
+    ' Transfers pass 12 values, direct debits 16 (Form1.überweißung_bearbeiten and
+    ' lastschrift_bearbeiten). For debits index 10 is the entry date, so the collection date is
+    ' read again from the row.
     Public Sub startebearbeiten(ByVal werte() As String)
         art = If(werte.Length > 12 OrElse werte(9) = "abbu", "abbu", "über")
         leeren()
