@@ -7,42 +7,30 @@ Imports DevExpress.XtraEditors.Repository
 
 Namespace DevExpress.XtraBars
 
-    Public Enum BarItemVisibility
-        Always
-        Never
-    End Enum
-
     Public Class ItemClickEventArgs
         Inherits EventArgs
-        Public ReadOnly Property Item As BarItem
-        Public ReadOnly Property Link As BarItemLink
-
-        Public Sub New(item As BarItem, link As BarItemLink)
-            Me.Item = item
-            Me.Link = link
-        End Sub
     End Class
 
     Public Class BarItemLink
         Public ReadOnly Property Item As BarItem
-        Friend Ctl As Control
+        Friend Steuerelement As Control
 
         Friend Sub New(item As BarItem)
             Me.Item = item
             item.Links.Add(Me)
         End Sub
 
-        Friend Function GetControl() As Control
-            If Ctl Is Nothing Then
-                Ctl = Item.CreateLinkControl(Me)
-                Item.UpdateLinkControl(Ctl)
+        Friend Function SteuerelementHolen() As Control
+            If Steuerelement Is Nothing Then
+                Steuerelement = Item.SteuerelementErzeugen()
+                Item.SteuerelementAktualisieren(Steuerelement)
             End If
-            Return Ctl
+            Return Steuerelement
         End Function
     End Class
 
     Public Class BarItemLinkCollection
-        Inherits NotifyingList(Of BarItemLink)
+        Inherits MeldendeListe(Of BarItemLink)
 
         Public Overloads Function Add(item As BarItem) As BarItemLink
             Dim l As New BarItemLink(item)
@@ -50,14 +38,14 @@ Namespace DevExpress.XtraBars
             Return l
         End Function
 
+        ' The controls of the links, for a ribbon group or the status bar.
+        Friend Function Steuerelemente() As Control()
+            Return Me.Select(Function(l) l.SteuerelementHolen()).ToArray()
+        End Function
+
         ' The items of the links as menu entries, for menus built when they open.
-        Friend Function MenuItems() As ToolStripItem()
-            Dim r As New List(Of ToolStripItem)
-            For Each l In Me
-                If l.Item.Visibility = BarItemVisibility.Never Then Continue For
-                r.Add(l.Item.CreateMenuItem(l))
-            Next
-            Return r.ToArray()
+        Friend Function Menüeinträge() As ToolStripItem()
+            Return Me.Select(Function(l) l.Item.MenüeintragErzeugen()).ToArray()
         End Function
     End Class
 
@@ -69,10 +57,9 @@ Namespace DevExpress.XtraBars
         Friend ReadOnly Links As New List(Of BarItemLink)
         Private _caption As String = ""
         Private _enabled As Boolean = True
-        Private _visibility As BarItemVisibility
 
         Public Sub New()
-            ImageOptions.Changed = AddressOf UpdateLinks
+            ImageOptions.Geändert = AddressOf LinksAktualisieren
         End Sub
 
         Public Property Caption As String
@@ -81,7 +68,7 @@ Namespace DevExpress.XtraBars
             End Get
             Set(value As String)
                 _caption = value
-                UpdateLinks()
+                LinksAktualisieren()
             End Set
         End Property
 
@@ -91,52 +78,41 @@ Namespace DevExpress.XtraBars
             End Get
             Set(value As Boolean)
                 _enabled = value
-                UpdateLinks()
-            End Set
-        End Property
-
-        Public Property Visibility As BarItemVisibility
-            Get
-                Return _visibility
-            End Get
-            Set(value As BarItemVisibility)
-                _visibility = value
-                UpdateLinks()
+                LinksAktualisieren()
             End Set
         End Property
 
         ' A click by the user (or a test); a disabled item cannot be clicked.
         Public Sub PerformClick()
-            If Enabled Then OnUserClick(Nothing)
+            If Enabled Then Geklickt()
         End Sub
 
-        Protected Overridable Sub OnUserClick(link As BarItemLink)
-            RaiseItemClick(link)
+        Protected Overridable Sub Geklickt()
+            KlickMelden()
         End Sub
 
-        Protected Sub RaiseItemClick(link As BarItemLink)
-            RaiseEvent ItemClick(Me, New ItemClickEventArgs(Me, link))
+        Protected Sub KlickMelden()
+            RaiseEvent ItemClick(Me, New ItemClickEventArgs)
         End Sub
 
-        Friend Sub UpdateLinks()
+        Friend Sub LinksAktualisieren()
             For Each l In Links
-                If l.Ctl Is Nothing Then Continue For
-                UpdateLinkControl(l.Ctl)
-                If l.Ctl.Parent IsNot Nothing Then l.Ctl.Parent.PerformLayout()
+                If l.Steuerelement Is Nothing Then Continue For
+                SteuerelementAktualisieren(l.Steuerelement)
+                If l.Steuerelement.Parent IsNot Nothing Then l.Steuerelement.Parent.PerformLayout()
             Next
         End Sub
 
-        Friend Overridable Function CreateLinkControl(link As BarItemLink) As Control
+        Friend Overridable Function SteuerelementErzeugen() As Control
             Dim b As New Button With {.AutoSize = True, .FlatStyle = FlatStyle.Flat, .MinimumSize = New Size(0, 24), .TextAlign = ContentAlignment.MiddleLeft}
             b.FlatAppearance.BorderSize = 0
-            AddHandler b.Click, Sub() If Enabled Then OnUserClick(link)
+            AddHandler b.Click, AddressOf PerformClick
             Return b
         End Function
 
-        Friend Overridable Sub UpdateLinkControl(c As Control)
+        Friend Overridable Sub SteuerelementAktualisieren(c As Control)
             c.Text = Caption
             c.Enabled = Enabled
-            c.Visible = Visibility <> BarItemVisibility.Never
             If TypeOf c Is ButtonBase Then
                 Dim b = CType(c, ButtonBase)
                 b.Image = ImageOptions.Image
@@ -144,9 +120,9 @@ Namespace DevExpress.XtraBars
             End If
         End Sub
 
-        Friend Overridable Function CreateMenuItem(link As BarItemLink) As ToolStripItem
+        Friend Overridable Function MenüeintragErzeugen() As ToolStripItem
             Dim m As New ToolStripMenuItem(Caption, ImageOptions.Image) With {.Enabled = Enabled}
-            AddHandler m.Click, Sub() If Enabled Then OnUserClick(link)
+            AddHandler m.Click, AddressOf PerformClick
             Return m
         End Function
     End Class
@@ -169,29 +145,29 @@ Namespace DevExpress.XtraBars
             Set(value As Boolean)
                 If _checked = value Then Return
                 _checked = value
-                UpdateLinks()
-                RaiseEvent CheckedChanged(Me, New ItemClickEventArgs(Me, Nothing))
+                LinksAktualisieren()
+                RaiseEvent CheckedChanged(Me, New ItemClickEventArgs)
             End Set
         End Property
 
-        Protected Overrides Sub OnUserClick(link As BarItemLink)
+        Protected Overrides Sub Geklickt()
             Checked = Not Checked
-            RaiseItemClick(link)
+            KlickMelden()
         End Sub
 
-        Friend Overrides Function CreateLinkControl(link As BarItemLink) As Control
+        Friend Overrides Function SteuerelementErzeugen() As Control
             Dim c As New CheckBox With {.AutoSize = True, .AutoCheck = False, .Appearance = Appearance.Button, .FlatStyle = FlatStyle.Flat, .MinimumSize = New Size(0, 24)}
-            AddHandler c.Click, Sub() If Enabled Then OnUserClick(link)
+            AddHandler c.Click, AddressOf PerformClick
             Return c
         End Function
 
-        Friend Overrides Sub UpdateLinkControl(c As Control)
-            MyBase.UpdateLinkControl(c)
+        Friend Overrides Sub SteuerelementAktualisieren(c As Control)
+            MyBase.SteuerelementAktualisieren(c)
             CType(c, CheckBox).Checked = Checked
         End Sub
 
-        Friend Overrides Function CreateMenuItem(link As BarItemLink) As ToolStripItem
-            Dim m = CType(MyBase.CreateMenuItem(link), ToolStripMenuItem)
+        Friend Overrides Function MenüeintragErzeugen() As ToolStripItem
+            Dim m = CType(MyBase.MenüeintragErzeugen(), ToolStripMenuItem)
             m.Checked = Checked
             Return m
         End Function
@@ -200,7 +176,7 @@ Namespace DevExpress.XtraBars
     Public Class BarStaticItem
         Inherits BarItem
 
-        Friend Overrides Function CreateLinkControl(link As BarItemLink) As Control
+        Friend Overrides Function SteuerelementErzeugen() As Control
             Return New Label With {.AutoSize = True, .Padding = New Padding(3, 5, 3, 3)}
         End Function
     End Class
@@ -213,7 +189,7 @@ Namespace DevExpress.XtraBars
         Public Property EditWidth As Integer = 120
         Private _edit As Object
         Private _value As Object
-        Private _sync As Boolean
+        Private _sperre As Boolean
 
         Public Property Edit As Object
             Get
@@ -222,13 +198,13 @@ Namespace DevExpress.XtraBars
             Set(value As Object)
                 _edit = value
                 For Each l In Links
-                    If l.Ctl IsNot Nothing Then
-                        Dim p = l.Ctl
+                    If l.Steuerelement IsNot Nothing Then
+                        Dim p = l.Steuerelement
                         While p.Controls.Count > 1
                             p.Controls(1).Dispose()
                         End While
-                        p.Controls.Add(CreateEditor())
-                        UpdateLinkControl(p)
+                        p.Controls.Add(EditorErzeugen())
+                        SteuerelementAktualisieren(p)
                     End If
                 Next
             End Set
@@ -241,50 +217,50 @@ Namespace DevExpress.XtraBars
             Set(value As Object)
                 If Object.Equals(_value, value) Then Return
                 _value = value
-                UpdateLinks()
+                LinksAktualisieren()
                 RaiseEvent EditValueChanged(Me, EventArgs.Empty)
             End Set
         End Property
 
-        Private Sub FromEditor(value As Object)
-            If Not _sync Then EditValue = value
+        Private Sub AusEditor(value As Object)
+            If Not _sperre Then EditValue = value
         End Sub
 
-        Friend Overrides Function CreateLinkControl(link As BarItemLink) As Control
+        Friend Overrides Function SteuerelementErzeugen() As Control
             Dim p As New FlowLayoutPanel With {.AutoSize = True, .WrapContents = False, .Margin = New Padding(2)}
             p.Controls.Add(New Label With {.AutoSize = True, .Padding = New Padding(0, 5, 0, 0)})
-            p.Controls.Add(CreateEditor())
+            p.Controls.Add(EditorErzeugen())
             Return p
         End Function
 
-        Private Function CreateEditor() As Control
+        Private Function EditorErzeugen() As Control
             If TypeOf _edit Is RepositoryItemComboBox Then
                 Dim cb As New ComboBox With {.Width = EditWidth}
                 Dim ri = CType(_edit, RepositoryItemComboBox)
                 AddHandler cb.DropDown, Sub()
-                                            _sync = True
-                                            FillCombo(cb, ri)
-                                            _sync = False
+                                            _sperre = True
+                                            ListeFüllen(cb, ri)
+                                            _sperre = False
                                         End Sub
-                AddHandler cb.SelectedIndexChanged, Sub() If cb.SelectedIndex >= 0 Then FromEditor(cb.SelectedItem)
+                AddHandler cb.SelectedIndexChanged, Sub() If cb.SelectedIndex >= 0 Then AusEditor(cb.SelectedItem)
                 AddHandler cb.KeyPress, Sub(s, e) e.Handled = ri.TextEditStyle = TextEditStyles.DisableTextEditor
-                AddHandler cb.Leave, Sub() If cb.SelectedIndex < 0 AndAlso cb.Text <> If(_value, "").ToString() Then FromEditor(cb.Text)
+                AddHandler cb.Leave, Sub() If cb.SelectedIndex < 0 AndAlso cb.Text <> If(_value, "").ToString() Then AusEditor(cb.Text)
                 Return cb
             ElseIf TypeOf _edit Is RepositoryItemDateEdit Then
                 Dim d As New DateTimePicker With {.Width = EditWidth, .Format = DateTimePickerFormat.Short}
-                AddHandler d.ValueChanged, Sub() FromEditor(d.Value.Date)
+                AddHandler d.ValueChanged, Sub() AusEditor(d.Value.Date)
                 Return d
             ElseIf TypeOf _edit Is RepositoryItemCheckEdit Then
                 Dim c As New CheckBox With {.AutoSize = True}
-                AddHandler c.CheckedChanged, Sub() FromEditor(c.Checked)
+                AddHandler c.CheckedChanged, Sub() AusEditor(c.Checked)
                 Return c
             End If
             Dim t As New TextBox With {.Width = EditWidth}
-            AddHandler t.TextChanged, Sub() FromEditor(t.Text)
+            AddHandler t.TextChanged, Sub() AusEditor(t.Text)
             Return t
         End Function
 
-        Private Sub FillCombo(cb As ComboBox, ri As RepositoryItemComboBox)
+        Private Sub ListeFüllen(cb As ComboBox, ri As RepositoryItemComboBox)
             cb.Items.Clear()
             For Each o In ri.Items
                 cb.Items.Add(o)
@@ -297,16 +273,15 @@ Namespace DevExpress.XtraBars
             End If
         End Sub
 
-        Friend Overrides Sub UpdateLinkControl(c As Control)
+        Friend Overrides Sub SteuerelementAktualisieren(c As Control)
             c.Enabled = Enabled
-            c.Visible = Visibility <> BarItemVisibility.Never
             c.Controls(0).Text = Caption
             c.Controls(0).Visible = Caption <> ""
             Dim ed = c.Controls(1)
-            _sync = True
+            _sperre = True
             Try
                 If TypeOf ed Is ComboBox Then
-                    FillCombo(CType(ed, ComboBox), CType(_edit, RepositoryItemComboBox))
+                    ListeFüllen(CType(ed, ComboBox), CType(_edit, RepositoryItemComboBox))
                 ElseIf TypeOf ed Is DateTimePicker Then
                     If TypeOf _value Is Date Then CType(ed, DateTimePicker).Value = CDate(_value)
                 ElseIf TypeOf ed Is CheckBox Then
@@ -315,7 +290,7 @@ Namespace DevExpress.XtraBars
                     ed.Text = If(_value, "").ToString()
                 End If
             Finally
-                _sync = False
+                _sperre = False
             End Try
         End Sub
     End Class

@@ -29,10 +29,10 @@ Namespace DevExpress.XtraEditors.Controls
     End Class
 
     ' A collection that tells its owner about every change (pages, groups, links, combo items).
-    Public Class NotifyingList(Of T)
+    Public Class MeldendeListe(Of T)
         Inherits System.Collections.ObjectModel.Collection(Of T)
-        Friend Added As Action(Of T)
-        Friend Changed As Action
+        Friend Hinzugefügt As Action(Of T)
+        Friend Geändert As Action
 
         Public Sub AddRange(items As IEnumerable(Of T))
             For Each x In items
@@ -42,30 +42,30 @@ Namespace DevExpress.XtraEditors.Controls
 
         Protected Overrides Sub InsertItem(index As Integer, item As T)
             MyBase.InsertItem(index, item)
-            If Added IsNot Nothing Then Added(item)
-            If Changed IsNot Nothing Then Changed()
+            If Hinzugefügt IsNot Nothing Then Hinzugefügt(item)
+            If Geändert IsNot Nothing Then Geändert()
         End Sub
 
         Protected Overrides Sub RemoveItem(index As Integer)
             MyBase.RemoveItem(index)
-            If Changed IsNot Nothing Then Changed()
+            If Geändert IsNot Nothing Then Geändert()
         End Sub
 
         Protected Overrides Sub SetItem(index As Integer, item As T)
             MyBase.SetItem(index, item)
-            If Added IsNot Nothing Then Added(item)
-            If Changed IsNot Nothing Then Changed()
+            If Hinzugefügt IsNot Nothing Then Hinzugefügt(item)
+            If Geändert IsNot Nothing Then Geändert()
         End Sub
 
         Protected Overrides Sub ClearItems()
             MyBase.ClearItems()
-            If Changed IsNot Nothing Then Changed()
+            If Geändert IsNot Nothing Then Geändert()
         End Sub
     End Class
 
     ' The items of a RepositoryItemComboBox: the added objects themselves.
     Public Class ComboBoxItemCollection
-        Inherits NotifyingList(Of Object)
+        Inherits MeldendeListe(Of Object)
     End Class
 
     Public Class ListBoxItem
@@ -83,7 +83,7 @@ Namespace DevExpress.XtraEditors.Controls
     ' Setting CheckState from code repaints the list and raises ItemCheck (no ItemChecking).
     Public Class CheckedListBoxItem
         Inherits ListBoxItem
-        Friend Owner As CheckedListBoxControl
+        Friend Besitzer As CheckedListBoxControl
         Private _state As CheckState
 
         Public Sub New(value As Object, state As CheckState)
@@ -98,28 +98,27 @@ Namespace DevExpress.XtraEditors.Controls
             Set(value As CheckState)
                 If _state = value Then Return
                 _state = value
-                If Owner IsNot Nothing Then Owner.OnItemStateChanged(Me)
+                If Besitzer IsNot Nothing Then Besitzer.ZustandGeändert()
             End Set
         End Property
     End Class
 
     Public Class CheckedListBoxItemCollection
-        Implements IEnumerable
-        Private ReadOnly _owner As CheckedListBoxControl
+        Private ReadOnly _besitzer As CheckedListBoxControl
 
-        Friend Sub New(owner As CheckedListBoxControl)
-            _owner = owner
+        Friend Sub New(besitzer As CheckedListBoxControl)
+            _besitzer = besitzer
         End Sub
 
         Default Public ReadOnly Property Item(index As Integer) As CheckedListBoxItem
             Get
-                Return CType(_owner.BaseItems(index), CheckedListBoxItem)
+                Return CType(_besitzer.Einträge(index), CheckedListBoxItem)
             End Get
         End Property
 
         Public ReadOnly Property Count As Integer
             Get
-                Return _owner.BaseItems.Count
+                Return _besitzer.Einträge.Count
             End Get
         End Property
 
@@ -128,44 +127,20 @@ Namespace DevExpress.XtraEditors.Controls
         End Function
 
         Public Function Add(value As Object, isChecked As Boolean) As Integer
-            Return Add(value, If(isChecked, CheckState.Checked, CheckState.Unchecked))
-        End Function
-
-        Public Function Add(value As Object, state As CheckState) As Integer
-            Return _owner.BaseItems.Add(New CheckedListBoxItem(value, state) With {.Owner = _owner})
+            Return _besitzer.Einträge.Add(New CheckedListBoxItem(value, If(isChecked, CheckState.Checked, CheckState.Unchecked)) With {.Besitzer = _besitzer})
         End Function
 
         Public Sub Clear()
-            _owner.BaseItems.Clear()
+            _besitzer.Einträge.Clear()
         End Sub
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return _owner.BaseItems.GetEnumerator()
-        End Function
     End Class
 
     Public Class ItemCheckEventArgs
         Inherits EventArgs
-        Public ReadOnly Property Index As Integer
-        Public ReadOnly Property State As CheckState
-
-        Public Sub New(index As Integer, state As CheckState)
-            Me.Index = index
-            Me.State = state
-        End Sub
     End Class
 
     Public Class ItemCheckingEventArgs
         Inherits System.ComponentModel.CancelEventArgs
-        Public ReadOnly Property Index As Integer
-        Public ReadOnly Property NewValue As CheckState
-        Public ReadOnly Property OldValue As CheckState
-
-        Public Sub New(index As Integer, newValue As CheckState, oldValue As CheckState)
-            Me.Index = index
-            Me.NewValue = newValue
-            Me.OldValue = oldValue
-        End Sub
     End Class
 
 End Namespace

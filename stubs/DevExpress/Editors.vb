@@ -22,26 +22,26 @@ Namespace DevExpress.XtraEditors
     End Class
 
     Public Class FormIconOptions
-        Private ReadOnly _form As Form
+        Private ReadOnly _formular As Form
 
-        Friend Sub New(form As Form)
-            _form = form
+        Friend Sub New(formular As Form)
+            _formular = formular
         End Sub
 
         Public Property Icon As Icon
             Get
-                Return _form.Icon
+                Return _formular.Icon
             End Get
             Set(value As Icon)
-                _form.Icon = value
+                _formular.Icon = value
             End Set
         End Property
     End Class
 
-    ' The image of buttons and bar items; Changed lets the owner show it.
+    ' The image of buttons and bar items; Geändert lets the owner show it.
     Public Class EditorImageOptions
         Private _image As Image
-        Friend Changed As Action
+        Friend Geändert As Action
 
         Public Property Image As Image
             Get
@@ -49,39 +49,28 @@ Namespace DevExpress.XtraEditors
             End Get
             Set(value As Image)
                 _image = value
-                If Changed IsNot Nothing Then Changed()
+                If Geändert IsNot Nothing Then Geändert()
             End Set
         End Property
     End Class
 
     Public Class SimpleButton
         Inherits Button
-        Public ReadOnly Property Appearance As New AppearanceObject
+        Public ReadOnly Property Appearance As New AppearanceObject With {.Ziel = Me}
         Public ReadOnly Property ImageOptions As New EditorImageOptions
         Public Property StyleController As Object
 
         Public Sub New()
             UseVisualStyleBackColor = True
-            AddHandler Appearance.Changed, Sub() ApplyAppearance(Me, Appearance)
-            ImageOptions.Changed = Sub()
-                                       Image = ImageOptions.Image
-                                       TextImageRelation = TextImageRelation.ImageBeforeText
-                                   End Sub
+            ImageOptions.Geändert = Sub()
+                                        Image = ImageOptions.Image
+                                        TextImageRelation = TextImageRelation.ImageBeforeText
+                                    End Sub
         End Sub
 
         ' Clicks also when the button sits on a page that is not shown at the moment.
         Public Shadows Sub PerformClick()
             If Enabled Then OnClick(EventArgs.Empty)
-        End Sub
-
-        Friend Shared Sub ApplyAppearance(c As Control, a As AppearanceObject)
-            If a.Font IsNot Nothing Then c.Font = a.Font
-            If Not a.BackColor.IsEmpty Then c.BackColor = a.BackColor
-            If Not a.ForeColor.IsEmpty Then c.ForeColor = a.ForeColor
-            Dim align = If(a.TextOptions.HAlignment = HorzAlignment.Near, ContentAlignment.MiddleLeft,
-                        If(a.TextOptions.HAlignment = HorzAlignment.Far, ContentAlignment.MiddleRight, ContentAlignment.MiddleCenter))
-            If TypeOf c Is ButtonBase Then CType(c, ButtonBase).TextAlign = align
-            If TypeOf c Is Label Then CType(c, Label).TextAlign = align
         End Sub
     End Class
 
@@ -121,12 +110,11 @@ Namespace DevExpress.XtraEditors
 
     Public Class LabelControl
         Inherits Label
-        Public ReadOnly Property Appearance As New AppearanceObject
+        Public ReadOnly Property Appearance As New AppearanceObject With {.Ziel = Me}
         Public Shadows Property BorderStyle As BorderStyles
 
         Public Sub New()
             AutoSize = True
-            AddHandler Appearance.Changed, Sub() SimpleButton.ApplyAppearance(Me, Appearance)
         End Sub
     End Class
 
@@ -144,16 +132,10 @@ Namespace DevExpress.XtraEditors
     Public Class ListBoxDrawItemEventArgs
         Inherits EventArgs
         Public ReadOnly Property Item As Object
-        Public ReadOnly Property Index As Integer
-        Public ReadOnly Property Bounds As Rectangle
-        Public ReadOnly Property Graphics As Graphics
         Public ReadOnly Property Appearance As AppearanceObject
 
-        Public Sub New(item As Object, index As Integer, bounds As Rectangle, g As Graphics, appearance As AppearanceObject)
+        Public Sub New(item As Object, appearance As AppearanceObject)
             Me.Item = item
-            Me.Index = index
-            Me.Bounds = bounds
-            Me.Graphics = g
             Me.Appearance = appearance
         End Sub
     End Class
@@ -172,12 +154,11 @@ Namespace DevExpress.XtraEditors
         Protected Overrides Sub OnDrawItem(e As DrawItemEventArgs)
             If e.Index < 0 OrElse e.Index >= Items.Count Then Return
             Dim a As New AppearanceObject With {.BackColor = BackColor, .ForeColor = ForeColor}
-            RaiseEvent DrawItem(Me, New ListBoxDrawItemEventArgs(Items(e.Index), e.Index, e.Bounds, e.Graphics, a))
-            Dim sel = (e.State And DrawItemState.Selected) <> 0
+            RaiseEvent DrawItem(Me, New ListBoxDrawItemEventArgs(Items(e.Index), a))
             Using b As New SolidBrush(a.BackColor)
                 e.Graphics.FillRectangle(b, e.Bounds)
             End Using
-            If sel Then
+            If (e.State And DrawItemState.Selected) <> 0 Then
                 Using p As New Pen(SystemColors.Highlight, 2)
                     e.Graphics.DrawRectangle(p, e.Bounds.X + 1, e.Bounds.Y + 1, e.Bounds.Width - 3, e.Bounds.Height - 3)
                 End Using
@@ -208,7 +189,7 @@ Namespace DevExpress.XtraEditors
             End Get
         End Property
 
-        Friend ReadOnly Property BaseItems As ObjectCollection
+        Friend ReadOnly Property Einträge As ObjectCollection
             Get
                 Return MyBase.Items
             End Get
@@ -220,40 +201,38 @@ Namespace DevExpress.XtraEditors
             End Get
         End Property
 
-        Friend Sub OnItemStateChanged(item As CheckedListBoxItem)
+        Friend Sub ZustandGeändert()
             Invalidate()
-            RaiseEvent ItemCheck(Me, New DevExpress.XtraEditors.Controls.ItemCheckEventArgs(MyBase.Items.IndexOf(item), item.CheckState))
+            RaiseEvent ItemCheck(Me, New DevExpress.XtraEditors.Controls.ItemCheckEventArgs)
         End Sub
 
-        Private Sub ToggleByUser(index As Integer)
+        Private Sub Umschalten(index As Integer)
             If index < 0 OrElse index >= MyBase.Items.Count Then Return
-            Dim it = _items(index)
-            Dim nv = If(it.CheckState = CheckState.Checked, CheckState.Unchecked, CheckState.Checked)
-            Dim a As New ItemCheckingEventArgs(index, nv, it.CheckState)
+            Dim a As New ItemCheckingEventArgs
             RaiseEvent ItemChecking(Me, a)
-            If Not a.Cancel Then it.CheckState = nv
+            If Not a.Cancel Then _items(index).CheckState = If(_items(index).CheckState = CheckState.Checked, CheckState.Unchecked, CheckState.Checked)
         End Sub
 
         Protected Overrides Sub OnMouseClick(e As MouseEventArgs)
             MyBase.OnMouseClick(e)
             Dim i = IndexFromPoint(e.Location)
-            If i >= 0 AndAlso e.X < ItemHeight + 2 Then ToggleByUser(i)
+            If i >= 0 AndAlso e.X < ItemHeight + 2 Then Umschalten(i)
         End Sub
 
         Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
             MyBase.OnKeyDown(e)
-            If e.KeyCode = Keys.Space Then ToggleByUser(SelectedIndex)
+            If e.KeyCode = Keys.Space Then Umschalten(SelectedIndex)
         End Sub
 
         Protected Overrides Sub OnDrawItem(e As DrawItemEventArgs)
             If e.Index < 0 OrElse e.Index >= MyBase.Items.Count Then Return
             e.DrawBackground()
-            Dim it = _items(e.Index)
-            Dim box As New Rectangle(e.Bounds.X + 2, e.Bounds.Y + 2, e.Bounds.Height - 4, e.Bounds.Height - 4)
-            ControlPaint.DrawCheckBox(e.Graphics, box, If(it.CheckState = CheckState.Checked, ButtonState.Checked, ButtonState.Normal))
-            Dim sel = (e.State And DrawItemState.Selected) <> 0
-            TextRenderer.DrawText(e.Graphics, it.ToString(), Font, New Rectangle(box.Right + 4, e.Bounds.Y, e.Bounds.Width - box.Right - 4, e.Bounds.Height),
-                                  If(sel, SystemColors.HighlightText, ForeColor), TextFormatFlags.VerticalCenter Or TextFormatFlags.Left)
+            Dim eintrag = _items(e.Index)
+            Dim kästchen As New Rectangle(e.Bounds.X + 2, e.Bounds.Y + 2, e.Bounds.Height - 4, e.Bounds.Height - 4)
+            ControlPaint.DrawCheckBox(e.Graphics, kästchen, If(eintrag.CheckState = CheckState.Checked, ButtonState.Checked, ButtonState.Normal))
+            Dim gewählt = (e.State And DrawItemState.Selected) <> 0
+            TextRenderer.DrawText(e.Graphics, eintrag.ToString(), Font, New Rectangle(kästchen.Right + 4, e.Bounds.Y, e.Bounds.Width - kästchen.Right - 4, e.Bounds.Height),
+                                  If(gewählt, SystemColors.HighlightText, ForeColor), TextFormatFlags.VerticalCenter Or TextFormatFlags.Left)
         End Sub
     End Class
 

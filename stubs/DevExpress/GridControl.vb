@@ -14,9 +14,7 @@ Namespace DevExpress.XtraGrid
     End Class
 
     Public Class GridGroupSummaryItem
-        Public Property SummaryType As DevExpress.Data.SummaryItemType
-        Public Property FieldName As String = ""
-        Public Property DisplayFormat As String = ""
+        Inherits GridColumnSummaryItem
         Public Property ShowInGroupColumnFooter As GridColumn
     End Class
 
@@ -31,7 +29,7 @@ Namespace DevExpress.XtraGrid
         Private ReadOnly _suchbox As New TextBox With {.Location = New Point(60, 4), .Width = 220}
         Private ReadOnly _gruppenfeld As New Label With {.Dock = DockStyle.Top, .Height = 24, .Visible = False, .TextAlign = ContentAlignment.MiddleLeft, .BackColor = SystemColors.ControlLight}
         Private ReadOnly _fuß As New Label With {.Dock = DockStyle.Bottom, .Height = 22, .Visible = False, .TextAlign = ContentAlignment.MiddleLeft, .BackColor = SystemColors.ControlLight}
-        Private _ds As Object, _sync, _nachholen As Boolean, _gruppenSchrift As Font
+        Private _ds As Object, _sperre, _nachholen As Boolean, _gruppenSchrift As Font
         Friend View As BaseView
 
         Public ReadOnly Property ViewCollection As New List(Of BaseView)
@@ -53,7 +51,7 @@ Namespace DevExpress.XtraGrid
             AddHandler Liste.SelectionChanged, AddressOf Liste_SelectionChanged
             AddHandler Liste.DoubleClick, Sub(s, e) If Ansicht IsNot Nothing Then Ansicht.AufDoppelklick(e)
             AddHandler Liste.MouseUp, Sub(s, e) If Ansicht IsNot Nothing Then Ansicht.AufMausLos(e)
-            AddHandler Liste.ColumnWidthChanged, Sub(s, e) If Not _sync Then CType(e.Column.Tag, GridColumn).Width = e.Column.Width
+            AddHandler Liste.ColumnWidthChanged, Sub(s, e) If Not _sperre Then CType(e.Column.Tag, GridColumn).Width = e.Column.Width
             AddHandler Liste.ColumnDisplayIndexChanged, AddressOf Liste_ColumnDisplayIndexChanged
         End Sub
 
@@ -97,8 +95,8 @@ Namespace DevExpress.XtraGrid
         ' Brings the table in line with the view: columns, row count, focus, selection, panels.
         Friend Sub Anzeigen()
             Dim v = Ansicht
-            If v Is Nothing OrElse _sync Then Return
-            _sync = True
+            If v Is Nothing OrElse _sperre Then Return
+            _sperre = True
             Try
                 Dim spalten = v.VisibleColumns
                 If Not Liste.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) c.Tag).SequenceEqual(spalten) Then
@@ -126,7 +124,7 @@ Namespace DevExpress.XtraGrid
                 _gruppenfeld.Text = If(v.Gruppen.Count = 0, "Zum Gruppieren eine Spalte wählen", "Gruppiert nach: " & String.Join(", ", v.Gruppen.Select(Function(c) c.Caption)))
                 FußZeigen()
             Finally
-                _sync = False
+                _sperre = False
             End Try
             AuswahlSetzen()
         End Sub
@@ -155,7 +153,7 @@ Namespace DevExpress.XtraGrid
 
         Private Sub AuswahlSetzen()
             Dim v = Ansicht, i As Integer
-            _sync = True
+            _sperre = True
             _nachholen = False
             Try
                 If Liste.ColumnCount > 0 AndAlso v.ZeileVonHandle(v.FocusedRowHandle, i) AndAlso i < Liste.RowCount Then Liste.CurrentCell = Liste(0, i)
@@ -166,21 +164,21 @@ Namespace DevExpress.XtraGrid
             Catch ex As InvalidOperationException
             Catch ex As ArgumentOutOfRangeException
             Finally
-                _sync = False
+                _sperre = False
             End Try
         End Sub
 
-        Friend Sub BestFit()
+        Friend Sub BreitenAnpassen()
             FußZeigen()
             If Liste.ColumnCount = 0 Then Return
-            _sync = True
+            _sperre = True
             Liste.AutoResizeColumns(If(Liste.RowCount > 500, DataGridViewAutoSizeColumnsMode.DisplayedCells, DataGridViewAutoSizeColumnsMode.AllCells))
             For Each d As DataGridViewColumn In Liste.Columns
                 d.Width = Math.Min(Math.Max(d.Width, 40), 400)
                 CType(d.Tag, GridColumn).Width = d.Width
             Next
             GruppenBreite()
-            _sync = False
+            _sperre = False
             Liste.Invalidate()
         End Sub
 
@@ -213,7 +211,7 @@ Namespace DevExpress.XtraGrid
         End Sub
 
         Private Sub Liste_SelectionChanged(sender As Object, e As EventArgs)
-            If _sync OrElse _nachholen OrElse Ansicht Is Nothing Then Return
+            If _sperre OrElse _nachholen OrElse Ansicht Is Nothing Then Return
             If Not Liste.Focused AndAlso Control.MouseButtons = MouseButtons.None Then
                 ' The table moved its current row by itself (e.g. when shown): the view's focus stays.
                 If IsHandleCreated Then BeginInvoke(New MethodInvoker(AddressOf AuswahlSetzen))
@@ -223,7 +221,7 @@ Namespace DevExpress.XtraGrid
         End Sub
 
         Private Sub Liste_ColumnDisplayIndexChanged(sender As Object, e As DataGridViewColumnEventArgs)
-            If _sync Then Return
+            If _sperre Then Return
             For Each d As DataGridViewColumn In Liste.Columns
                 CType(d.Tag, GridColumn).IndexSetzen(d.DisplayIndex)
             Next
@@ -246,8 +244,12 @@ Namespace DevExpress.XtraGrid
         End Sub
 
         Public Sub ExportToText(path As String)
-            File.WriteAllLines(path, Ausgabe().Select(Function(z) String.Join(vbTab, z.Select(Function(t) t.Replace(vbCrLf, " ").Replace(vbLf, " ").Replace(vbTab, " ")))), System.Text.Encoding.UTF8)
+            File.WriteAllLines(path, Ausgabe().Select(Function(z) String.Join(vbTab, z.Select(AddressOf Einzeilig))), System.Text.Encoding.UTF8)
         End Sub
+
+        Private Shared Function Einzeilig(t As String) As String
+            Return t.Replace(vbCrLf, " ").Replace(vbLf, " ").Replace(vbTab, " ")
+        End Function
 
         Public Sub ExportToHtml(path As String)
             Dim sb As New System.Text.StringBuilder("<!DOCTYPE html><html><head><meta charset=""utf-8""></head><body><table border=""1"" cellspacing=""0"" cellpadding=""3"">" & vbCrLf)
@@ -307,7 +309,7 @@ Namespace DevExpress.XtraGrid
             Dim breite = seite.PageSize.Width - 60, x As Double = 30
             For j = 0 To werte.Length - 1
                 Dim w = breite * längen(j) / gesamt
-                Dim t = werte(j).Replace(vbCrLf, " ").Replace(vbLf, " ").Replace(vbTab, " ")
+                Dim t = Einzeilig(werte(j))
                 Dim passt = CInt(Math.Max(1, w / (größe * 0.55) - 1))
                 If t.Length > passt Then t = t.Substring(0, passt)
                 seite.AddText(t, größe, New UglyToad.PdfPig.Core.PdfPoint(x, y), schrift)

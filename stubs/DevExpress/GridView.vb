@@ -202,9 +202,7 @@ Namespace DevExpress.XtraGrid.Views.Grid
         End Function
 
         Public Function GetRowCellValue(rowHandle As Integer, fieldName As String) As Object
-            Dim r = DatenZeile(rowHandle)
-            If r Is Nothing OrElse Not r.Table.Columns.Contains(fieldName) Then Return Nothing
-            Return r(fieldName)
+            Return Wert(DatenZeile(rowHandle), fieldName)
         End Function
 
         Public Function GetRowCellDisplayText(rowHandle As Integer, column As GridColumn) As String
@@ -234,7 +232,7 @@ Namespace DevExpress.XtraGrid.Views.Grid
         End Sub
 
         Public Sub BestFitColumns()
-            If Grid IsNot Nothing Then Grid.BestFit()
+            If Grid IsNot Nothing Then Grid.BreitenAnpassen()
         End Sub
 
         Public Sub ShowFindPanel()
@@ -397,20 +395,20 @@ Namespace DevExpress.XtraGrid.Views.Grid
                 Dim vergleicher = Comparer(Of Object).Create(AddressOf Vergleichen)
                 Dim reihen As IEnumerable(Of DataRow) = t.Rows.Cast(Of DataRow)().Where(Function(r) r.RowState <> DataRowState.Deleted AndAlso Passt(r)).ToList()
                 If Gruppen.Count > 0 Then
-                    Dim o = reihen.OrderBy(Function(r) Wert(r, Gruppen(0)), vergleicher)
+                    Dim o = reihen.OrderBy(Function(r) Wert(r, Gruppen(0).FieldName), vergleicher)
                     For Each g In Gruppen.Skip(1)
-                        o = o.ThenBy(Function(r) Wert(r, g), vergleicher)
+                        o = o.ThenBy(Function(r) Wert(r, g.FieldName), vergleicher)
                     Next
                     reihen = o
                 End If
                 Dim offen(Gruppen.Count - 1) As GridGruppe
                 For Each r In reihen
                     Dim ab = 0
-                    While ab < Gruppen.Count AndAlso offen(ab) IsNot Nothing AndAlso Vergleichen(offen(ab).Wert, Wert(r, Gruppen(ab))) = 0
+                    While ab < Gruppen.Count AndAlso offen(ab) IsNot Nothing AndAlso Vergleichen(offen(ab).Wert, Wert(r, Gruppen(ab).FieldName)) = 0
                         ab += 1
                     End While
                     For ebene = ab To Gruppen.Count - 1
-                        offen(ebene) = New GridGruppe With {.Ebene = ebene, .Spalte = Gruppen(ebene), .Wert = Wert(r, Gruppen(ebene)), .Start = _daten.Count}
+                        offen(ebene) = New GridGruppe With {.Ebene = ebene, .Spalte = Gruppen(ebene), .Wert = Wert(r, Gruppen(ebene).FieldName), .Start = _daten.Count}
                         _zeileVon(-1 - _gruppen.Count) = Zeilen.Count
                         Zeilen.Add(-1 - _gruppen.Count)
                         _gruppen.Add(offen(ebene))
@@ -456,12 +454,12 @@ Namespace DevExpress.XtraGrid.Views.Grid
             Return Columns.All(Function(c) c.FilterText = "" OrElse Text(r, c).IndexOf(c.FilterText, StringComparison.CurrentCultureIgnoreCase) >= 0)
         End Function
 
-        Private Shared Function Wert(r As DataRow, c As GridColumn) As Object
-            Return If(r IsNot Nothing AndAlso r.Table.Columns.Contains(c.FieldName), r(c.FieldName), Nothing)
+        Private Shared Function Wert(r As DataRow, feld As String) As Object
+            Return If(r IsNot Nothing AndAlso r.Table.Columns.Contains(feld), r(feld), Nothing)
         End Function
 
         Private Shared Function Text(r As DataRow, c As GridColumn) As String
-            Dim v = Wert(r, c)
+            Dim v = Wert(r, c.FieldName)
             If TypeOf v Is Date AndAlso c.DisplayFormat.FormatString = "" Then Return CDate(v).ToShortDateString()
             Return c.DisplayFormat.GetDisplayText(v)
         End Function

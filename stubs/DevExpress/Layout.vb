@@ -64,17 +64,17 @@ Namespace DevExpress.XtraLayout
 
     Public Class LayoutControlGroup
         Inherits BaseLayoutItem
-        Friend Owner As LayoutControl
+        Friend Besitzer As LayoutControl
         Public ReadOnly Property Items As New LayoutItemCollection
         Public Property EnableIndentsWithoutBorders As DefaultBoolean = DefaultBoolean.Default
         Public Property GroupBordersVisible As Boolean = True
 
         Public Sub BeginUpdate()
-            If Owner IsNot Nothing Then Owner.SuspendLayout()
+            If Besitzer IsNot Nothing Then Besitzer.SuspendLayout()
         End Sub
 
         Public Sub EndUpdate()
-            If Owner IsNot Nothing Then Owner.ResumeLayout() : Owner.Invalidate()
+            If Besitzer IsNot Nothing Then Besitzer.ResumeLayout() : Besitzer.Invalidate()
         End Sub
 
         ' Places the item's control below the controls of the items before it, over the full width.
@@ -111,7 +111,7 @@ Namespace DevExpress.XtraLayout
             End Get
             Set(value As LayoutControlGroup)
                 _root = value
-                If value IsNot Nothing Then value.Owner = Me
+                If value IsNot Nothing Then value.Besitzer = Me
             End Set
         End Property
 

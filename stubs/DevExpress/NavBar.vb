@@ -7,48 +7,46 @@ Namespace DevExpress.XtraNavBar
 
     Public Class NavBarLinkEventArgs
         Inherits EventArgs
-        Public Property Link As Object
     End Class
 
     Public Class NavBarCalcGroupClientHeightEventArgs
         Inherits EventArgs
-        Public Property Group As NavBarGroup
         Public Property Height As Integer
     End Class
 
     Public Class NavBarControl
         Inherits Panel
-        Public ReadOnly Property Groups As New NotifyingList(Of NavBarGroup)
+        Public ReadOnly Property Groups As New MeldendeListe(Of NavBarGroup)
 
         Public Sub New()
             AutoScroll = True
-            Groups.Added = Sub(g)
-                               g.Owner = Me
-                               Controls.Add(g.Header)
-                               If g.ControlContainer IsNot Nothing AndAlso g.ControlContainer.Parent Is Nothing Then Controls.Add(g.ControlContainer)
-                           End Sub
-            Groups.Changed = AddressOf PerformLayout
+            Groups.Hinzugefügt = Sub(g)
+                                     g.Besitzer = Me
+                                     Controls.Add(g.Kopf)
+                                     If g.ControlContainer IsNot Nothing AndAlso g.ControlContainer.Parent Is Nothing Then Controls.Add(g.ControlContainer)
+                                 End Sub
+            Groups.Geändert = AddressOf PerformLayout
         End Sub
 
         Protected Overrides Sub OnLayout(e As LayoutEventArgs)
             MyBase.OnLayout(e)
-            Dim total = Groups.Sum(Function(g) 26 + If(g.Expanded AndAlso g.ControlContainer IsNot Nothing, g.ClientHeight(), 0))
-            Dim w = ClientSize.Width - If(total > ClientSize.Height AndAlso Not VerticalScroll.Visible, SystemInformation.VerticalScrollBarWidth, 0)
+            Dim gesamt = Groups.Sum(Function(g) 26 + If(g.Expanded AndAlso g.ControlContainer IsNot Nothing, g.Innenhöhe(), 0))
+            Dim w = ClientSize.Width - If(gesamt > ClientSize.Height AndAlso Not VerticalScroll.Visible, SystemInformation.VerticalScrollBarWidth, 0)
             Dim y = AutoScrollPosition.Y
-            Dim shown As New List(Of Control)
+            Dim offen As New List(Of Control)
             For Each g In Groups
-                g.Header.Text = If(g.Expanded, "– ", "+ ") & g.Caption
-                g.Header.SetBounds(0, y, w, 26)
+                g.Kopf.Text = If(g.Expanded, "– ", "+ ") & g.Caption
+                g.Kopf.SetBounds(0, y, w, 26)
                 y += 26
                 Dim c = g.ControlContainer
                 If c IsNot Nothing AndAlso g.Expanded Then
-                    c.SetBounds(0, y, w, g.ClientHeight())
+                    c.SetBounds(0, y, w, g.Innenhöhe())
                     y += c.Height
-                    shown.Add(c)
+                    offen.Add(c)
                 End If
             Next
             For Each c In Controls.OfType(Of NavBarGroupControlContainer)()
-                c.Visible = shown.Contains(c)
+                c.Visible = offen.Contains(c)
             Next
             AutoScrollMinSize = New Size(0, y - AutoScrollPosition.Y)
         End Sub
@@ -60,31 +58,31 @@ Namespace DevExpress.XtraNavBar
         Public Event CalcGroupClientHeight As EventHandler(Of NavBarCalcGroupClientHeightEventArgs)
         Public Property Name As String = ""
         Public Property GroupClientHeight As Integer
-        Friend Owner As NavBarControl
-        Friend ReadOnly Header As New Button With {.FlatStyle = FlatStyle.Flat, .TextAlign = ContentAlignment.MiddleLeft, .BackColor = SystemColors.ControlDark}
+        Friend Besitzer As NavBarControl
+        Friend ReadOnly Kopf As New Button With {.FlatStyle = FlatStyle.Flat, .TextAlign = ContentAlignment.MiddleLeft, .BackColor = SystemColors.ControlDark}
         Private _caption As String = ""
         Private _expanded As Boolean
         Private _container As NavBarGroupControlContainer
 
         Public Sub New()
-            AddHandler Header.Click, Sub()
-                                         Expanded = Not Expanded
-                                         If Expanded Then
-                                             Dim a As New NavBarCalcGroupClientHeightEventArgs With {.Group = Me, .Height = ClientHeight()}
-                                             RaiseEvent CalcGroupClientHeight(Me, a)
-                                             If a.Height > 0 Then GroupClientHeight = a.Height
-                                             Relayout()
-                                         End If
-                                     End Sub
+            AddHandler Kopf.Click, Sub()
+                                       Expanded = Not Expanded
+                                       If Expanded Then
+                                           Dim a As New NavBarCalcGroupClientHeightEventArgs With {.Height = Innenhöhe()}
+                                           RaiseEvent CalcGroupClientHeight(Me, a)
+                                           If a.Height > 0 Then GroupClientHeight = a.Height
+                                           NeuAnordnen()
+                                       End If
+                                   End Sub
         End Sub
 
-        Private Sub Relayout()
-            If Owner Is Nothing Then Return
-            If _container IsNot Nothing AndAlso _container.Parent Is Nothing Then Owner.Controls.Add(_container)
-            Owner.PerformLayout()
+        Private Sub NeuAnordnen()
+            If Besitzer Is Nothing Then Return
+            If _container IsNot Nothing AndAlso _container.Parent Is Nothing Then Besitzer.Controls.Add(_container)
+            Besitzer.PerformLayout()
         End Sub
 
-        Friend Function ClientHeight() As Integer
+        Friend Function Innenhöhe() As Integer
             If GroupClientHeight > 0 Then Return GroupClientHeight
             If _container Is Nothing OrElse _container.Controls.Count = 0 Then Return 40
             Return _container.Controls.Cast(Of Control).Max(Function(c) c.Bottom) + 4
@@ -96,7 +94,7 @@ Namespace DevExpress.XtraNavBar
             End Get
             Set(value As String)
                 _caption = value
-                Relayout()
+                NeuAnordnen()
             End Set
         End Property
 
@@ -106,7 +104,7 @@ Namespace DevExpress.XtraNavBar
             End Get
             Set(value As Boolean)
                 _expanded = value
-                Relayout()
+                NeuAnordnen()
             End Set
         End Property
 
@@ -116,7 +114,7 @@ Namespace DevExpress.XtraNavBar
             End Get
             Set(value As NavBarGroupControlContainer)
                 _container = value
-                Relayout()
+                NeuAnordnen()
             End Set
         End Property
     End Class

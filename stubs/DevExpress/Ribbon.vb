@@ -23,25 +23,25 @@ Namespace DevExpress.XtraBars.Ribbon
     Public Class RibbonControl
         Inherits Control
         Public Event SelectedPageChanged As EventHandler
-        Public ReadOnly Property Pages As New NotifyingList(Of RibbonPage)
+        Public ReadOnly Property Pages As New MeldendeListe(Of RibbonPage)
         Public ReadOnly Property Items As New List(Of BarItem)
         Public ReadOnly Property RepositoryItems As New List(Of DevExpress.XtraEditors.Repository.RepositoryItem)
         Public Property StatusBar As RibbonStatusBar
         Private _appMenu As Object
         Private _selected As RibbonPage
-        Private ReadOnly _header As New FlowLayoutPanel With {.Dock = DockStyle.Top, .Height = 27, .WrapContents = False, .BackColor = SystemColors.ControlDark}
-        Private ReadOnly _body As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .WrapContents = False, .AutoScroll = True, .BackColor = SystemColors.ControlLightLight}
-        Private ReadOnly _appButton As New Button With {.Text = "Datei", .AutoSize = True, .FlatStyle = FlatStyle.Flat, .Visible = False, .BackColor = SystemColors.Highlight, .ForeColor = SystemColors.HighlightText}
+        Private ReadOnly _kopf As New FlowLayoutPanel With {.Dock = DockStyle.Top, .Height = 27, .WrapContents = False, .BackColor = SystemColors.ControlDark}
+        Private ReadOnly _inhalt As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .WrapContents = False, .AutoScroll = True, .BackColor = SystemColors.ControlLightLight}
+        Private ReadOnly _dateiKnopf As New Button With {.Text = "Datei", .AutoSize = True, .FlatStyle = FlatStyle.Flat, .Visible = False, .BackColor = SystemColors.Highlight, .ForeColor = SystemColors.HighlightText}
 
         Public Sub New()
             Dock = DockStyle.Top
             Height = 142
-            Controls.Add(_body)
-            Controls.Add(_header)
-            _header.Controls.Add(_appButton)
-            AddHandler _appButton.Click, AddressOf ShowApplicationMenu
-            Pages.Added = Sub(p) p.Ribbon = Me
-            Pages.Changed = AddressOf PagesChanged
+            Controls.Add(_inhalt)
+            Controls.Add(_kopf)
+            _kopf.Controls.Add(_dateiKnopf)
+            AddHandler _dateiKnopf.Click, AddressOf AnwendungsmenüZeigen
+            Pages.Hinzugefügt = Sub(p) p.Ribbon = Me
+            Pages.Geändert = AddressOf SeitenGeändert
         End Sub
 
         Public Property ApplicationButtonDropDownControl As Object
@@ -50,14 +50,14 @@ Namespace DevExpress.XtraBars.Ribbon
             End Get
             Set(value As Object)
                 _appMenu = value
-                _appButton.Visible = TypeOf value Is ApplicationMenu
+                _dateiKnopf.Visible = TypeOf value Is ApplicationMenu
             End Set
         End Property
 
-        Private Sub ShowApplicationMenu(sender As Object, e As EventArgs)
+        Private Sub AnwendungsmenüZeigen(sender As Object, e As EventArgs)
             Dim m As New ContextMenuStrip
-            m.Items.AddRange(CType(_appMenu, ApplicationMenu).ItemLinks.MenuItems())
-            m.Show(_appButton, New Point(0, _appButton.Height))
+            m.Items.AddRange(CType(_appMenu, ApplicationMenu).ItemLinks.Menüeinträge())
+            m.Show(_dateiKnopf, New Point(0, _dateiKnopf.Height))
         End Sub
 
         ' Changing the page from code raises SelectedPageChanged as a click on its tab does.
@@ -68,66 +68,66 @@ Namespace DevExpress.XtraBars.Ribbon
             Set(value As RibbonPage)
                 If value Is _selected Then Return
                 _selected = value
-                PagesChanged()
+                SeitenGeändert()
                 RaiseEvent SelectedPageChanged(Me, EventArgs.Empty)
             End Set
         End Property
 
         ' Rebuilds the tab strip and shows the groups of the selected page. The first page is
         ' selected silently; a hidden selected page gives way to the first visible one.
-        Friend Sub PagesChanged()
-            Dim visible = Pages.Where(Function(p) p.Visible).ToList()
+        Friend Sub SeitenGeändert()
+            Dim sichtbar = Pages.Where(Function(p) p.Visible).ToList()
             If _selected Is Nothing OrElse Not Pages.Contains(_selected) Then
-                _selected = visible.FirstOrDefault()
-            ElseIf Not _selected.Visible AndAlso visible.Count > 0 Then
-                SelectedPage = visible(0)
+                _selected = sichtbar.FirstOrDefault()
+            ElseIf Not _selected.Visible AndAlso sichtbar.Count > 0 Then
+                SelectedPage = sichtbar(0)
                 Return
             End If
-            _header.SuspendLayout()
-            While _header.Controls.Count > 1
-                _header.Controls.RemoveAt(1)
+            _kopf.SuspendLayout()
+            While _kopf.Controls.Count > 1
+                _kopf.Controls.RemoveAt(1)
             End While
-            For Each p In visible
-                Dim t = p.Tab
+            For Each p In sichtbar
+                Dim t = p.Reiter
                 t.Text = p.Text
                 t.BackColor = If(p Is _selected, SystemColors.ControlLightLight, SystemColors.Control)
                 t.Font = New Font(Font, If(p Is _selected, FontStyle.Bold, FontStyle.Regular))
-                _header.Controls.Add(t)
+                _kopf.Controls.Add(t)
             Next
-            _header.ResumeLayout()
-            ShowGroups()
+            _kopf.ResumeLayout()
+            GruppenZeigen()
         End Sub
 
         Protected Overrides Sub OnHandleCreated(e As EventArgs)
             MyBase.OnHandleCreated(e)
-            PagesChanged()
+            SeitenGeändert()
         End Sub
 
-        Friend Sub ShowGroups()
-            _body.SuspendLayout()
-            _body.Controls.Clear()
+        Friend Sub GruppenZeigen()
+            _inhalt.SuspendLayout()
+            _inhalt.Controls.Clear()
             If _selected IsNot Nothing Then
                 For Each g In _selected.Groups
-                    _body.Controls.Add(g.Panel)
-                    g.Panel.PerformLayout()
+                    _inhalt.Controls.Add(g.Rahmen)
+                    g.Rahmen.PerformLayout()
                 Next
             End If
-            _body.ResumeLayout()
+            _inhalt.ResumeLayout()
         End Sub
     End Class
 
     Public Class RibbonPage
         Inherits System.ComponentModel.Component
         Public Property Name As String = ""
-        Public ReadOnly Property Groups As New NotifyingList(Of RibbonPageGroup)
+        Public ReadOnly Property Groups As New MeldendeListe(Of RibbonPageGroup)
         Friend Ribbon As RibbonControl
         Private _text As String = ""
         Private _visible As Boolean = True
-        Private _tab As Button
+        Private _reiter As Button
 
         Public Sub New()
-            Groups.Added = Sub(g) g.Page = Me
-            Groups.Changed = Sub() If Ribbon IsNot Nothing AndAlso Ribbon.SelectedPage Is Me Then Ribbon.ShowGroups()
+            Groups.Hinzugefügt = Sub(g) g.Page = Me
+            Groups.Geändert = Sub() If Ribbon IsNot Nothing AndAlso Ribbon.SelectedPage Is Me Then Ribbon.GruppenZeigen()
         End Sub
 
         Public Property Text As String
@@ -136,7 +136,7 @@ Namespace DevExpress.XtraBars.Ribbon
             End Get
             Set(value As String)
                 _text = value
-                If Ribbon IsNot Nothing Then Ribbon.PagesChanged()
+                If Ribbon IsNot Nothing Then Ribbon.SeitenGeändert()
             End Set
         End Property
 
@@ -147,18 +147,18 @@ Namespace DevExpress.XtraBars.Ribbon
             Set(value As Boolean)
                 If _visible = value Then Return
                 _visible = value
-                If Ribbon IsNot Nothing Then Ribbon.PagesChanged()
+                If Ribbon IsNot Nothing Then Ribbon.SeitenGeändert()
             End Set
         End Property
 
-        Friend ReadOnly Property Tab As Button
+        Friend ReadOnly Property Reiter As Button
             Get
-                If _tab Is Nothing Then
-                    _tab = New Button With {.AutoSize = True, .FlatStyle = FlatStyle.Flat, .Margin = New Padding(1, 3, 1, 0)}
-                    _tab.FlatAppearance.BorderSize = 0
-                    AddHandler _tab.Click, Sub() If Ribbon IsNot Nothing Then Ribbon.SelectedPage = Me
+                If _reiter Is Nothing Then
+                    _reiter = New Button With {.AutoSize = True, .FlatStyle = FlatStyle.Flat, .Margin = New Padding(1, 3, 1, 0)}
+                    _reiter.FlatAppearance.BorderSize = 0
+                    AddHandler _reiter.Click, Sub() If Ribbon IsNot Nothing Then Ribbon.SelectedPage = Me
                 End If
-                Return _tab
+                Return _reiter
             End Get
         End Property
     End Class
@@ -170,10 +170,10 @@ Namespace DevExpress.XtraBars.Ribbon
         Public ReadOnly Property ItemLinks As New BarItemLinkCollection
         Friend Page As RibbonPage
         Private _text As String = ""
-        Private _panel As GroupBox
+        Private _rahmen As GroupBox
 
         Public Sub New()
-            ItemLinks.Changed = AddressOf FillPanel
+            ItemLinks.Geändert = AddressOf RahmenFüllen
         End Sub
 
         Public Property Text As String
@@ -182,45 +182,43 @@ Namespace DevExpress.XtraBars.Ribbon
             End Get
             Set(value As String)
                 _text = value
-                If _panel IsNot Nothing Then _panel.Text = value
+                If _rahmen IsNot Nothing Then _rahmen.Text = value
             End Set
         End Property
 
-        Friend ReadOnly Property Panel As GroupBox
+        Friend ReadOnly Property Rahmen As GroupBox
             Get
-                If _panel Is Nothing Then
-                    _panel = New GroupBox With {.Text = _text, .Height = 94, .Margin = New Padding(2, 1, 2, 1)}
-                    AddHandler _panel.Layout, AddressOf ArrangeItems
-                    FillPanel()
+                If _rahmen Is Nothing Then
+                    _rahmen = New GroupBox With {.Text = _text, .Height = 94, .Margin = New Padding(2, 1, 2, 1)}
+                    AddHandler _rahmen.Layout, AddressOf Anordnen
+                    RahmenFüllen()
                 End If
-                Return _panel
+                Return _rahmen
             End Get
         End Property
 
-        Private Sub FillPanel()
-            If _panel Is Nothing Then Return
-            _panel.SuspendLayout()
-            _panel.Controls.Clear()
-            For Each l In ItemLinks
-                _panel.Controls.Add(l.GetControl())
-            Next
-            _panel.ResumeLayout()
+        Private Sub RahmenFüllen()
+            If _rahmen Is Nothing Then Return
+            _rahmen.SuspendLayout()
+            _rahmen.Controls.Clear()
+            _rahmen.Controls.AddRange(ItemLinks.Steuerelemente())
+            _rahmen.ResumeLayout()
         End Sub
 
-        Private Sub ArrangeItems(sender As Object, e As LayoutEventArgs)
-            Dim x = 4, y = 16, col = 0
-            For Each c As Control In _panel.Controls
+        Private Sub Anordnen(sender As Object, e As LayoutEventArgs)
+            Dim x = 4, y = 16, spalte = 0
+            For Each c As Control In _rahmen.Controls
                 If Not c.Visible Then Continue For
                 Dim s = c.GetPreferredSize(Size.Empty)
-                If y > 16 AndAlso y + s.Height > _panel.Height - 4 Then
-                    x += col + 4 : y = 16 : col = 0
+                If y > 16 AndAlso y + s.Height > _rahmen.Height - 4 Then
+                    x += spalte + 4 : y = 16 : spalte = 0
                 End If
                 c.SetBounds(x, y, s.Width, s.Height)
                 y += s.Height + 1
-                col = Math.Max(col, s.Width)
+                spalte = Math.Max(spalte, s.Width)
             Next
-            Dim w = Math.Max(x + col + 6, TextRenderer.MeasureText(_text, _panel.Font).Width + 16)
-            If _panel.Width <> w Then _panel.Width = w
+            Dim w = Math.Max(x + spalte + 6, TextRenderer.MeasureText(_text, _rahmen.Font).Width + 16)
+            If _rahmen.Width <> w Then _rahmen.Width = w
         End Sub
     End Class
 
@@ -228,19 +226,17 @@ Namespace DevExpress.XtraBars.Ribbon
         Inherits Control
         Public Property Ribbon As RibbonControl
         Public ReadOnly Property ItemLinks As New BarItemLinkCollection
-        Private ReadOnly _flow As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .WrapContents = False}
+        Private ReadOnly _leiste As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .WrapContents = False}
 
         Public Sub New()
             Dock = DockStyle.Bottom
             Height = 27
             BackColor = SystemColors.ControlLight
-            Controls.Add(_flow)
-            ItemLinks.Changed = Sub()
-                                    _flow.Controls.Clear()
-                                    For Each l In ItemLinks
-                                        _flow.Controls.Add(l.GetControl())
-                                    Next
-                                End Sub
+            Controls.Add(_leiste)
+            ItemLinks.Geändert = Sub()
+                                     _leiste.Controls.Clear()
+                                     _leiste.Controls.AddRange(ItemLinks.Steuerelemente())
+                                 End Sub
         End Sub
     End Class
 
@@ -249,10 +245,6 @@ Namespace DevExpress.XtraBars.Ribbon
         Public Property Name As String = ""
         Public Property Ribbon As RibbonControl
         Public ReadOnly Property ItemLinks As New BarItemLinkCollection
-
-        Public Sub AddItem(item As BarItem)
-            ItemLinks.Add(item)
-        End Sub
     End Class
 
 End Namespace

@@ -1,7 +1,6 @@
 ' Stand-in for the DevExpress splash screen and wait form (DevExpress.XtraSplashScreen,
 ' DevExpress.XtraWaitForm), built on System.Windows.Forms. The manager shows one such form at a
 ' time, non-modal, on the calling (UI) thread.
-Imports DevExpress.Utils
 Imports DevExpress.XtraEditors
 
 Namespace DevExpress.XtraSplashScreen
@@ -51,8 +50,8 @@ Namespace DevExpress.XtraSplashScreen
     End Class
 
     Public Class SplashScreenManager
-        Private Shared _form As Form
-        Private Shared _lastPaint As Integer
+        Private Shared _formular As Form
+        Private Shared _gezeichnet As Integer
         Private Shared ReadOnly _default As New SplashScreenManager
 
         Public Shared ReadOnly Property [Default] As SplashScreenManager
@@ -66,19 +65,19 @@ Namespace DevExpress.XtraSplashScreen
         End Sub
 
         Public Shared Sub ShowForm(parent As Form, type As Type, useFadeIn As Boolean, useFadeOut As Boolean, throwExceptionIfAlreadyOpened As Boolean)
-            If _form IsNot Nothing AndAlso Not _form.IsDisposed Then
+            If _formular IsNot Nothing AndAlso Not _formular.IsDisposed Then
                 If throwExceptionIfAlreadyOpened Then Throw New InvalidOperationException("Es ist bereits ein Formular geöffnet.")
                 Return
             End If
-            _form = CType(Activator.CreateInstance(type), Form)
-            _form.ShowInTaskbar = False
+            _formular = CType(Activator.CreateInstance(type), Form)
+            _formular.ShowInTaskbar = False
             If parent IsNot Nothing AndAlso parent.Visible Then
-                _form.StartPosition = FormStartPosition.Manual
-                _form.Location = New Point(parent.Left + (parent.Width - _form.Width) \ 2, parent.Top + (parent.Height - _form.Height) \ 2)
-                _form.TopMost = True
+                _formular.StartPosition = FormStartPosition.Manual
+                _formular.Location = New Point(parent.Left + (parent.Width - _formular.Width) \ 2, parent.Top + (parent.Height - _formular.Height) \ 2)
+                _formular.TopMost = True
             End If
-            _form.Show()
-            _form.Refresh()
+            _formular.Show()
+            _formular.Refresh()
         End Sub
 
         Public Shared Sub CloseForm()
@@ -86,8 +85,8 @@ Namespace DevExpress.XtraSplashScreen
         End Sub
 
         Public Shared Sub CloseForm(throwExceptionIfAlreadyClosed As Boolean)
-            Dim f = _form
-            _form = Nothing
+            Dim f = _formular
+            _formular = Nothing
             If f Is Nothing OrElse f.IsDisposed Then
                 If throwExceptionIfAlreadyClosed Then Throw New InvalidOperationException("Es ist kein Formular geöffnet.")
                 Return
@@ -95,21 +94,14 @@ Namespace DevExpress.XtraSplashScreen
             f.Close()
         End Sub
 
-        Public Sub SetWaitFormCaption(caption As String)
-            Dim w = TryCast(_form, DevExpress.XtraWaitForm.WaitForm)
-            If w IsNot Nothing AndAlso Not w.IsDisposed Then w.SetCaption(caption) : Repaint(w)
-        End Sub
-
-        Public Sub SetWaitFormDescription(description As String)
-            Dim w = TryCast(_form, DevExpress.XtraWaitForm.WaitForm)
-            If w IsNot Nothing AndAlso Not w.IsDisposed Then w.SetDescription(description) : Repaint(w)
-        End Sub
-
         ' The caller keeps the UI thread busy, so the form is painted here, at most ten times a second.
-        Private Shared Sub Repaint(f As Form)
-            If Math.Abs(Environment.TickCount - _lastPaint) < 100 Then Return
-            _lastPaint = Environment.TickCount
-            f.Refresh()
+        Public Sub SetWaitFormDescription(description As String)
+            Dim w = TryCast(_formular, DevExpress.XtraWaitForm.WaitForm)
+            If w Is Nothing OrElse w.IsDisposed Then Return
+            w.SetDescription(description)
+            If Math.Abs(Environment.TickCount - _gezeichnet) < 100 Then Return
+            _gezeichnet = Environment.TickCount
+            w.Refresh()
         End Sub
     End Class
 
@@ -117,7 +109,7 @@ End Namespace
 
 Namespace DevExpress.XtraWaitForm
 
-    ' SetCaption and SetDescription fill the form's ProgressPanels; derived forms may override them.
+    ' SetDescription fills the form's ProgressPanels.
     Public Class WaitForm
         Inherits XtraForm
 
@@ -129,47 +121,30 @@ Namespace DevExpress.XtraWaitForm
             ClientSize = New Size(260, 72)
         End Sub
 
-        Public Overridable Sub SetCaption(caption As String)
-            For Each p In Panels(Me)
-                p.Caption = caption
-            Next
-        End Sub
-
         Public Overridable Sub SetDescription(description As String)
-            For Each p In Panels(Me)
+            For Each p In Fortschrittsfelder(Me)
                 p.Description = description
             Next
         End Sub
 
-        Public Overridable Sub ProcessCommand(cmd As [Enum], arg As Object)
-        End Sub
-
-        Private Shared Function Panels(c As Control) As IEnumerable(Of ProgressPanel)
-            Return c.Controls.OfType(Of ProgressPanel)().Concat(c.Controls.Cast(Of Control).SelectMany(Function(k) Panels(k)))
+        Private Shared Function Fortschrittsfelder(c As Control) As IEnumerable(Of ProgressPanel)
+            Return c.Controls.OfType(Of ProgressPanel)().Concat(c.Controls.Cast(Of Control).SelectMany(Function(k) Fortschrittsfelder(k)))
         End Function
     End Class
 
     ' A running marquee bar with a caption and a description.
     Public Class ProgressPanel
         Inherits Panel
-        Public ReadOnly Property AppearanceCaption As New AppearanceObject
-        Public ReadOnly Property AppearanceDescription As New AppearanceObject
         Private ReadOnly _caption As New Label With {.Dock = DockStyle.Top, .Height = 20, .Text = "Bitte warten",
             .Font = New Font(SystemFonts.DefaultFont, FontStyle.Bold)}
         Private ReadOnly _description As New Label With {.Dock = DockStyle.Top, .Height = 20, .Text = "Wird geladen ..."}
-        Private ReadOnly _bar As New ProgressBar With {.Dock = DockStyle.Bottom, .Height = 10, .Style = ProgressBarStyle.Marquee}
+        Private ReadOnly _balken As New ProgressBar With {.Dock = DockStyle.Bottom, .Height = 10, .Style = ProgressBarStyle.Marquee}
 
         Public Sub New()
             Padding = New Padding(8)
-            Controls.Add(_bar)
+            Controls.Add(_balken)
             Controls.Add(_description)
             Controls.Add(_caption)
-            AddHandler AppearanceCaption.Changed, Sub() ApplyFont(_caption, AppearanceCaption)
-            AddHandler AppearanceDescription.Changed, Sub() ApplyFont(_description, AppearanceDescription)
-        End Sub
-
-        Private Shared Sub ApplyFont(l As Label, a As AppearanceObject)
-            If a.Font IsNot Nothing Then l.Font = a.Font
         End Sub
 
         Public Property Caption As String
@@ -187,24 +162,6 @@ Namespace DevExpress.XtraWaitForm
             End Get
             Set(value As String)
                 _description.Text = value
-            End Set
-        End Property
-
-        Public Property ShowCaption As Boolean
-            Get
-                Return _caption.Visible
-            End Get
-            Set(value As Boolean)
-                _caption.Visible = value
-            End Set
-        End Property
-
-        Public Property ShowDescription As Boolean
-            Get
-                Return _description.Visible
-            End Get
-            Set(value As Boolean)
-                _description.Visible = value
             End Set
         End Property
     End Class

@@ -20,19 +20,19 @@ Namespace DevExpress.XtraTab
         Inherits Control
         Implements System.ComponentModel.ISupportInitialize
         Public Event SelectedPageChanged As EventHandler(Of TabPageChangedEventArgs)
-        Public ReadOnly Property TabPages As New NotifyingList(Of XtraTabPage)
+        Public ReadOnly Property TabPages As New MeldendeListe(Of XtraTabPage)
         Private _selected As XtraTabPage
         Private _showHeader As DefaultBoolean = DefaultBoolean.Default
-        Private ReadOnly _header As New FlowLayoutPanel With {.WrapContents = False, .BackColor = SystemColors.ControlDark}
+        Private ReadOnly _kopf As New FlowLayoutPanel With {.WrapContents = False, .BackColor = SystemColors.ControlDark}
 
         Public Sub New()
-            Controls.Add(_header)
-            TabPages.Added = Sub(p)
-                                 p.Owner = Me
-                                 p.Visible = False
-                                 If p.Parent IsNot Me Then Controls.Add(p)
-                             End Sub
-            TabPages.Changed = AddressOf PagesChanged
+            Controls.Add(_kopf)
+            TabPages.Hinzugefügt = Sub(p)
+                                       p.Besitzer = Me
+                                       p.Visible = False
+                                       If p.Parent IsNot Me Then Controls.Add(p)
+                                   End Sub
+            TabPages.Geändert = AddressOf SeitenGeändert
         End Sub
 
         Public Property ShowTabHeader As DefaultBoolean
@@ -51,10 +51,10 @@ Namespace DevExpress.XtraTab
             End Get
             Set(value As XtraTabPage)
                 If value Is _selected OrElse value Is Nothing Then Return
-                Dim prev = _selected
+                Dim vorher = _selected
                 _selected = value
-                PagesChanged()
-                If prev IsNot Nothing AndAlso TabPages.Contains(prev) Then RaiseEvent SelectedPageChanged(Me, New TabPageChangedEventArgs(prev, value))
+                SeitenGeändert()
+                If vorher IsNot Nothing AndAlso TabPages.Contains(vorher) Then RaiseEvent SelectedPageChanged(Me, New TabPageChangedEventArgs(vorher, value))
             End Set
         End Property
 
@@ -68,28 +68,28 @@ Namespace DevExpress.XtraTab
             End Set
         End Property
 
-        Friend Sub PagesChanged()
+        Friend Sub SeitenGeändert()
             If _selected Is Nothing Then _selected = TabPages.FirstOrDefault()
-            _header.SuspendLayout()
-            _header.Controls.Clear()
+            _kopf.SuspendLayout()
+            _kopf.Controls.Clear()
             For Each p In TabPages
                 p.Visible = p Is _selected
                 If Not p.PageVisible Then Continue For
-                Dim t = p.Tab
+                Dim t = p.Reiter
                 t.Text = p.Text
                 t.Enabled = p.PageEnabled
                 t.BackColor = If(p Is _selected, SystemColors.Window, SystemColors.Control)
-                _header.Controls.Add(t)
+                _kopf.Controls.Add(t)
             Next
-            _header.ResumeLayout()
+            _kopf.ResumeLayout()
             PerformLayout()
         End Sub
 
         Protected Overrides Sub OnLayout(e As LayoutEventArgs)
             MyBase.OnLayout(e)
             Dim h = If(_showHeader = DefaultBoolean.False, 0, 28)
-            _header.Visible = h > 0
-            _header.SetBounds(0, 0, Width, h)
+            _kopf.Visible = h > 0
+            _kopf.SetBounds(0, 0, Width, h)
             If _selected IsNot Nothing Then _selected.SetBounds(0, h, Width, Math.Max(0, Height - h))
         End Sub
 
@@ -102,10 +102,10 @@ Namespace DevExpress.XtraTab
 
     Public Class XtraTabPage
         Inherits Panel
-        Friend Owner As XtraTabControl
+        Friend Besitzer As XtraTabControl
         Private _pageVisible As Boolean = True
         Private _pageEnabled As Boolean = True
-        Private _tab As Button
+        Private _reiter As Button
 
         Public Property PageVisible As Boolean
             Get
@@ -113,7 +113,7 @@ Namespace DevExpress.XtraTab
             End Get
             Set(value As Boolean)
                 _pageVisible = value
-                If Owner IsNot Nothing Then Owner.PagesChanged()
+                If Besitzer IsNot Nothing Then Besitzer.SeitenGeändert()
             End Set
         End Property
 
@@ -124,23 +124,23 @@ Namespace DevExpress.XtraTab
             Set(value As Boolean)
                 _pageEnabled = value
                 Enabled = value
-                If Owner IsNot Nothing Then Owner.PagesChanged()
+                If Besitzer IsNot Nothing Then Besitzer.SeitenGeändert()
             End Set
         End Property
 
         Protected Overrides Sub OnTextChanged(e As EventArgs)
             MyBase.OnTextChanged(e)
-            If _tab IsNot Nothing Then _tab.Text = Text
+            If _reiter IsNot Nothing Then _reiter.Text = Text
         End Sub
 
-        Friend ReadOnly Property Tab As Button
+        Friend ReadOnly Property Reiter As Button
             Get
-                If _tab Is Nothing Then
-                    _tab = New Button With {.AutoSize = True, .FlatStyle = FlatStyle.Flat, .Margin = New Padding(1, 4, 1, 0)}
-                    _tab.FlatAppearance.BorderSize = 0
-                    AddHandler _tab.Click, Sub() If Owner IsNot Nothing Then Owner.SelectedTabPage = Me
+                If _reiter Is Nothing Then
+                    _reiter = New Button With {.AutoSize = True, .FlatStyle = FlatStyle.Flat, .Margin = New Padding(1, 4, 1, 0)}
+                    _reiter.FlatAppearance.BorderSize = 0
+                    AddHandler _reiter.Click, Sub() If Besitzer IsNot Nothing Then Besitzer.SelectedTabPage = Me
                 End If
-                Return _tab
+                Return _reiter
             End Get
         End Property
     End Class

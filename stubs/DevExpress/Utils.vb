@@ -32,12 +32,10 @@ Namespace DevExpress.Utils
     Public Class AppearanceOptions
         Public Property UseFont As Boolean
         Public Property UseBackColor As Boolean
-        Public Property UseForeColor As Boolean
-        Public Property UseTextOptions As Boolean
     End Class
 
     Public Class TextOptions
-        Friend Owner As AppearanceObject
+        Friend Besitzer As AppearanceObject
         Private _h As HorzAlignment
         Public Property HAlignment As HorzAlignment
             Get
@@ -45,20 +43,27 @@ Namespace DevExpress.Utils
             End Get
             Set(value As HorzAlignment)
                 _h = value
-                If Owner IsNot Nothing Then Owner.OnChanged()
+                If Besitzer IsNot Nothing Then Besitzer.Anwenden()
             End Set
         End Property
     End Class
 
-    ' Changed is raised on every set so that the owning control can apply the values.
+    ' Every set is applied at once to the control the object belongs to (Ziel), if any.
     Public Class AppearanceObject
         Private _back As Color = Color.Empty, _fore As Color = Color.Empty, _font As Font
         Public ReadOnly Property Options As New AppearanceOptions
-        Public ReadOnly Property TextOptions As New TextOptions With {.Owner = Me}
-        Public Event Changed As EventHandler
+        Public ReadOnly Property TextOptions As New TextOptions With {.Besitzer = Me}
+        Friend Ziel As Control
 
-        Friend Sub OnChanged()
-            RaiseEvent Changed(Me, EventArgs.Empty)
+        Friend Sub Anwenden()
+            If Ziel Is Nothing Then Return
+            If Font IsNot Nothing Then Ziel.Font = Font
+            If Not BackColor.IsEmpty Then Ziel.BackColor = BackColor
+            If Not ForeColor.IsEmpty Then Ziel.ForeColor = ForeColor
+            Dim ausrichtung = If(TextOptions.HAlignment = HorzAlignment.Near, ContentAlignment.MiddleLeft,
+                              If(TextOptions.HAlignment = HorzAlignment.Far, ContentAlignment.MiddleRight, ContentAlignment.MiddleCenter))
+            If TypeOf Ziel Is ButtonBase Then CType(Ziel, ButtonBase).TextAlign = ausrichtung
+            If TypeOf Ziel Is Label Then CType(Ziel, Label).TextAlign = ausrichtung
         End Sub
 
         Public Property BackColor As Color
@@ -67,7 +72,7 @@ Namespace DevExpress.Utils
             End Get
             Set(value As Color)
                 _back = value
-                OnChanged()
+                Anwenden()
             End Set
         End Property
 
@@ -77,7 +82,7 @@ Namespace DevExpress.Utils
             End Get
             Set(value As Color)
                 _fore = value
-                OnChanged()
+                Anwenden()
             End Set
         End Property
 
@@ -87,7 +92,7 @@ Namespace DevExpress.Utils
             End Get
             Set(value As Font)
                 _font = value
-                OnChanged()
+                Anwenden()
             End Set
         End Property
     End Class
