@@ -12,7 +12,7 @@ Namespace AccessDb
 
     Public Class JetDatenbank
         Friend Shared ReadOnly Deutsch As CultureInfo = CultureInfo.GetCultureInfo("de-DE")
-        Private Const IsoFormat As String = "yyyy-MM-dd HH:mm:ss"
+        Friend Const IsoFormat As String = "yyyy-MM-dd HH:mm:ss"
         Private Shared ReadOnly LiteralFormate As String() = {"yyyy MM dd", "yyyy MM dd HH:mm:ss", "yyyy-MM-dd", "yyyy-MM-dd HH:mm:ss", "M/d/yyyy", "M/d/yyyy H:mm:ss"}
         Private ReadOnly pfad As String
         Private verbindung As SqliteConnection
@@ -340,7 +340,7 @@ Namespace AccessDb
         Public Overrides Function Invoke(args() As Object) As Object
             Dim d As Object = JetDatenbank.DatumLesen(args(0))
             If d Is Nothing Then Return DBNull.Value
-            Return CDate(d).ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture)
+            Return CDate(d).ToString(JetDatenbank.IsoFormat, CultureInfo.InvariantCulture)
         End Function
     End Class
 

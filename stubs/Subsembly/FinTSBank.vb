@@ -5,8 +5,6 @@
 Imports System.Globalization
 Imports System.Runtime.CompilerServices
 Imports System.Text
-Imports Subsembly.FinTS.Connection
-Imports Subsembly.FinTS.Win32
 Imports Subsembly.Swift
 
 Namespace Subsembly.FinTS.Forms
@@ -29,27 +27,17 @@ Namespace Subsembly.FinTS.Forms
 
 End Namespace
 
-Namespace Subsembly.FinTS.Win32
-
-    Friend Module FinFolders
-        ' %APPDATA%\Subsembly\FinTS (under Mono ~/.config/Subsembly/FinTS), read at call time.
-        Function FinTSFolder() As String
-            Return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Subsembly", "FinTS")
-        End Function
-    End Module
-
-End Namespace
-
-Namespace Subsembly.FinTS.Connection
+Namespace Subsembly.FinTS
 
     Friend Class FinBank
         Public ReadOnly Contact As FinContact
         Public ReadOnly Folder As String
         Private ReadOnly m_Trace As New StringBuilder
 
+        ' %APPDATA%\Subsembly\FinTS\Bank\<BankCode> (under Mono ~/.config/...), read at call time.
         Public Sub New(ByVal aContact As FinContact)
             Contact = aContact
-            Folder = Path.Combine(FinTSFolder(), "Bank", If(aContact Is Nothing, "", If(aContact.BankCode, "")))
+            Folder = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Subsembly", "FinTS", "Bank", If(aContact Is Nothing, "", If(aContact.BankCode, "")))
         End Sub
 
         Public ReadOnly Property Trace As String
@@ -138,10 +126,6 @@ Namespace Subsembly.FinTS.Connection
         End Function
     End Class
 
-End Namespace
-
-Namespace Subsembly.FinTS.Segments
-
     ' The MT940 text of an HKKAZ answer for a period.
     Friend Module Mt940Period
         ' Keeps the :61: lines (with their :86:) whose entry date lies in aFrom..aTo (an empty SwiftDate
@@ -165,8 +149,9 @@ Namespace Subsembly.FinTS.Segments
                     Continue For
                 End If
                 If sLine.StartsWith(":61:") Then
-                    Dim d As Date = EntryDate(sLine.Substring(4))
-                    bKeep = (Not aFrom.HasValue OrElse d >= aFrom.ToDateTime()) AndAlso (Not aTo.HasValue OrElse d <= aTo.ToDateTime())
+                    Dim f As New SwiftField With {.Tag = "61", .Value = sLine.Substring(4)}
+                    Dim d As SwiftDate = f.ToStatementLine().EntryDate
+                    bKeep = (Not aFrom.HasValue OrElse d >= aFrom) AndAlso (Not aTo.HasValue OrElse d <= aTo)
                     If bKeep Then nMsg += 1
                 ElseIf sLine.StartsWith(":") AndAlso Not sLine.StartsWith(":86:") Then
                     bKeep = True
@@ -175,21 +160,7 @@ Namespace Subsembly.FinTS.Segments
             Next
             Return sb.ToString()
         End Function
-
-        ' :61: starts with the value date YYMMDD and an optional entry date MMDD of the year around it.
-        Private Function EntryDate(ByVal s As String) As Date
-            Dim nYear As Integer = Integer.Parse(s.Substring(0, 2), CultureInfo.InvariantCulture)
-            Dim dValue As New Date(If(nYear < 80, 2000, 1900) + nYear, Integer.Parse(s.Substring(2, 2)), Integer.Parse(s.Substring(4, 2)))
-            If s.Length < 10 OrElse Not s.Substring(6, 4).All(AddressOf Char.IsDigit) Then Return dValue
-            Dim nMonth As Integer = Integer.Parse(s.Substring(6, 2))
-            nYear = dValue.Year + If(nMonth - dValue.Month > 6, -1, If(dValue.Month - nMonth > 6, 1, 0))
-            Return New Date(nYear, nMonth, Integer.Parse(s.Substring(8, 2)))
-        End Function
     End Module
-
-End Namespace
-
-Namespace Subsembly.FinTS.Domain
 
     ' An electronic statement file of the bank folder.
     Friend Module StmtFile
@@ -210,10 +181,6 @@ Namespace Subsembly.FinTS.Domain
                 .ToDate = New SwiftDate(dTo), .StmtBuffer = New FinByteBuffer(File.ReadAllBytes(sFile))}
         End Function
     End Module
-
-End Namespace
-
-Namespace Subsembly.FinTS.Pluggable.Extensions
 
     Friend Module BankFileExtensions
         ' Text of a bank data file: UTF-8, or ISO-8859-1 when it is not valid UTF-8.

@@ -6,8 +6,6 @@
 '   </FinContact>
 Imports System.Runtime.CompilerServices
 Imports System.Xml
-Imports Subsembly.FinTS.Model
-Imports Subsembly.FinTS.Utils.Extensions
 
 Namespace Subsembly.FinTS
 
@@ -117,15 +115,14 @@ Namespace Subsembly.FinTS
 
     Public Class FinAcct
         Public Property AcctNo As String
-        Public Property CountryCode As String
         Public Property BankCode As String
         Public Property IBAN As String
         Public Property BIC As String
         Public Property HolderName As String
 
+        ' The country code (always "280", Germany, in the program) is not used.
         Public Sub New(ByVal sAcctNo As String, ByVal sCountryCode As String, ByVal sBankCode As String)
             AcctNo = sAcctNo
-            CountryCode = sCountryCode
             BankCode = sBankCode
         End Sub
 
@@ -140,10 +137,6 @@ Namespace Subsembly.FinTS
             Return String.Compare(sAcctNo1.NormAcctNo(), sAcctNo2.NormAcctNo(), StringComparison.OrdinalIgnoreCase)
         End Function
     End Class
-
-End Namespace
-
-Namespace Subsembly.FinTS.Model
 
     ' Reads and writes the contact files.
     Friend Module ContactFile
@@ -192,10 +185,6 @@ Namespace Subsembly.FinTS.Model
             doc.Save(c.FilePath)
         End Sub
     End Module
-
-End Namespace
-
-Namespace Subsembly.FinTS.Utils.Extensions
 
     Friend Module AcctNoExtensions
         ' An account number without blanks and leading zeros.

@@ -1,9 +1,7 @@
 ' Stand-in for the Subsembly FinTS DTAUS support (Subsembly.FinTS): FinDtaBuilder writes the A, C and E
 ' records of the public DTAUS layout into a FinByteBuffer, FinRemitt is one payment, FinDtaOrder submits a
-' DTAUS file to the bank, which checks it (Subsembly.FinTS.Core) and files it into Ausgang.
+' DTAUS file to the bank, which checks it (DtausCheck) and files it into Ausgang.
 Imports System.Text
-Imports Subsembly.FinTS.Connection
-Imports Subsembly.FinTS.Core
 Imports Subsembly.Swift
 
 Namespace Subsembly.FinTS
@@ -109,10 +107,6 @@ Namespace Subsembly.FinTS
             Return True
         End Function
     End Class
-
-End Namespace
-
-Namespace Subsembly.FinTS.Core
 
     Friend Module DtausCheck
         ' Nothing when the bytes are a well-formed DTAUS file of the kind and ordering account given;

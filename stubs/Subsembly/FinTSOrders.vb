@@ -3,20 +3,14 @@
 ' answered by the plain bank stand-in (FinTSBank.vb) from the bank data folder.
 Imports System.Text
 Imports System.Xml
-Imports Subsembly.FinTS.Connection
-Imports Subsembly.FinTS.Domain
-Imports Subsembly.FinTS.Pluggable.Extensions
-Imports Subsembly.FinTS.Segments
 Imports Subsembly.Sepa
 Imports Subsembly.Swift
 
 Namespace Subsembly.FinTS
 
     Public NotInheritable Class FinLicense
-        Friend Shared LicenseToken As String
-
+        ' The plain bank asks for no library licence.
         Public Shared Sub SetLicenseToken(ByVal sToken As String)
-            LicenseToken = sToken
         End Sub
     End Class
 
@@ -111,30 +105,30 @@ Namespace Subsembly.FinTS
 
     Public Class FinAcctMvmtsSpecifiedPeriod
         Inherits FinOrder
-        Friend ReadOnly m_From, m_To As SwiftDate
+        Private ReadOnly m_aFrom, m_aTo As SwiftDate
         Public Property BookedTrans As SwiftStatementReader
         Public Property NonbookedTrans As SwiftStatementReader
 
         Friend Sub New(ByVal aAcct As FinAcct, ByVal aFrom As SwiftDate, ByVal aTo As SwiftDate)
             MyBase.New(aAcct, "HKKAZ")
-            m_From = aFrom
-            m_To = aTo
+            m_aFrom = aFrom
+            m_aTo = aTo
         End Sub
 
         ' <AcctNo>.sta holds the booked, <AcctNo>.942 the pending movements.
         Friend Overrides Function Answer(ByVal aBank As FinBank) As Boolean
-            aBank.Log("Zeitraum: " & If(m_From.HasValue, m_From.ToString(), "offen") & " bis " & If(m_To.HasValue, m_To.ToString(), "offen"))
+            aBank.Log("Zeitraum: " & If(m_aFrom.HasValue, m_aFrom.ToString(), "offen") & " bis " & If(m_aTo.HasValue, m_aTo.ToString(), "offen"))
             Dim sFile As String = aBank.AcctFile(Acct, ".sta")
             If sFile Is Nothing Then
                 aBank.Log("Keine Umsätze für das Konto vorhanden.")
                 Return True
             End If
             Dim n As Integer
-            BookedTrans = New SwiftStatementReader(Mt940Period.Filter(sFile.ReadBankText(), m_From, m_To, n))
+            BookedTrans = New SwiftStatementReader(Mt940Period.Filter(sFile.ReadBankText(), m_aFrom, m_aTo, n))
             aBank.Log(n & " gebuchte Umsätze aus " & Path.GetFileName(sFile))
             sFile = aBank.AcctFile(Acct, ".942")
             If sFile IsNot Nothing Then
-                NonbookedTrans = New SwiftStatementReader(Mt940Period.Filter(sFile.ReadBankText(), m_From, m_To, n))
+                NonbookedTrans = New SwiftStatementReader(Mt940Period.Filter(sFile.ReadBankText(), m_aFrom, m_aTo, n))
                 aBank.Log(n & " vorgemerkte Umsätze aus " & Path.GetFileName(sFile))
             End If
             Return True
@@ -160,17 +154,17 @@ Namespace Subsembly.FinTS
 
     Public Class FinAcctBal
         Inherits FinOrder
-        Friend ReadOnly AllAccounts As Boolean
+        Private ReadOnly m_bAllAccounts As Boolean
         Public Property AcctBals As FinAcctBalResp()
 
         Friend Sub New(ByVal aAcct As FinAcct, ByVal bAllAccounts As Boolean)
             MyBase.New(aAcct, "HKSAL")
-            AllAccounts = bAllAccounts
+            m_bAllAccounts = bAllAccounts
         End Sub
 
         ' The current balance is the closing balance of the newest statement in <AcctNo>.sta.
         Friend Overrides Function Answer(ByVal aBank As FinBank) As Boolean
-            Dim aAccts As IEnumerable(Of FinAcct) = If(AllAccounts, aBank.Contact.UPD.Where(Function(a) a.AcctNo <> "").Select(Function(a) a.Acct), {Acct})
+            Dim aAccts As IEnumerable(Of FinAcct) = If(m_bAllAccounts, aBank.Contact.UPD.Where(Function(a) a.AcctNo <> "").Select(Function(a) a.Acct), {Acct})
             Dim aResps As New List(Of FinAcctBalResp)
             For Each aAcct As FinAcct In aAccts
                 Dim aBal As SwiftBalance = Nothing
@@ -181,7 +175,7 @@ Namespace Subsembly.FinTS
                     Next
                 End If
                 aBank.Log("Saldo " & aAcct.AcctNo & ": " & If(aBal Is Nothing, "keiner vorhanden", aBal.Date.ToString() & " " & SwiftAmt.Format(aBal.DecValue, ","c, 2) & " " & aBal.Currency))
-                If aBal IsNot Nothing OrElse Not AllAccounts Then aResps.Add(New FinAcctBalResp With {.Account = aAcct, .CurrentBal = aBal})
+                If aBal IsNot Nothing OrElse Not m_bAllAccounts Then aResps.Add(New FinAcctBalResp With {.Account = aAcct, .CurrentBal = aBal})
             Next
             AcctBals = aResps.ToArray()
             Return True
@@ -225,15 +219,15 @@ Namespace Subsembly.FinTS
 
     Public Class FinAcctStmtOrder
         Inherits FinOrder
-        Friend ReadOnly m_nFormat As FinAcctStmtFormat
-        Friend ReadOnly StmtNo, StmtYear As Integer
+        Private ReadOnly m_nFormat As FinAcctStmtFormat
+        Private ReadOnly m_nStmtNo, m_nStmtYear As Integer
         Public ReadOnly Property AcctStmts As New List(Of FinAcctStmt)
 
         Friend Sub New(ByVal aAcct As FinAcct, ByVal nFormat As FinAcctStmtFormat, ByVal nStmtNo As Integer, ByVal nStmtYear As Integer)
             MyBase.New(aAcct, "HKEKA")
             m_nFormat = nFormat
-            StmtNo = nStmtNo
-            StmtYear = nStmtYear
+            m_nStmtNo = nStmtNo
+            m_nStmtYear = nStmtYear
         End Sub
 
         ' Statement files: <AcctNo>_<Jahr>_<Nr>[_<yyyyMMdd>_<yyyyMMdd>].<pdf|mt940|iso8583>; the names
@@ -245,7 +239,7 @@ Namespace Subsembly.FinTS
             For Each sFile As String In aBank.AcctFiles(Acct, "_")
                 Dim aStmt As FinAcctStmt = StmtFile.Read(sFile)
                 If aStmt Is Nothing OrElse (m_nFormat <> FinAcctStmtFormat.Unspecified AndAlso aStmt.StmtFormat <> m_nFormat) Then Continue For
-                If If(StmtNo = 0 AndAlso StmtYear = 0, aDone.Contains(Path.GetFileName(sFile)), aStmt.StmtNo <> StmtNo OrElse aStmt.StmtYear <> StmtYear) Then Continue For
+                If If(m_nStmtNo = 0 AndAlso m_nStmtYear = 0, aDone.Contains(Path.GetFileName(sFile)), aStmt.StmtNo <> m_nStmtNo OrElse aStmt.StmtYear <> m_nStmtYear) Then Continue For
                 AcctStmts.Add(aStmt)
                 aDone.Add(Path.GetFileName(sFile))
                 aBank.Log("Kontoauszug " & aStmt.StmtNo & "/" & aStmt.StmtYear & " (" & aStmt.StmtFormat.ToString() & ", " & aStmt.FromDate.ToString() & " - " & aStmt.ToDate.ToString() & ") aus " & Path.GetFileName(sFile))

@@ -82,8 +82,21 @@ Namespace Subsembly.Sepa
         Public Property MessageIdentification As String = "M" & Guid.NewGuid().ToString("N").Substring(0, 30)
         Public Property CreationDateTime As DateTime = DateTime.Now
         Public ReadOnly Property InitiatingParty As New SepaParty
-        Public MustOverride ReadOnly Property NumberOfTransactions As Integer
-        Public MustOverride ReadOnly Property ControlSum As Decimal
+
+        ' The amounts of all transactions of all payment informations.
+        Friend MustOverride Function Amounts() As IEnumerable(Of Decimal)
+
+        Public ReadOnly Property NumberOfTransactions As Integer
+            Get
+                Return Amounts().Count()
+            End Get
+        End Property
+
+        Public ReadOnly Property ControlSum As Decimal
+            Get
+                Return Amounts().Sum()
+            End Get
+        End Property
     End Class
 
     Public Class SepaCreditTransferTransactionInformation
@@ -110,17 +123,9 @@ Namespace Subsembly.Sepa
         Inherits SepaPaymentInitiation
         Public ReadOnly Property PaymentInformations As New List(Of SepaCreditTransferPaymentInformation)
 
-        Public Overrides ReadOnly Property NumberOfTransactions As Integer
-            Get
-                Return PaymentInformations.Sum(Function(p) p.TransactionInformations.Count)
-            End Get
-        End Property
-
-        Public Overrides ReadOnly Property ControlSum As Decimal
-            Get
-                Return PaymentInformations.Sum(Function(p) p.TransactionInformations.Sum(Function(t) t.Amount))
-            End Get
-        End Property
+        Friend Overrides Function Amounts() As IEnumerable(Of Decimal)
+            Return PaymentInformations.SelectMany(Function(p) p.TransactionInformations).Select(Function(t) t.Amount)
+        End Function
     End Class
 
     Public Class SepaDirectDebitTransactionInformation
@@ -151,17 +156,9 @@ Namespace Subsembly.Sepa
         Inherits SepaPaymentInitiation
         Public ReadOnly Property PaymentInformations As New List(Of SepaDirectDebitPaymentInformation)
 
-        Public Overrides ReadOnly Property NumberOfTransactions As Integer
-            Get
-                Return PaymentInformations.Sum(Function(p) p.TransactionInformations.Count)
-            End Get
-        End Property
-
-        Public Overrides ReadOnly Property ControlSum As Decimal
-            Get
-                Return PaymentInformations.Sum(Function(p) p.TransactionInformations.Sum(Function(t) t.Amount))
-            End Get
-        End Property
+        Friend Overrides Function Amounts() As IEnumerable(Of Decimal)
+            Return PaymentInformations.SelectMany(Function(p) p.TransactionInformations).Select(Function(t) t.Amount)
+        End Function
     End Class
 
     Public Class SepaMessageInfo

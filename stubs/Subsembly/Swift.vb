@@ -7,7 +7,6 @@ Imports System.Text.RegularExpressions
 Namespace Subsembly.Swift
 
     Public Structure SwiftDate
-        Implements IComparable(Of SwiftDate)
         Private m_Date As Date
         Private m_Set As Boolean
 
@@ -41,30 +40,10 @@ Namespace Subsembly.Swift
             End Get
         End Property
 
-        Public Function ToDateTime() As Date
-            Return m_Date
-        End Function
-
-        Public Function CompareTo(ByVal other As SwiftDate) As Integer Implements IComparable(Of SwiftDate).CompareTo
-            Return m_Date.CompareTo(other.m_Date)
-        End Function
-
         Public Overrides Function ToString() As String
             Return If(m_Set, m_Date.ToString("dd.MM.yyyy"), "")
         End Function
 
-        Public Shared Operator =(a As SwiftDate, b As SwiftDate) As Boolean
-            Return a.m_Set = b.m_Set AndAlso a.m_Date = b.m_Date
-        End Operator
-        Public Shared Operator <>(a As SwiftDate, b As SwiftDate) As Boolean
-            Return Not a = b
-        End Operator
-        Public Shared Operator <(a As SwiftDate, b As SwiftDate) As Boolean
-            Return a.m_Date < b.m_Date
-        End Operator
-        Public Shared Operator >(a As SwiftDate, b As SwiftDate) As Boolean
-            Return a.m_Date > b.m_Date
-        End Operator
         Public Shared Operator <=(a As SwiftDate, b As SwiftDate) As Boolean
             Return a.m_Date <= b.m_Date
         End Operator
@@ -75,11 +54,10 @@ Namespace Subsembly.Swift
 
     Public Class SwiftAmt
         Public Property Value As Decimal
-        Public Property Currency As String
 
+        ' Amounts are Euro here; the currency is not used.
         Public Sub New(ByVal aValue As Decimal, ByVal sCurrency As String)
             Value = aValue
-            Currency = sCurrency
         End Sub
 
         ' Fixed number of decimals, the given separator, no grouping, leading "-" when negative.
@@ -162,7 +140,6 @@ Namespace Subsembly.Swift
         Public Property AccountIdentification As String
         Public Property OpeningBalance As SwiftBalance
         Public Property ClosingBalance As SwiftBalance
-        Public Property ClosingAvailableBalance As SwiftBalance
         Public ReadOnly Property StatementLines As New List(Of SwiftStatementLine)
         ' The message as read (":20:" up to the closing "-").
         Public Property Text As String
@@ -180,7 +157,6 @@ Namespace Subsembly.Swift
                         Case "25" : msg.AccountIdentification = f.Value
                         Case "60F", "60M" : msg.OpeningBalance = f.ToBalance()
                         Case "62F", "62M" : msg.ClosingBalance = f.ToBalance()
-                        Case "64" : msg.ClosingAvailableBalance = f.ToBalance()
                         Case "61"
                             aLast = f.ToStatementLine()
                             msg.StatementLines.Add(aLast)
