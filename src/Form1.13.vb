@@ -172,7 +172,7 @@ Partial Public Class Form1
                         sb.Append(dtk.Rows(i)("Betrag"))
                         sb.Append(vbCrLf)
                         'Zeile 2
-                        Dim vzw() As String = dtk.Rows(i)("PaymtPurpose").ToString.Split(vbCrLf)
+                        Dim vzw() As String = dtk.Rows(i)("PaymtPurpose").ToString.Split({vbCrLf}, StringSplitOptions.None)
 
                         ' Each piece of PaymtPurpose gets its own line in the Informationen
                         ' column.

@@ -447,9 +447,9 @@ Partial Public Class Form1
                     ' example, "2+3*4" gives (2+3)*4 = 20, not 14.
                     For Each zeichen As Char In ergebnistext
 
-                        ' And binds tighter than Or, so a minus joins a number only before the
-                        ' first operator is read. For example, "-5*2" parses as -5 times 2 = -10.
-                        If IsNumeric(zeichen) Or zeichen = "," Or ausenannt And zeichen = "-" Then
+                        ' A minus joins the number only as its sign, before the first operator
+                        ' and before any digit. For example, "-5*2" gives -10 and "9-12" gives -3.
+                        If IsNumeric(zeichen) Or zeichen = "," Or ausenannt And tmpNo = "" And zeichen = "-" Then
                             tmpNo += zeichen.ToString()
                         Else
                             If ausenannt Then

@@ -490,7 +490,7 @@ Partial Public Class Form1
 
                     Case Else
                         Try
-                            Dim datei As String = übergabe.Split(".")(1)
+                            Dim datei As String = übergabe.Split(".").Last
                             If datei = "syrinexB" Then
                                 lsese_afsb(übergabe)
                                 Call laden()
@@ -517,6 +517,7 @@ Partial Public Class Form1
         End If
         If test = True Then
             fcf = New FinContactFolder(FinTsPfad, ".xml")
+            test = False
             For Each Acct As FinContact In fcf
                 If Acct.IsSynchronised Then
                     test = True

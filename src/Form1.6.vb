@@ -34,7 +34,7 @@ Partial Public Class Form1
             Case "-neu"
                 laden()
             Case Else
-                If übergabe.Split(".").Length > 1 AndAlso übergabe.Split(".")(1) = "syrinexB" Then
+                If übergabe.Split(".").Length > 1 AndAlso übergabe.Split(".").Last = "syrinexB" Then
                     lsese_afsb(übergabe)
                     laden()
                 End If

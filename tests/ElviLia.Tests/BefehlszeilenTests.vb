@@ -320,6 +320,22 @@ Public Class BefehlszeilenTests
                   End Sub)
     End Sub
 
+    ' Eine .syrinexB-Datei wird an ihrer Endung erkannt, auch in einem Ordner mit Punkt im Namen:
+    ' beim Start und bei der Übergabe an das laufende Programm.
+    <Fact>
+    Public Sub SyrinexB_Datei_in_Ordner_mit_Punkt_wird_gelesen()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      Antwort = DialogResult.Yes
+                      Dim pfad = Path.Combine(HomeOrdner, ".lokal", "neu.syrinexB")
+                      Directory.CreateDirectory(Path.GetDirectoryName(pfad))
+                      File.Move(SyrinexDatei("Erika Musterfrau|DE02120300000000202051|BYLADEM1001|12,50|Rechnung 1||Max Mustermann|0532013000|01.03.2024|4|über"), pfad)
+                      f.lade_frm1(pfad)
+                      f.ladeneueinstanz(pfad)
+                      Assert.Equal(2, Sql("Select * from Bank").Rows.Count)
+                  End Sub)
+    End Sub
+
     ' Ein zweiter Start übergibt sein erstes Argument an das laufende Programm.
     <Fact>
     Public Sub Zweiter_Start_übergibt_an_das_laufende_Programm()

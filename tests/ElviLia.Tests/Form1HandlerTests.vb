@@ -82,6 +82,22 @@ Public Class Form1HandlerTests
                   End Sub)
     End Sub
 
+    ' Ein Minus nach einer Ziffer zieht ab, vor der ersten Ziffer ist es das Vorzeichen.
+    <Fact>
+    Public Sub Taschenrechner_subtrahiert_und_kennt_das_Vorzeichen()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      For Each taste In {f.SimpleButton23, f.SimpleButton25, f.SimpleButton3, f.SimpleButton4, f.SimpleButton28}
+                          taste.PerformClick()
+                      Next
+                      Assert.Equal("-3", f.lbl_rechnung.Text)
+                      For Each taste In {f.SimpleButton29, f.SimpleButton25, f.SimpleButton9, f.SimpleButton26, f.SimpleButton4, f.SimpleButton28}
+                          taste.PerformClick()
+                      Next
+                      Assert.Equal("-10", f.lbl_rechnung.Text)
+                  End Sub)
+    End Sub
+
     <Fact>
     Public Sub Zinsrechner_für_ein_Jahr_und_einen_Monat()
         Ausführen(Sub()

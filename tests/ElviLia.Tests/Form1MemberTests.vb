@@ -134,6 +134,18 @@ Public Class Form1MemberTests
                   End Sub)
     End Sub
 
+    ' Jede Zeile eines mehrzeiligen Verwendungszwecks steht eingerückt auf einer eigenen Zeile.
+    <Fact>
+    Public Sub Mehrzeiliger_Zweck_steht_zeilenweise_im_Kontoauszug()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      File.WriteAllText(Path.Combine(Bankordner(), Konto & ".sta"), Mt940(Konto, B(#3/1/2024#, -50.5D, "Miete März?21Wohnung 3", "Vermieter")))
+                      Holen(f)
+                      Laden(f, 0)
+                      Assert.Contains(Space(24) & "Miete März" & vbCrLf & Space(24) & "Wohnung 3" & vbCrLf, CType(Feld(f, "statementTextBox"), TextBox).Text)
+                  End Sub)
+    End Sub
+
     ' Frische Installation ohne Einstellungen.sav: die Übersicht zeigt trotzdem jeden Saldo (Issue 8, Fehler 1).
     <Fact>
     Public Sub Übersicht_zeigt_je_Konto_den_neuesten_Saldo()

@@ -14,4 +14,17 @@ Public Class StartTests
                       Assert.Equal("", Subsembly.FinTS.FinDialog.ProductRegisterNo)
                   End Sub)
     End Sub
+
+    ' Ist kein Bankkontakt synchronisiert, bietet der Start die Bankverwaltung an und schließt.
+    <Fact>
+    Public Sub Start_ohne_synchronisierten_Kontakt_bietet_die_Bankverwaltung_an()
+        Ausführen(Sub()
+                      Bankkontakt("Testbank", Blz, Konto, Iban)
+                      Dim datei = Path.Combine(FinTsOrdner, "Testbank.xml")
+                      File.WriteAllText(datei, File.ReadAllText(datei).Replace("Synchronised=""true""", "Synchronised=""false"""))
+                      Dim f = NeuesForm1(mitKontakt:=False)
+                      Assert.Contains(Meldungen, Function(m) m.Contains("Kein gültiger Bankaccount angelegt"))
+                      Assert.True(f.IsDisposed)
+                  End Sub)
+    End Sub
 End Class
