@@ -48,6 +48,48 @@ Public Class Form1HandlerTests
                   End Sub)
     End Sub
 
+    ' Die neuen Auszüge der Bank im gewählten Format landen im gewählten Ordner und in e_Kontoauszug; ein zweiter Abruf findet keine.
+    <Fact>
+    Public Sub Elektronische_Kontoauszüge_werden_einmal_abgerufen()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      Dim ordner = Directory.CreateDirectory(Path.Combine(HomeOrdner, "Auszüge")).FullName
+                      ElviLia.My.MySettings.Default.Kontoauszüge_pfad = ordner
+                      File.WriteAllText(Path.Combine(Bankordner(), Konto & "_2024_3_20240201_20240229.pdf"), "%PDF Auszug 3")
+                      File.WriteAllText(Path.Combine(Bankordner(), Konto & "_2024_4.mt940"), ":20:Auszug 4")
+                      KontoWählen(f)
+                      For Each art In {"PDF", "MT940", "MT940"}
+                          f.BarEditItem4.EditValue = art
+                          f.bbi_ekonoauszüge_abrufen.PerformClick()
+                      Next
+                      Assert.Equal({"3|PDF|01.02.2024 - 29.02.2024|%PDF Auszug 3", "4|MT940|01.01.2024 - 31.12.2024|:20:Auszug 4"},
+                                   Sql("Select Nummer, Format, Zeitspanne, Pfad from e_Kontoauszug order by ID").Rows.Cast(Of DataRow).Select(Function(r) r(0) & "|" & r(1) & "|" & r(2) & "|" & File.ReadAllText(CStr(r(3)))).ToArray())
+                      Assert.Equal(2, Directory.GetFiles(ordner).Length)
+                  End Sub)
+    End Sub
+
+    ' Die Daueraufträge der Bank (pain.001) stehen mit Name, IBAN, Betrag und Zweck in der Textansicht.
+    <Fact>
+    Public Sub SEPA_Daueraufträge_der_Bank_werden_aufgelistet()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      Dim aufträge = {({"1", "Vermieter", "DE02120300000000202051", "750,00", "Miete"}), ({"2", "Sportverein", "DE12500105170648489890", "15,50", "Beitrag"})}
+                      For Each d In aufträge
+                          File.WriteAllText(Path.Combine(Bankordner(), Konto & "_sto" & d(0) & ".xml"), "<Document xmlns=""urn:iso:std:iso:20022:tech:xsd:pain.001.001.03""><CstmrCdtTrfInitn><PmtInf><DbtrAcct><Id><IBAN>" & Iban &
+                              "</IBAN></Id></DbtrAcct><CdtTrfTxInf><Amt><InstdAmt Ccy=""EUR"">" & d(3).Replace(",", ".") & "</InstdAmt></Amt><Cdtr><Nm>" & d(1) & "</Nm></Cdtr><CdtrAcct><Id><IBAN>" & d(2) &
+                              "</IBAN></Id></CdtrAcct><RmtInf><Ustrd>" & d(4) & "</Ustrd></RmtInf></CdtTrfTxInf></PmtInf></CstmrCdtTrfInitn></Document>")
+                      Next
+                      KontoWählen(f)
+                      f.bbi_Kontoauszüge_sepa_daueraufträge.PerformClick()
+                      Dim text = CType(Feld(f, "statementTextBox"), TextBox).Text
+                      For Each d In aufträge
+                          For Each zeile In {"Name:" & vbTab & d(1), "IBAN:" & vbTab & d(2), "Amount:" & vbTab & d(3), "RemittanceInformation:" & vbTab & d(4)}
+                              Assert.Contains(zeile, text)
+                          Next
+                      Next
+                  End Sub)
+    End Sub
+
     <Fact>
     Public Sub Bonusleiste_folgt_dem_Haken_und_wird_gespeichert()
         Ausführen(Sub()

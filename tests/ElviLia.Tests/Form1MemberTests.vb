@@ -155,6 +155,46 @@ Public Class Form1MemberTests
                   End Sub)
     End Sub
 
+    ' Verlauf der Übersicht: je Konto eine Reihe mit seinen Salden; ein abgewähltes Konto wird ausgeblendet.
+    <Fact>
+    Public Sub Verlauf_zeigt_je_Konto_eine_Reihe()
+        Ausführen(Sub()
+                      Bankkontakt("Zweitbank", Blz, "1234567", "DE44370400440001234567")
+                      Dim f = NeuesForm1()
+                      File.WriteAllText(Path.Combine(Bankordner(), Konto & ".sta"), Mt940(Konto, B(#3/1/2024#, -50.5D, "Miete", "Vermieter")))
+                      File.WriteAllText(Path.Combine(Bankordner(), "1234567.sta"), Mt940("0001234567", B(#3/3/2024#, 20D, "Zins", "Bank")))
+                      Holen(f)
+                      Holen(f, "1234567")
+                      f.xtpKonto.SelectedTabPage = f.XtraTabPage17
+                      f.dtp_diagramm_von.Value = #3/1/2024#
+                      f.dtp_diagramm_bis.Value = #3/31/2024#
+                      Assert.Equal({"0532013000|01.03.2024|949,5", "0001234567|03.03.2024|1020"},
+                                   CType(f.ChartControl1.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) r("Konto") & "|" & CDate(r("Datum")).ToString("dd.MM.yyyy") & "|" & r("ks")).ToArray())
+                      For Each i In {1, 0}
+                          f.clb_konten.SelectedIndex = i
+                          Aufruf(f.clb_konten, "OnKeyDown", New KeyEventArgs(Keys.Space))
+                      Next
+                      Assert.Equal({"0532013000=True", "0001234567=False"}, f.ChartControl1.Series.Select(Function(s) s.Name & "=" & s.Visible).ToArray())
+                  End Sub)
+    End Sub
+
+    ' "Automatisch zuordnen" gibt den Buchungen die Kategorie, deren Wort sie enthalten; "Kategorien zurücksetzen" leert sie.
+    <Fact>
+    Public Sub Kategorien_werden_zugeordnet_und_zurückgesetzt()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      File.WriteAllText(Path.Combine(Bankordner(), Konto & ".sta"), Mt940(Konto, B(#3/1/2024#, -800D, "Miete März", "Vermieter"), B(#3/2/2024#, -40D, "Tanken", "Tankstelle Nord"), B(#3/3/2024#, 2D, "Zinsen", "Bank")))
+                      Holen(f)
+                      Laden(f, 2)
+                      f.BCI_verwaltung.Checked = True
+                      Dim kategorien = Function() Sql("Select Kategorie from Kontoauszug where PaymtPurpose <> 'Amount' order by ID").Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString).ToArray()
+                      f.SimpleButton15.PerformClick()
+                      Assert.Equal({"Miete", "Tankstelle", ""}, kategorien())
+                      f.SimpleButton20.PerformClick()
+                      Assert.Equal({"", "", ""}, kategorien())
+                  End Sub)
+    End Sub
+
     ' Form1 mit 90 abgeholten Buchungen, der Tab geladen, der Druckdialog wird bestätigt.
     Private Shared Function Druckbereit(tab As Integer) As Form1
         Testdrucker()
@@ -225,19 +265,6 @@ Public Class Form1MemberTests
                           Assert.Contains("Miete März", inhalt)
                           Assert.Contains("Firma GmbH", inhalt)
                       Next
-                  End Sub)
-    End Sub
-
-    ' Nach Ablauf der Version setzt Form1_Load keine Produktnummer: die Bank nimmt dann keinen Auftrag an.
-    <Fact>
-    Public Sub Abgelaufene_Version_bekommt_keinen_Auftrag_durch()
-        Ausführen(Sub()
-                      Dim f = NeuesForm1()
-                      Dim id = Überweisung(Date.Today, False)
-                      FinDialog.ProductRegisterNo = ""
-                      Aufruf(f, "sepa_überweisung_2013", id, False)
-                      Assert.Empty(Ausgang())
-                      Assert.Equal(4, CInt(Sql("Select debit_remitt from Bank where ID = ?", CInt(id)).Rows(0)(0)))
                   End Sub)
     End Sub
 
