@@ -132,7 +132,10 @@ Partial Public Class Form1
     Private Sub GridDruck_PrintPage(sender As Object, e As PrintPageEventArgs) Handles GridDruck.PrintPage
         Dim schrift As New Font("Arial", 8)
         Dim fett As New Font("Arial", 8, FontStyle.Bold)
-        Dim r As Rectangle = e.MarginBounds
+        ' Monos Druck setzt Text in Punkt, Linien und Rechtecke in 1/100 Zoll (e.MarginBounds), und schneidet
+        ' so den Text in Zellen weg; in Punkt stimmen beide.
+        e.Graphics.PageUnit = GraphicsUnit.Point
+        Dim r As Rectangle = Rectangle.Round(New RectangleF(e.MarginBounds.X * 0.72F, e.MarginBounds.Y * 0.72F, e.MarginBounds.Width * 0.72F, e.MarginBounds.Height * 0.72F))
         druck_seite += 1
         e.Graphics.DrawString(druck_titel & "    Seite " & druck_seite, New Font("Arial", 11, FontStyle.Bold), Brushes.Black, r.Left, r.Top)
         Dim y As Single = r.Top + 30

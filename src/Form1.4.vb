@@ -12,6 +12,11 @@ Partial Public Class Form1
     Inherits DevExpress.XtraBars.Ribbon.RibbonForm
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        ' Mono legt das Fenster neu an, wenn ShowInTaskbar wechselt, und meldet dabei erneut Load;
+        ' geladen wird je Fenster nur einmal.
+        Static geladen As Boolean
+        If geladen Then Exit Sub
+        geladen = True
         Me.XtraTabControlme.ShowTabHeader = DevExpress.Utils.DefaultBoolean.False
         DevExpress.XtraSplashScreen.SplashScreenManager.ShowForm(GetType(SplashScreen1))
 

@@ -485,7 +485,7 @@ Partial Public Class Form1
                                 laden()
                             End If
                         Else
-                            If Not lade_fertig Then Close()
+                            If Not lade_fertig Then beenden_nachüb = True
                         End If
 
                     Case Else

@@ -2,6 +2,15 @@ Namespace My
 
     Partial Friend NotInheritable Class MySettings
 
+        ' Mono schreibt jede Einstellung, die noch auf ihrem Vorgabewert steht, leer in user.config;
+        ' darum bekommt jede vor dem Speichern ihren Wert gesetzt.
+        Public Overrides Sub Save()
+            For Each p As Global.System.Configuration.SettingsProperty In Properties
+                Me(p.Name) = Me(p.Name)
+            Next
+            MyBase.Save()
+        End Sub
+
         <Global.System.Configuration.UserScopedSettingAttribute(), Global.System.Configuration.DefaultSettingValueAttribute("False")> _
         Public Property lUpgraded() As Boolean
             Get

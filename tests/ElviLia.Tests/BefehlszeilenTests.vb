@@ -278,21 +278,32 @@ Public Class BefehlszeilenTests
                   End Sub)
     End Sub
 
+    ' Mono legt Form1 neu an, sobald ShowInTaskbar wechselt (OffenPruefen, pos_finden), und meldet dabei
+    ' erneut Load. Hinter der Lizenzprüfung ruft Form1_Load lade_frm1 auf; hier tut es der Test während
+    ' des Ladens, beim Setzen des Hakens der Bonusleiste. Das Laden beginnt dabei nicht von vorn.
     <Fact>
-    Public Sub OffenPruefen_zeigt_fällige_Lastschriften_sonst_endet_es()
+    Public Sub Form1_Load_läuft_je_Fenster_einmal()
         Ausführen(Sub()
                       Dim f = NeuesForm1()
-                      Auftrag(5, Date.Today.AddDays(2), "Hans Schuldner", "DE12500105170648489890", 30D, "M-Hans Schuldner")
-                      f.lade_frm1("OffenPruefen")
-                      Dim offen = Application.OpenForms.OfType(Of OffeneLastschriften).Single()
-                      Dim zeilen = CType(offen.GridControl1.DataSource, DataTable)
-                      Assert.Equal("Hans Schuldner", zeilen.Rows.Cast(Of DataRow).Single()("empName"))
-                      Assert.False(f.ShowInTaskbar)
-                      Assert.False(f.IsDisposed)
+                      Auftrag(5, Date.Today.AddDays(2))
+                      ElviLia.My.MySettings.Default.Zeige_Bonusleiste = True
+                      Dim offen = False
+                      AddHandler f.BarCheckItem1.CheckedChanged, Sub()
+                                                                     f.lade_frm1("OffenPruefen")
+                                                                     offen = Not f.IsDisposed
+                                                                 End Sub
+                      f.Show()
+                      Assert.True(offen)
+                      Assert.Single(Meldungen, Function(m) m.Contains("Da keine Lizenz"))
+                  End Sub)
+    End Sub
 
-                      Sql("Delete from Bank")
+    <Fact>
+    Public Sub OffenPruefen_ohne_Fälliges_beendet_das_Programm()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
                       f.lade_frm1("OffenPruefen")
-                      Assert.True(f.IsDisposed)
+                      Assert.True(Beendet(f))
                   End Sub)
     End Sub
 

@@ -67,6 +67,22 @@ Public Class Form1HandlerTests
                   End Sub)
     End Sub
 
+    ' Beim ersten Speichern (ohne user.config) behalten die übrigen Einstellungen ihre Werte.
+    <Fact>
+    Public Sub Speichern_behält_die_übrigen_Einstellungen()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      Dim s = ElviLia.My.MySettings.Default
+                      For Each datei In Directory.GetFiles(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "user.config", SearchOption.AllDirectories).Where(Function(d) d.Contains("ElviLia"))
+                          File.Delete(datei)
+                      Next
+                      s.Reload()
+                      f.BarCheckItem1.Checked = Not f.BarCheckItem1.Checked
+                      s.Reload()
+                      Assert.Equal("PDF", s.Kontoauszug_format)
+                  End Sub)
+    End Sub
+
     <Fact>
     Public Sub Taschenrechner_rechnet_mit_Dezimalkomma()
         Ausführen(Sub()
