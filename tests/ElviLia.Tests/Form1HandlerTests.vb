@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports DevExpress.XtraGrid.Views.Grid
 Imports Subsembly.FinTS
 
-' Die Ereignisse von Form1, die Issue 6 mit einem Handles verbindet oder neu behandelt: jeweils über das Steuerelement ausgelöst.
+' Die Ereignisse von Form1: jeweils über das Steuerelement ausgelöst, wie sie der Benutzer auslöst.
 Public Class Form1HandlerTests
 
     Private Shared Function Lastschrift(tabelle As String, mandat As String) As Integer

@@ -8,7 +8,7 @@ Imports DevExpress.XtraGrid.Views.Grid
 Imports Subsembly.FinTS
 Imports Subsembly.Swift
 
-' Die ergänzten Mitglieder von Form1 (Form1.1.vb) und die Fehler, die Issue 8 behebt.
+' Die ergänzten Mitglieder von Form1 (Form1.1.vb) und die Abläufe, die auf ihnen aufbauen.
 Public Class Form1MemberTests
 
     ' MT940 der Bank: je Buchung (Tag, Betrag mit Vorzeichen, Zweck, Name) eine Nachricht mit Schlusssaldo; Saldo ab 1000,00.
@@ -83,10 +83,14 @@ Public Class Form1MemberTests
         dienst.GetField("default_printer", BindingFlags.Static Or BindingFlags.NonPublic).SetValue(Nothing, "Testdrucker")
     End Sub
 
-    ' Mono liest die Druckerliste bei jedem Zugriff neu (Clear und CUPS); der Testdrucker bleibt.
+    ' Mono liest die Druckerliste bei jedem Zugriff neu (Clear und CUPS); der Testdrucker bleibt,
+    ' ein CUPS-Drucker wird dabei ersetzt statt doppelt hinzugefügt.
     Private Class Druckertabelle
         Inherits Hashtable
         Public Overrides Sub Clear()
+        End Sub
+        Public Overrides Sub Add(key As Object, value As Object)
+            Me(key) = value
         End Sub
     End Class
 
@@ -146,7 +150,7 @@ Public Class Form1MemberTests
                   End Sub)
     End Sub
 
-    ' Frische Installation ohne Einstellungen.sav: die Übersicht zeigt trotzdem jeden Saldo (Issue 8, Fehler 1).
+    ' Frische Installation ohne Einstellungen.sav: die Übersicht zeigt trotzdem jeden Saldo.
     <Fact>
     Public Sub Übersicht_zeigt_je_Konto_den_neuesten_Saldo()
         Ausführen(Sub()
@@ -280,7 +284,7 @@ Public Class Form1MemberTests
                   End Sub)
     End Sub
 
-    ' Fehler 2: nach einer Sammelüberweisung bleibt das Hauptfenster nicht gesperrt.
+    ' Nach einer Sammelüberweisung bleibt das Hauptfenster nicht gesperrt.
     <Fact>
     Public Sub Sammelüberweisung_gibt_das_Fenster_wieder_frei()
         Ausführen(Sub()
@@ -292,7 +296,7 @@ Public Class Form1MemberTests
                   End Sub)
     End Sub
 
-    ' Fehler 3: verschiedene Ausführungsdaten in einer Sammelüberweisung halten sie an.
+    ' Verschiedene Ausführungsdaten in einer Sammelüberweisung halten sie an.
     <Fact>
     Public Sub Sammelüberweisung_mit_verschiedenen_Ausführungsdaten_wird_nicht_gesendet()
         Ausführen(Sub()
@@ -305,7 +309,7 @@ Public Class Form1MemberTests
                   End Sub)
     End Sub
 
-    ' Fehler 4: jedes Neuladen von "Kontoauszug plus" fügt die Spalten nicht noch einmal an.
+    ' Jedes Neuladen von "Kontoauszug plus" fügt die Spalten nicht noch einmal an.
     <Fact>
     Public Sub Spaltenauswahl_wächst_beim_Neuladen_nicht()
         Ausführen(Sub()
@@ -322,7 +326,7 @@ Public Class Form1MemberTests
                   End Sub)
     End Sub
 
-    ' Fehler 5: ein ohne Passwort gespeicherter Benutzer lässt sich auswählen.
+    ' Ein ohne Passwort gespeicherter Benutzer lässt sich auswählen.
     <Fact>
     Public Sub Benutzer_ohne_Passwort_lässt_sich_auswählen()
         Ausführen(Sub()
@@ -342,7 +346,7 @@ Public Class Form1MemberTests
                   End Sub)
     End Sub
 
-    ' Fehler 6: eine Überweisung ohne zweiten Zweck und ohne Ausführungsdatum lässt sich bearbeiten.
+    ' Eine Überweisung ohne zweiten Zweck und ohne Ausführungsdatum lässt sich bearbeiten.
     <Fact>
     Public Sub Überweisung_ohne_Zweck2_und_Datum_lässt_sich_bearbeiten()
         Ausführen(Sub()
