@@ -26,7 +26,7 @@ Public Class Anmeldung
         End If
         Dim zeile As DataRow = benutzer.Rows(lbc_benutzer.SelectedIndex)
         Dim passwort As String = zeile("Passwort").ToString
-        Dim eingabe As String = If(tb_passwort.Text = String.Empty, String.Empty, Form1.get_md5(tb_passwort.Text))
+        Dim eingabe As String = If(tb_passwort.Text = String.Empty AndAlso passwort = String.Empty, String.Empty, Form1.get_md5(tb_passwort.Text))
         If eingabe <> passwort Then
             MsgBox("Das Passwort ist falsch.", MsgBoxStyle.Exclamation)
             tb_passwort.Text = String.Empty

@@ -662,6 +662,8 @@ Partial Public Class Form1
         Me.cl_Betrag_minus.FieldName = "Betrag '-'"
         Me.cl_Betrag.Caption = "Betrag"
         Me.cl_Betrag.FieldName = "Betrag"
+        Me.cl_Betrag.SummaryItem.SummaryType = DevExpress.Data.SummaryItemType.Sum
+        Me.cl_Betrag.SummaryItem.DisplayFormat = "Summe {0:c2}"
         Me.cl_Betrag.Visible = True
         Me.GridColumn11.Caption = "ID"
         Me.GridColumn11.FieldName = "ID"

@@ -188,9 +188,12 @@ Partial Public Class Form1
         e.HasMorePages = False
     End Sub
 
-    ' Speichert die zuletzt von der Bank geholten Umsätze (Global_aMT940) als MT940-Datei.
+    ' Speichert die zuletzt von der Bank geholten Umsätze (Global_aMT940) des Kontos der Textansicht als MT940-Datei.
     Private Sub export_mt940()
-        If Global_aMT940 Is Nothing OrElse Global_aMT940.Length = 0 Then
+        ' :25: ist "BLZ/Kontonummer" oder eine IBAN: verglichen werden die letzten zehn Stellen.
+        Dim konto As String = Strings.Right("0000000000" & Convert.ToString(bei_ekonoauszüge_Kontowählen.EditValue), 10)
+        Dim auszüge() As Swift9xxBase = If(Global_aMT940, New Swift9xxBase() {}).Where(Function(m) Strings.Right("0000000000" & If(m.AccountIdentification, String.Empty).Split("/"c).Last().Trim(), 10) = konto).ToArray()
+        If auszüge.Length = 0 Then
             MsgBox("Es liegen keine Daten vor.", MsgBoxStyle.Critical)
             Exit Sub
         End If
@@ -199,7 +202,7 @@ Partial Public Class Form1
         save_file_dialog.FileName = "Kontoauszüge " & Date.Today.ToString("dd.MM.yyyy") & ".sta"
         save_file_dialog.RestoreDirectory = True
         If save_file_dialog.ShowDialog() = DialogResult.OK Then
-            File.WriteAllText(save_file_dialog.FileName, String.Join(vbCrLf, Global_aMT940.Select(Function(m) m.Text.TrimEnd())) & vbCrLf, System.Text.Encoding.GetEncoding("ISO-8859-1"))
+            File.WriteAllText(save_file_dialog.FileName, String.Join(vbCrLf, auszüge.Select(Function(m) m.Text.TrimEnd())) & vbCrLf, System.Text.Encoding.GetEncoding("ISO-8859-1"))
         End If
     End Sub
 #End Region

@@ -14,7 +14,7 @@ Public Class MT940_darstellen
         Me.Text = "Kontoauszug (MT940) " & Path.GetFileName(mt940_datei)
         Dim sb As New StringBuilder
         Try
-            Dim auszüge() As Swift9xxBase = Swift9xxBase.ReadAllMessages(New SwiftStatementReader(File.ReadAllText(mt940_datei, Encoding.Default)), 940)
+            Dim auszüge() As Swift9xxBase = Swift9xxBase.ReadAllMessages(New SwiftStatementReader(File.ReadAllText(mt940_datei, Encoding.GetEncoding("ISO-8859-1"))), 940)
             For Each msg As Swift9xxBase In auszüge
                 sb.Append("Konto: " & msg.AccountIdentification & ControlChars.NewLine & ControlChars.NewLine)
                 sb.Append("Datum  Wert  Informationen                    Betrag EUR" & ControlChars.NewLine & linie & ControlChars.NewLine)

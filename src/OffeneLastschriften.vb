@@ -6,9 +6,9 @@ Imports System.Data.OleDb
 Public Class OffeneLastschriften
 
     Private Sub OffeneLastschriften_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        ' The rows the OffenPruefen mode counts (execution date after yesterday), limited to the
-        ' direct debits: old ones (2) and SEPA ones (5).
-        Dim dt As DataTable = access.ACCESSAusführen("Select empName, empaccnr, empblz, betrag, ueberwzweck1, ueberwzweck2, execute_date, iif(Art=1,'B2B','CORE') as Art from Bank where execute_date > ? and (debit_remitt = 2 or debit_remitt = 5) order by execute_date", New OleDbParameter("@datum", Date.Now.Date.AddDays(-1)))
+        ' The rows the OffenPruefen mode counts and opens this window for: every order with an
+        ' execution date after yesterday, transfers included.
+        Dim dt As DataTable = access.ACCESSAusführen("Select empName, empaccnr, empblz, betrag, ueberwzweck1, ueberwzweck2, execute_date, iif(Art=1,'B2B','CORE') as Art from Bank where execute_date > ? order by execute_date", New OleDbParameter("@datum", Date.Now.Date.AddDays(-1)))
         dt.Columns.Add("zweck")
         For Each zeile As DataRow In dt.Rows
             zeile("zweck") = (zeile("ueberwzweck1").ToString & vbCrLf & zeile("ueberwzweck2").ToString).Trim

@@ -155,8 +155,9 @@ Namespace DevExpress.XtraBars
             KlickMelden()
         End Sub
 
+        ' A check box with its tick: Mono draws a flat button-style one the same checked and unchecked.
         Friend Overrides Function SteuerelementErzeugen() As Control
-            Dim c As New CheckBox With {.AutoSize = True, .AutoCheck = False, .Appearance = Appearance.Button, .FlatStyle = FlatStyle.Flat, .MinimumSize = New Size(0, 24)}
+            Dim c As New CheckBox With {.AutoSize = True, .AutoCheck = False, .FlatStyle = FlatStyle.Flat, .MinimumSize = New Size(0, 24)}
             AddHandler c.Click, AddressOf PerformClick
             Return c
         End Function

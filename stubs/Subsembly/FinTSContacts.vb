@@ -58,12 +58,15 @@ Namespace Subsembly.FinTS
             Refresh()
         End Sub
 
+        ' Walking the folder reads its files again (the bank administrator may have changed them);
+        ' each walk gets its own list, so a walk inside another one does not disturb it.
         Public Function GetEnumerator() As IEnumerator(Of FinContact) Implements IEnumerable(Of FinContact).GetEnumerator
-            Return m_aContacts.GetEnumerator()
+            Refresh()
+            Return m_aContacts.ToList().GetEnumerator()
         End Function
 
         Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return m_aContacts.GetEnumerator()
+            Return GetEnumerator()
         End Function
     End Class
 

@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Drawing
 Imports DevExpress.XtraGrid.Views.Grid
 Imports Subsembly.FinTS
 
@@ -176,6 +177,41 @@ Public Class Form1HandlerTests
                   End Sub)
     End Sub
 
+    ' "Nur Zeitraum anzeigen" sieht in der Ribbonleiste angehakt anders aus als ohne Haken.
+    <Fact>
+    Public Sub Zeitraum_Haken_ist_zu_sehen()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      f.RibbonControl1.SelectedPage = f.RibbonPage_Kontoauszüge
+                      Dim knopf = CType(Feld(f.RibbonPageGroup12, "Rahmen"), GroupBox).Controls.Cast(Of Control).Single(Function(c) c.Text = "Nur Zeitraum anzeigen")
+                      Dim bild = Function()
+                                     Dim b As New Bitmap(knopf.Width, knopf.Height)
+                                     knopf.DrawToBitmap(b, New Rectangle(Point.Empty, b.Size))
+                                     Return Enumerable.Range(0, b.Width * b.Height).Select(Function(i) b.GetPixel(i Mod b.Width, i \ b.Width).ToArgb()).ToArray()
+                                 End Function
+                      Dim ohne = bild()
+                      f.bci_kontoauszüge_zeitraum.Checked = True
+                      Assert.NotEqual(ohne, bild())
+                  End Sub)
+    End Sub
+
+    ' Ein in der Bankverwaltung (Datei-Menü) angelegter Bankzugang erscheint nach dem Schließen ohne Neustart.
+    <Fact>
+    Public Sub Neuer_Bankzugang_aus_der_Bankverwaltung_erscheint_sofort()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      f.lade_frm1("")
+                      f.lade_fertig = True
+                      BeiDialog = Sub(d)
+                                      Bankkontakt("Zweitbank", "50010517", "648489890", "DE12500105170648489890")
+                                      d.Close()
+                                  End Sub
+                      f.BarButtonItem3.PerformClick()
+                      Assert.Contains("Zweitbank", CType(f.bei_ekonoauszüge_bankwählen.Edit, DevExpress.XtraEditors.Repository.RepositoryItemComboBox).Items.Cast(Of Object).Select(Function(c) c.ToString()))
+                      Assert.Contains("648489890", CType(f.gcKontouebersicht.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Kontonummer"))))
+                  End Sub)
+    End Sub
+
     <Fact>
     Public Sub Autostart_Verknüpfung_wird_angelegt_und_entfernt()
         Ausführen(Sub()
@@ -239,27 +275,6 @@ Public Class Form1HandlerTests
                       Assert.Equal(1250D, CDec(depot.Rows(0)("Betrag")))
                       Assert.Equal(Date.Today.ToString("dd.MM.yyyy"), CStr(depot.Rows(0)("EntryDate")))
                       Assert.Contains("DE0005140008", CType(Feld(f, "statementTextBox"), TextBox).Text)
-                  End Sub)
-    End Sub
-
-    ' BarButtonItem7: der Export der Textansicht als MT940 (SimpleButton11_Click_1).
-    <Fact>
-    Public Sub Export_der_Textansicht_schreibt_MT940()
-        Ausführen(Sub()
-                      Dim f = NeuesForm1()
-                      File.WriteAllText(Path.Combine(Bankordner(), Konto & ".sta"), ":20:STARTUMS" & vbCrLf & ":25:" & Blz & "/" & Konto & vbCrLf & ":28C:1/1" & vbCrLf &
-                          ":60F:C240301EUR1000,00" & vbCrLf & ":61:2403010301D50,50NMSCNONREF" & vbCrLf & ":86:005?00Lastschrift?20Miete März" & vbCrLf & ":62F:C240301EUR949,50" & vbCrLf & "-")
-                      Aufruf(f, "Kontoauszüge_holen", Konto, New Subsembly.Swift.SwiftDate(#1/1/2024#))
-                      Dim datei = Path.Combine(HomeOrdner, "export.sta")
-                      BeiDialog = Sub(d)
-                                      Dim flags = BindingFlags.Instance Or BindingFlags.NonPublic
-                                      Dim dialog = d.GetType.GetField("owner", flags).GetValue(d)
-                                      CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dialog), ComboBox).Text = datei
-                                      CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dialog), Button).PerformClick()
-                                  End Sub
-                      f.XtraTabControl1.SelectedTabPageIndex = 0
-                      f.BarButtonItem7.PerformClick()
-                      Assert.Contains(":62F:C240301EUR949,50", File.ReadAllText(datei))
                   End Sub)
     End Sub
 

@@ -188,18 +188,37 @@ Public Class Form1MemberTests
                   End Sub)
     End Sub
 
+    ' "Summenzeile anzeigen" zeigt unter "Kontoauszug plus" die Summe der gezeigten Beträge.
+    <Fact>
+    Public Sub Summenzeile_zeigt_die_Summe_der_Beträge()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      File.WriteAllText(Path.Combine(Bankordner(), Konto & ".sta"), Mt940(Konto, B(#3/1/2024#, -50.5D, "Miete", "Vermieter"), B(#3/2/2024#, 1234.56D, "Gehalt", "Firma GmbH")))
+                      Holen(f)
+                      Laden(f, 2)
+                      f.cb_auszüge_fußzeile.Checked = True
+                      Assert.Contains((1184.06).ToString("c2"), CType(Feld(Feld(f, "GridControl9"), "_fuß"), Label).Text)
+                  End Sub)
+    End Sub
+
+    ' "Exportieren (Textansicht als MT940)" schreibt nur die geholten Buchungen des gezeigten Kontos: nach dem
+    ' Abruf des Girokontos hat ein danach ohne Abruf gewähltes anderes Konto keine.
     <Fact>
     Public Sub MT940_Export_ergibt_dieselben_Buchungen()
         Ausführen(Sub()
+                      Bankkontakt("Zweitbank", Blz, "1234567", "DE44370400440001234567")
                       Dim f = NeuesForm1()
-                      Aufruf(f, "export_mt940")
-                      Assert.Contains(Meldungen, Function(m) m.Contains("Es liegen keine Daten vor."))
                       Dim mt940Text = Mt940(Konto, B(#3/1/2024#, -50.5D, "Miete März", "Erika Musterfrau"), B(#3/2/2024#, 1234.56D, "Gehalt", "Firma GmbH"))
                       File.WriteAllText(Path.Combine(Bankordner(), Konto & ".sta"), mt940Text)
                       Holen(f)
+                      Laden(f, 0)
+                      f.bei_ekonoauszüge_bankwählen.EditValue = f.fcf.Cast(Of FinContact).First(Function(c) c.ContactName = "Zweitbank")
+                      f.BarButtonItem7.PerformClick()
+                      Assert.Contains(Meldungen, Function(m) m.Contains("Es liegen keine Daten vor."))
+                      Laden(f, 0)
                       Dim datei = Path.Combine(HomeOrdner, "export.sta")
                       BeiDialog = Sub(d) SpeichernUnter(d, datei)
-                      Aufruf(f, "export_mt940")
+                      f.BarButtonItem7.PerformClick()
                       Dim buchungen = Function(msgs As Swift9xxBase()) msgs.SelectMany(Function(m) m.StatementLines.Select(Function(l) String.Join("|", m.AccountIdentification, l.EntryDate, l.ValueDate, l.DecValue, l.EntryText, String.Join("/", l.PaymtPurpose), l.PayeePayerName1, l.PayeePayerAcctNo)) _
                                                                                                 .Concat({m.ClosingBalance.Date.ToString() & m.ClosingBalance.DecValue})).ToList()
                       Dim zurück = Swift9xxBase.ReadAllMessages(New SwiftStatementReader(File.ReadAllText(datei, Encoding.GetEncoding(28591))), 940)

@@ -159,6 +159,27 @@ Public Class FormularTests
                   End Sub)
     End Sub
 
+    ' Mit leeren Passwortfeldern gespeichert steht get_md5("") in Passwort; die leere Eingabe passt dazu.
+    <Fact>
+    Public Sub Mitarbeiter_mit_leeren_Passwortfeldern_meldet_sich_leer_an()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      Aufruf(f, "Rechteverwaltung_laden")
+                      Aufruf(f, "SimpleButton6_Click", Nothing, EventArgs.Empty)
+                      f.te_name.Text = "Kasse"
+                      f.te_passwort1.Text = ""
+                      f.te_passwort2.Text = ""
+                      Aufruf(f, "SimpleButton1_Click", Nothing, EventArgs.Empty)
+                      Dim a = ElviLia.My.MyProject.Forms.Anmeldung
+                      BeiDialog = Sub(d) d.BeginInvoke(Sub()
+                                                           a.sb_anmelden.PerformClick()
+                                                           d.Close()
+                                                       End Sub)
+                      a.ShowDialog()
+                      Assert.True(a.erfolg)
+                  End Sub)
+    End Sub
+
     <Fact>
     Public Sub Vorschau_zeigt_Zahlungen_und_Summe_einer_pain_Datei()
         Ausführen(Sub()
@@ -222,7 +243,7 @@ Public Class FormularTests
                       Dim datei = Path.Combine(HomeOrdner, "auszug.sta")
                       File.WriteAllText(datei, ":20:STARTUMS" & vbCrLf & ":25:37040044/0532013000" & vbCrLf & ":28C:1/1" & vbCrLf &
                           ":60F:C240301EUR1000,00" & vbCrLf & ":61:2403050305D42,17NDDTNONREF" & vbCrLf &
-                          ":86:005?00LASTSCHRIFT?20Stromabschlag Maerz?32Stadtwerke" & vbCrLf & ":62F:C240305EUR957,83" & vbCrLf & "-" & vbCrLf)
+                          ":86:005?00LASTSCHRIFT?20Stromabschlag März?32Stadtwerke" & vbCrLf & ":62F:C240305EUR957,83" & vbCrLf & "-" & vbCrLf, System.Text.Encoding.GetEncoding("ISO-8859-1"))
                       Sql("Insert into e_Kontoauszug (Jahr,Nummer,Pfad,Format,Kontonummer) VALUES (2024,1,?,'MT940','0532013000')", datei)
                       f.gc_e_auszüge.DataSource = Sql("Select ID,Jahr,Nummer,Zeitspanne,Format,Abholdatum,Pfad from e_Kontoauszug")
                       Aufruf(f, "gv_e_auszüge_DoubleClick", f.gv_e_auszüge, EventArgs.Empty)
@@ -231,7 +252,7 @@ Public Class FormularTests
                       Assert.Contains("37040044/0532013000", text)
                       Assert.Contains("05.03.2024 05.03.2024. LASTSCHRIFT", text)
                       Assert.Contains("42,17-", text)
-                      Assert.Contains("Stromabschlag Maerz", text)
+                      Assert.Contains("Stromabschlag März", text)
                       Assert.Contains("Endsaldo", text)
                       Assert.Contains("957,83+", text)
                   End Sub)
@@ -261,13 +282,24 @@ Public Class FormularTests
                   End Sub)
     End Sub
 
+    ' Eine fällige Überweisung allein öffnet die Erinnerung auch: das Fenster listet sie.
+    <Fact>
+    Public Sub Erinnerung_listet_die_fällige_Überweisung()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      Auftrag(4, Date.Today.AddDays(2), termin:=True)
+                      f.lade_frm1("OffenPruefen")
+                      Dim liste = Application.OpenForms.OfType(Of OffeneLastschriften).Single()
+                      Assert.Equal("Erika Musterfrau", CType(liste.GridControl1.DataSource, DataTable).Rows.Cast(Of DataRow).Single()("empName"))
+                  End Sub)
+    End Sub
+
     <Fact>
     Public Sub OffeneLastschriften_listet_die_fällige_Lastschrift()
         Ausführen(Sub()
                       Dim f = NeuesForm1()
                       Auftrag(5, Date.Today.AddDays(2), termin:=True)
                       Auftrag(5, Date.Today.AddDays(-3), termin:=True)
-                      Auftrag(4, Date.Today.AddDays(2), termin:=True)
                       f.lade_frm1("OffenPruefen")
                       Dim liste = Application.OpenForms.OfType(Of OffeneLastschriften).Single()
                       Dim zeilen = CType(liste.GridControl1.DataSource, DataTable)
