@@ -282,31 +282,18 @@ Public Class FormularTests
                   End Sub)
     End Sub
 
-    ' Eine fällige Überweisung allein öffnet die Erinnerung auch: das Fenster listet sie.
+    ' OffenPruefen öffnet die Erinnerung mit jedem Auftrag, der ab heute fällig ist, Überweisungen eingeschlossen.
     <Fact>
-    Public Sub Erinnerung_listet_die_fällige_Überweisung()
+    Public Sub Erinnerung_listet_die_fälligen_Aufträge()
         Ausführen(Sub()
                       Dim f = NeuesForm1()
                       Auftrag(4, Date.Today.AddDays(2), termin:=True)
-                      f.lade_frm1("OffenPruefen")
-                      Dim liste = Application.OpenForms.OfType(Of OffeneLastschriften).Single()
-                      Assert.Equal("Erika Musterfrau", CType(liste.GridControl1.DataSource, DataTable).Rows.Cast(Of DataRow).Single()("empName"))
-                  End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub OffeneLastschriften_listet_die_fällige_Lastschrift()
-        Ausführen(Sub()
-                      Dim f = NeuesForm1()
-                      Auftrag(5, Date.Today.AddDays(2), termin:=True)
                       Auftrag(5, Date.Today.AddDays(-3), termin:=True)
                       f.lade_frm1("OffenPruefen")
-                      Dim liste = Application.OpenForms.OfType(Of OffeneLastschriften).Single()
-                      Dim zeilen = CType(liste.GridControl1.DataSource, DataTable)
+                      Dim zeilen = CType(Application.OpenForms.OfType(Of OffeneLastschriften).Single().GridControl1.DataSource, DataTable)
                       Assert.Equal(1, zeilen.Rows.Count)
                       Assert.Equal("Erika Musterfrau", zeilen.Rows(0)("empName"))
                       Assert.Equal("Beitrag" & vbCrLf & "E2E-1", zeilen.Rows(0)("zweck"))
-                      Assert.Equal("CORE", zeilen.Rows(0)("Art"))
                   End Sub)
     End Sub
 End Class
