@@ -286,6 +286,8 @@ Public Class BefehlszeilenTests
         Ausführen(Sub()
                       Dim f = NeuesForm1()
                       Auftrag(5, Date.Today.AddDays(2))
+                      ' Sonst lädt Upgrade die gespeicherten Einstellungen und der Haken bleibt aus.
+                      ElviLia.My.MySettings.Default.lUpgraded = True
                       ElviLia.My.MySettings.Default.Zeige_Bonusleiste = True
                       Dim offen = False
                       AddHandler f.BarCheckItem1.CheckedChanged, Sub()
