@@ -213,7 +213,7 @@ Partial Public Class Form1
         Dim CBKonto As DevExpress.XtraEditors.Repository.RepositoryItemComboBox = bei_ekonoauszüge_Kontowählen.Edit
 
         Dim contact As FinTS.FinContact = bei_ekonoauszüge_bankwählen.EditValue
-        Dim Banknehmer As String = contact.ContactName
+        Dim Banknehmer As String = contact?.ContactName
         Dim Kontonummer As String = bei_ekonoauszüge_Kontowählen.EditValue
 
         If Banknehmer = String.Empty Or Kontonummer = String.Empty Then

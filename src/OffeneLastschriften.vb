@@ -8,7 +8,7 @@ Public Class OffeneLastschriften
     Private Sub OffeneLastschriften_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' The rows the OffenPruefen mode counts and opens this window for: every order with an
         ' execution date after yesterday, transfers included.
-        Dim dt As DataTable = access.ACCESSAusführen("Select empName, empaccnr, empblz, betrag, ueberwzweck1, ueberwzweck2, execute_date, iif(Art=1,'B2B','CORE') as Art from Bank where execute_date > ? order by execute_date", New OleDbParameter("@datum", Date.Now.Date.AddDays(-1)))
+        Dim dt As DataTable = access.ACCESSAusführen("Select empName, empaccnr, empblz, betrag, ueberwzweck1, ueberwzweck2, execute_date, iif(debit_remitt=4,'Überweisung',iif(Art=1,'B2B','CORE')) as Art from Bank where execute_date > ? order by execute_date", New OleDbParameter("@datum", Date.Now.Date.AddDays(-1)))
         dt.Columns.Add("zweck")
         For Each zeile As DataRow In dt.Rows
             zeile("zweck") = (zeile("ueberwzweck1").ToString & vbCrLf & zeile("ueberwzweck2").ToString).Trim

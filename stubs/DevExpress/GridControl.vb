@@ -119,7 +119,12 @@ Namespace DevExpress.XtraGrid
                 Liste.AutoSizeRowsMode = If(v.OptionsView.RowAutoHeight, DataGridViewAutoSizeRowsMode.DisplayedCells, DataGridViewAutoSizeRowsMode.None)
                 Liste.RowCount = 0
                 If Liste.ColumnCount > 0 Then Liste.RowCount = v.Zeilen.Count
-                If v.OptionsView.RowAutoHeight AndAlso Liste.RowCount <= 500 Then Liste.AutoResizeRows(DataGridViewAutoSizeRowsMode.AllCells)
+                If v.OptionsView.RowAutoHeight AndAlso Liste.RowCount <= 500 Then
+                    ' Each row holds every line of its tallest cell: Mono draws a cell's text 4 px inside the cell and leaves out a line that does not fit whole.
+                    For Each r As DataGridViewRow In Liste.Rows
+                        r.Height = Math.Max(Liste.RowTemplate.Height, r.Cells.Cast(Of DataGridViewCell)().Max(Function(c) TextRenderer.MeasureText(CStr(c.FormattedValue), Liste.Font).Height) + 4)
+                    Next
+                End If
                 _gruppenfeld.Visible = v.OptionsView.ShowGroupPanel
                 _gruppenfeld.Text = If(v.Gruppen.Count = 0, "Zum Gruppieren eine Spalte wählen", "Gruppiert nach: " & String.Join(", ", v.Gruppen.Select(Function(c) c.Caption)))
                 FußZeigen()

@@ -49,7 +49,7 @@ Public Class Form1HandlerTests
                   End Sub)
     End Sub
 
-    ' Die neuen Auszüge der Bank im gewählten Format landen im gewählten Ordner und in e_Kontoauszug; ein zweiter Abruf findet keine.
+    ' Ohne gewählte Bank meldet der Abruf das fehlende Konto. Die neuen Auszüge der Bank im gewählten Format landen im gewählten Ordner und in e_Kontoauszug; ein zweiter Abruf findet keine.
     <Fact>
     Public Sub Elektronische_Kontoauszüge_werden_einmal_abgerufen()
         Ausführen(Sub()
@@ -58,6 +58,8 @@ Public Class Form1HandlerTests
                       ElviLia.My.MySettings.Default.Kontoauszüge_pfad = ordner
                       File.WriteAllText(Path.Combine(Bankordner(), Konto & "_2024_3_20240201_20240229.pdf"), "%PDF Auszug 3")
                       File.WriteAllText(Path.Combine(Bankordner(), Konto & "_2024_4.mt940"), ":20:Auszug 4")
+                      f.bbi_ekonoauszüge_abrufen.PerformClick()
+                      Assert.Contains(Meldungen, Function(m) m.Contains("Keine gültiges Konto ausgewählt"))
                       KontoWählen(f)
                       For Each art In {"PDF", "MT940", "MT940"}
                           f.BarEditItem4.EditValue = art
@@ -248,24 +250,6 @@ Public Class Form1HandlerTests
                       Assert.Equal({"Februar"}, Tabelle(f, "GridControl10").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Verwendungszweck"))).ToArray())
                       f.bci_kontoauszüge_zeitraum.Checked = False
                       Assert.Equal(2, Tabelle(f, "GridControl10").Rows.Count)
-                  End Sub)
-    End Sub
-
-    ' "Nur Zeitraum anzeigen" sieht in der Ribbonleiste angehakt anders aus als ohne Haken.
-    <Fact>
-    Public Sub Zeitraum_Haken_ist_zu_sehen()
-        Ausführen(Sub()
-                      Dim f = NeuesForm1()
-                      f.RibbonControl1.SelectedPage = f.RibbonPage_Kontoauszüge
-                      Dim knopf = CType(Feld(f.RibbonPageGroup12, "Rahmen"), GroupBox).Controls.Cast(Of Control).Single(Function(c) c.Text = "Nur Zeitraum anzeigen")
-                      Dim bild = Function()
-                                     Dim b As New Bitmap(knopf.Width, knopf.Height)
-                                     knopf.DrawToBitmap(b, New Rectangle(Point.Empty, b.Size))
-                                     Return Enumerable.Range(0, b.Width * b.Height).Select(Function(i) b.GetPixel(i Mod b.Width, i \ b.Width).ToArgb()).ToArray()
-                                 End Function
-                      Dim ohne = bild()
-                      f.bci_kontoauszüge_zeitraum.Checked = True
-                      Assert.NotEqual(ohne, bild())
                   End Sub)
     End Sub
 

@@ -282,17 +282,17 @@ Public Class FormularTests
                   End Sub)
     End Sub
 
-    ' OffenPruefen öffnet die Erinnerung mit jedem Auftrag, der ab heute fällig ist, Überweisungen eingeschlossen.
+    ' OffenPruefen öffnet die Erinnerung mit jedem Auftrag, der ab heute fällig ist, Überweisungen eingeschlossen und als solche benannt.
     <Fact>
     Public Sub Erinnerung_listet_die_fälligen_Aufträge()
         Ausführen(Sub()
                       Dim f = NeuesForm1()
                       Auftrag(4, Date.Today.AddDays(2), termin:=True)
                       Auftrag(5, Date.Today.AddDays(-3), termin:=True)
+                      Auftrag(5, Date.Today.AddDays(3), "Hans Schuldner", termin:=True)
                       f.lade_frm1("OffenPruefen")
                       Dim zeilen = CType(Application.OpenForms.OfType(Of OffeneLastschriften).Single().GridControl1.DataSource, DataTable)
-                      Assert.Equal(1, zeilen.Rows.Count)
-                      Assert.Equal("Erika Musterfrau", zeilen.Rows(0)("empName"))
+                      Assert.Equal({"Erika Musterfrau|Überweisung", "Hans Schuldner|CORE"}, zeilen.Rows.Cast(Of DataRow).Select(Function(r) r("empName") & "|" & r("Art")).ToArray())
                       Assert.Equal("Beitrag" & vbCrLf & "E2E-1", zeilen.Rows(0)("zweck"))
                   End Sub)
     End Sub
