@@ -309,7 +309,7 @@ Partial Public Class Form1
                         " - " & (New Date(statement.ToDate.Year, statement.ToDate.Month, statement.ToDate.Day)).ToString("dd.MM.yyyy")
 
                     Dim pfad As String
-                    pfad = IO.Path.Combine(My.Settings.Kontoauszüge_pfad, "Kontoauszug" & StmtNo.ToString & "_" & Date.Now.ToString("yyyyMMdd") &
+                    pfad = IO.Path.Combine(My.Settings.Kontoauszüge_pfad, "Kontoauszug" & StmtNo.ToString & "_" & Kontonummer & "_" & Date.Now.ToString("yyyyMMdd") &
                             "." & statement.StmtFormat.ToString)
                     Using file = New IO.FileStream(pfad, IO.FileMode.Create, IO.FileAccess.Write)
                         file.Write(statement.StmtBuffer.Bytes, statement.StmtBuffer.Offset, statement.StmtBuffer.Length)
@@ -339,7 +339,7 @@ Partial Public Class Form1
 
     Private Sub bei_ekonoauszüge_bankwählen_EditValueChanged(sender As Object, e As EventArgs) Handles bei_ekonoauszüge_bankwählen.EditValueChanged
         Dim contact As FinTS.FinContact = bei_ekonoauszüge_bankwählen.EditValue
-        Dim Banknehmer As String = contact.ContactName
+        Dim Banknehmer As String = contact?.ContactName
         Dim Kontonummer As String = bei_ekonoauszüge_Kontowählen.EditValue
         Try
             If contact.IsSynchronised = False Then

@@ -17,7 +17,7 @@ Partial Public Class Form1
 
         Dim alleInfo As Boolean = False
         Dim FinContactInfo As FinContact = DirectCast(bei_ekonoauszüge_bankwählen.EditValue, FinContact)
-        Dim BankName As String = FinContactInfo.ContactName
+        Dim BankName As String = FinContactInfo?.ContactName
 
         Dim BankAccountNumber As String = bei_ekonoauszüge_Kontowählen.EditValue
         If BankName <> String.Empty And BankAccountNumber <> String.Empty Then
@@ -53,7 +53,7 @@ Partial Public Class Form1
             Exit Sub
         End Try
 
-        If te_kauszug_nr.EditValue = String.Empty Then
+        If te_kauszug_nr.EditValue = String.Empty Or IsNumeric(te_kauszug_nr.EditValue) = False Then
             ms_fehler("Bitte alle relevanten Felder füllen!")
             Exit Sub
         End If
@@ -92,7 +92,7 @@ Partial Public Class Form1
                 Dim resultAcctStmt As FinAcctStmt = AcctStmtOrder.AcctStmts(t)
 
                 Dim jetzt As Date = Date.Now
-                Dim nummer = CInt(te_kauszug_nr.EditValue)
+                Dim nummer = If(resultAcctStmt.StmtNo <> 0, resultAcctStmt.StmtNo, CInt(te_kauszug_nr.EditValue))
                 Dim Zeitspanne As String
                 Dim Pfad As String
                 ' Keeps only the date part of both bounds, giving the form "dd.MM.yyyy -
@@ -100,20 +100,19 @@ Partial Public Class Form1
                 Zeitspanne = New DateTime(resultAcctStmt.FromDate.Year, resultAcctStmt.FromDate.Month, resultAcctStmt.FromDate.Day).ToString("dd.MM.yyyy") + " - " + New DateTime(resultAcctStmt.ToDate.Year, resultAcctStmt.ToDate.Month, resultAcctStmt.ToDate.Day).ToString("dd.MM.yyyy")
 
 
-                ' Rows match on fetch date (Abholdatum), not on the Jahr column. The range runs
+                ' Rows match on account, year, number and format, fetched this year. The range runs
                 ' from 1 January of the current year to tomorrow, so rows stored with today's
                 ' date-only value fall inside it.
-                Dim de_datatable As DataTable = access.ACCESSAusführen("Select * from e_Kontoauszug where Nummer = " + nummer.ToString + " and Format = '" + My.Settings.Kontoauszug_format + "' and  Abholdatum BETWEEN #" + Date.Now.Year.ToString + " 01 01# and #" + Date.Now.AddDays(1).ToString("yyyy MM dd") + "#")
+                Dim de_datatable As DataTable = access.ACCESSAusführen("Select * from e_Kontoauszug where Nummer = " + nummer.ToString + " and Format = '" + My.Settings.Kontoauszug_format + "' and  Abholdatum BETWEEN #" + Date.Now.Year.ToString + " 01 01# and #" + Date.Now.AddDays(1).ToString("yyyy MM dd") + "# and Kontonummer = ? and Jahr = ?", New OleDbParameter() {New OleDbParameter("@Kontonummer", BankAccountNumber), New OleDbParameter("@Jahr", CInt(te_eauszug_jahr.EditValue))})
                 If de_datatable.Rows.Count > 0 Then
-                    ' This delete filters on number and date range but not on format, so
-                    ' refetching a number replaces every matching row from this year.
-                    access.ACCESSAusführen("Delete from e_Kontoauszug where Nummer = " + nummer.ToString + " and  Abholdatum BETWEEN #" + Date.Now.Year.ToString + " 01 01# and #" + Date.Now.AddDays(1).ToString("yyyy MM dd") + "#")
+                    ' Refetching a number replaces only the same statement of this account.
+                    access.ACCESSAusführen("Delete from e_Kontoauszug where Nummer = " + nummer.ToString + " and  Abholdatum BETWEEN #" + Date.Now.Year.ToString + " 01 01# and #" + Date.Now.AddDays(1).ToString("yyyy MM dd") + "# and Format = ? and Kontonummer = ? and Jahr = ?", New OleDbParameter() {New OleDbParameter("@Format", My.Settings.Kontoauszug_format), New OleDbParameter("@Kontonummer", BankAccountNumber), New OleDbParameter("@Jahr", CInt(te_eauszug_jahr.EditValue))})
                 End If
                 Dim dateiname = My.Settings.Kontoauszüge_pfad
 
-                ' Produces a name like "Kontoauszug5_yyyyMMdd.Pdf", using the enum name of
-                ' StmtFormat. Fetching the same number twice on one day targets the same file.
-                Pfad = Path.Combine(dateiname, "Kontoauszug" + nummer.ToString + "_" + Date.Now.ToString("yyyyMMdd") + "." + resultAcctStmt.StmtFormat.ToString)
+                ' Produces a name like "Kontoauszug5_2024_1234567_yyyyMMdd.Pdf", using the enum name of
+                ' StmtFormat. Fetching the same statement of an account twice on one day targets the same file.
+                Pfad = Path.Combine(dateiname, "Kontoauszug" + nummer.ToString + "_" + CInt(te_eauszug_jahr.EditValue).ToString + "_" + BankAccountNumber + "_" + Date.Now.ToString("yyyyMMdd") + "." + resultAcctStmt.StmtFormat.ToString)
 
                 ' FileMode.Create truncates an existing file of the same name instead of failing.
                 Using fs = New FileStream(Pfad, FileMode.Create, FileAccess.Write)
@@ -207,7 +206,11 @@ Partial Public Class Form1
             ms_fehler("Bitte einen Datensatz auswählen")
         Else
             Dim filename As String = gv_e_auszüge.GetRowCellValue(index(0), "Pfad").ToString
-            Process.Start(filename)
+            If File.Exists(filename) Then
+                Process.Start(filename)
+            Else
+                MsgBox("Die Datei exestiert nicht mehr.", MsgBoxStyle.Critical)
+            End If
         End If
     End Sub
 
@@ -384,9 +387,8 @@ Partial Public Class Form1
                 statementTextBox.AppendText((ChrW(13)) + (ChrW(10)))
 
                 ' Removes today's total-value row for this account first, so there is at most one
-                ' 'Amount' row per account per day. The LIKE pattern '%' + number also matches any
-                ' AcctNo that ends with this number.
-                Dim de_datatable As DataTable = access.ACCESSAusführen("Delete from Kontoauszug where EntryDate = '" + DateTime.Now.ToString("dd.MM.yyyy") + "' and Geprüft = 'Amount' and AcctNo like ?", New OleDbParameter() {New OleDbParameter("@AcctNo", "%" + BankAccountNumber)})
+                ' 'Amount' row per account per day.
+                Dim de_datatable As DataTable = access.ACCESSAusführen("Delete from Kontoauszug where EntryDate = '" + DateTime.Now.ToString("dd.MM.yyyy") + "' and Geprüft = 'Amount' and AcctNo = ?", New OleDbParameter() {New OleDbParameter("@AcctNo", BankAccountNumber)})
 
                 Dim gesamtwert As String = SoH.TotalValue.ToString
                 ' Decimal.ToString without a format has no group separator, so replacing "." only

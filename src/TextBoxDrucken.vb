@@ -10,7 +10,7 @@ Public Class TextBoxDrucken
     Private Coll As List(Of String) = New List(Of String)
 
     Public Sub Print(Document As PrintDocument, TextBox As TextBox, ForeColor As Brush, Font As String, FontSize As Integer, FontStyle As FontStyle, e As PrintPageEventArgs)
-        TextBox.Text = TextBox.Text.Replace(vbCr, vbCrLf)
+        TextBox.Text = TextBox.Text.Replace(vbCrLf, vbCr).Replace(vbCr, vbCrLf)
 
         ' get area in which text may be printed
         Dim leftMargin As Decimal = Document.DefaultPageSettings.Margins.Left
@@ -24,8 +24,8 @@ Public Class TextBoxDrucken
 
         Dim drawArea As New Rectangle(leftMargin, topMargin, 0, 0)
 
-        Dim drawFont As New Font(TextBox.Font.FontFamily, TextBox.Font.Size, TextBox.Font.Style)
-        Dim drawBrush As New SolidBrush(TextBox.ForeColor)
+        Dim drawFont As New Font(Font, FontSize, FontStyle)
+        Dim drawBrush As Brush = ForeColor
 
         Dim strPart As String
 
@@ -94,5 +94,6 @@ Public Class TextBoxDrucken
 
             Next
         End If
+        drawFont.Dispose()
     End Sub
 End Class

@@ -71,6 +71,35 @@ Public Class Form1HandlerTests
                   End Sub)
     End Sub
 
+    ' Ohne Bank meldet der Abruf nach Nummer das fehlende Konto, eine Nummer aus Buchstaben wird abgewiesen. Dieselbe Nummer
+    ' zweier Konten am selben Tag ergibt zwei Dateien und zwei Einträge; ein erneuter Abruf ersetzt nur den eigenen.
+    <Fact>
+    Public Sub Kontoauszug_wird_nach_Nummer_abgerufen()
+        Ausführen(Sub()
+                      Bankkontakt("Zweitbank", Blz, "1234567", "DE02120300000000202051")
+                      Dim f = NeuesForm1()
+                      ElviLia.My.MySettings.Default.Kontoauszüge_pfad = Directory.CreateDirectory(Path.Combine(HomeOrdner, "Auszüge")).FullName
+                      File.WriteAllText(Path.Combine(Bankordner(), Konto & "_2024_3.pdf"), "Auszug A")
+                      File.WriteAllText(Path.Combine(Bankordner(), "1234567_2024_3.pdf"), "Auszug B")
+                      f.SimpleButton10.PerformClick()
+                      Assert.Contains(Meldungen, Function(m) m.Contains("Keine gültiges Konto ausgewählt"))
+                      KontoWählen(f)
+                      f.BarEditItem4.EditValue = "PDF"
+                      f.te_eauszug_jahr.EditValue = "2024"
+                      f.te_kauszug_nr.EditValue = "drei"
+                      f.SimpleButton10.PerformClick()
+                      Assert.Equal("Bitte alle relevanten Felder füllen!", f.BSI_Status.Caption)
+                      f.te_kauszug_nr.EditValue = "3"
+                      For Each konten In {({"Testbank", Konto}), ({"Zweitbank", "1234567"}), ({"Testbank", Konto})}
+                          f.bei_ekonoauszüge_bankwählen.EditValue = f.fcf.Cast(Of FinContact).First(Function(c) c.ContactName = konten(0))
+                          f.bei_ekonoauszüge_Kontowählen.EditValue = konten(1)
+                          f.SimpleButton10.PerformClick()
+                      Next
+                      Assert.Equal({"1234567|Auszug B", Konto & "|Auszug A"},
+                                   Sql("Select Kontonummer, Pfad from e_Kontoauszug order by ID").Rows.Cast(Of DataRow).Select(Function(r) r(0) & "|" & File.ReadAllText(CStr(r(1)))).ToArray())
+                  End Sub)
+    End Sub
+
     ' Die Daueraufträge der Bank (pain.001) stehen mit Name, IBAN, Betrag und Zweck in der Textansicht.
     <Fact>
     Public Sub SEPA_Daueraufträge_der_Bank_werden_aufgelistet()

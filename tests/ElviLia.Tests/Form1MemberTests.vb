@@ -226,10 +226,16 @@ Public Class Form1MemberTests
     Public Sub Kontoauszug_als_Text_wird_gedruckt()
         Ausführen(Sub()
                       Dim f = Druckbereit(0)
+                      Dim textfeld = CType(Feld(f, "statementTextBox"), TextBox)
+                      Dim text = textfeld.Text
                       Dim vorschau As New PreviewPrintController
                       f.PrintDocument1.PrintController = vorschau
                       Aufruf(f, "bbi_Kontoauszüge_drucken_ItemClick", Nothing, Nothing)
                       Assert.True(vorschau.GetPreviewPageInfo().Length > 1)
+                      ' Der Text bleibt, wie er war, und wird in der übergebenen Farbe (Rot) gedruckt.
+                      Assert.Equal(text, textfeld.Text)
+                      Dim seite As New System.Drawing.Bitmap(vorschau.GetPreviewPageInfo()(0).Image)
+                      Assert.Contains(Enumerable.Range(0, seite.Width * seite.Height).Select(Function(i) seite.GetPixel(i Mod seite.Width, i \ seite.Width)), Function(p) p.R > 200 AndAlso p.G < 100)
                   End Sub)
     End Sub
 
