@@ -49,7 +49,7 @@ Public Class Form1HandlerTests
                   End Sub)
     End Sub
 
-    ' Ohne gewählte Bank meldet der Abruf das fehlende Konto. Die neuen Auszüge der Bank im gewählten Format landen im gewählten Ordner und in e_Kontoauszug; ein zweiter Abruf findet keine.
+    ' Ohne gewählte Bank meldet der Abruf das fehlende Konto. Die neuen Auszüge der Bank im gewählten Format landen im gewählten Ordner und in e_Kontoauszug; ein zweiter Abruf findet keine. Die Bankwahl lässt sich leeren.
     <Fact>
     Public Sub Elektronische_Kontoauszüge_werden_einmal_abgerufen()
         Ausführen(Sub()
@@ -68,6 +68,7 @@ Public Class Form1HandlerTests
                       Assert.Equal({"3|PDF|01.02.2024 - 29.02.2024|%PDF Auszug 3", "4|MT940|01.01.2024 - 31.12.2024|:20:Auszug 4"},
                                    Sql("Select Nummer, Format, Zeitspanne, Pfad from e_Kontoauszug order by ID").Rows.Cast(Of DataRow).Select(Function(r) r(0) & "|" & r(1) & "|" & r(2) & "|" & File.ReadAllText(CStr(r(3)))).ToArray())
                       Assert.Equal(2, Directory.GetFiles(ordner).Length)
+                      f.bei_ekonoauszüge_bankwählen.EditValue = Nothing
                   End Sub)
     End Sub
 
