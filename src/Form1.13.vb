@@ -308,7 +308,7 @@ Partial Public Class Form1
             dt.Columns.Add("Kontonummer")
             dt.Columns.Add("Kontotyp")
             dt.Columns.Add("Kontoinhaber")
-            dt.Columns.Add("Guthaben")
+            dt.Columns.Add("Guthaben", GetType(Decimal))
             dt.Columns.Add("Saldo vom")
 
             Try
@@ -364,6 +364,7 @@ Partial Public Class Form1
                                 kdetails.te_zugangsname.Text = Contact.ContactName
                                 btn.Tag = kdetails
                                 AddHandler btn.Click, AddressOf kontodetails_öffnen
+                                AddHandler kdetails.FormClosing, AddressOf kontodetails_schließen
 
                                 btn.Appearance.TextOptions.HAlignment = HorzAlignment.Near
 
@@ -456,6 +457,7 @@ Partial Public Class Form1
             groupSummaryItem.SummaryType = SummaryItemType.Sum
             groupSummaryItem.DisplayFormat = "Summe {0:c2}"
             groupSummaryItem.ShowInGroupColumnFooter = gvKontouebersicht.Columns.ColumnByFieldName("Guthaben")
+            gvKontouebersicht.GroupSummary.Clear()
             gvKontouebersicht.GroupSummary.Add(groupSummaryItem)
             gvKontouebersicht.OptionsView.ShowFooter = True '<- show footer
 
@@ -507,6 +509,14 @@ Partial Public Class Form1
         Catch ex As Exception
 
         End Try
+    End Sub
+
+    ' Closing by the user only hides the details form, so its button can show it again.
+    Private Sub kontodetails_schließen(sender As Object, e As FormClosingEventArgs)
+        If e.CloseReason = CloseReason.UserClosing Then
+            e.Cancel = True
+            CType(sender, Form).Hide()
+        End If
     End Sub
 
     Private Function cut_text_zulang(txt As String)
@@ -629,10 +639,11 @@ Partial Public Class Form1
 
             Dim gefunden As Boolean = False
             For x As Integer = 0 To myliste.Count - 1
-                ' Two numbers count as the same account when they match after removing every '0'
-                ' character, e.g. "1234567" and "0001234567". The stored rows are then rewritten
-                ' to the longer form.
-                If dt.Rows(i)(0).ToString.Replace(0, String.Empty) = myliste(x).Replace(0, String.Empty) Then
+                ' Two numbers count as the same account when they match after removing leading
+                ' zeros, e.g. "1234567" and "0001234567". The stored rows are then rewritten to the
+                ' longer form.
+                If dt.Rows(i)(0).ToString.Trim.TrimStart("0"c) = myliste(x).Trim.TrimStart("0"c) Then
+                    gefunden = True
                     If dt.Rows(i)(0).ToString.Trim <> myliste(x).Trim Then
                         If dt.Rows(i)(0).ToString.Trim.Length > myliste(x).Trim.Length Then
                             'nur anpassen

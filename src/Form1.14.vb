@@ -50,7 +50,7 @@ Partial Public Class Form1
                                         kontoname = kontakt.ContactName.Remove(14) & " - " & tab.Rows(i)("AcctNo").ToString
 
                                     Catch ex As Exception
-                                        kontoname = kontakt.ContactName & ".. - " & "*" & tab.Rows(i)("AcctNo").ToString.Remove(0, tab.Rows(i)("AcctNo").ToString.Length - 5)
+                                        kontoname = kontakt.ContactName & ".. - " & "*" & tab.Rows(i)("AcctNo").ToString.Remove(0, Math.Max(0, tab.Rows(i)("AcctNo").ToString.Length - 5))
                                     End Try
 
                                     clb_konten.Items.Add(kontoname)
@@ -123,7 +123,7 @@ Partial Public Class Form1
 
     Private Sub series_anzeigen()
 
-        If clb_konten.CheckedItemsCount = 0 Then
+        If clb_konten.CheckedItemsCount = 0 AndAlso clb_konten.Items.Count > 0 Then
             clb_konten.Items(0).CheckState = CheckState.Checked
         End If
         Try
@@ -383,6 +383,10 @@ Partial Public Class Form1
     End Sub
 
     Private Sub SimpleButton1_Click(sender As Object, e As EventArgs) Handles SimpleButton1.Click
+        If lbc_mitarbeiter.SelectedIndex < 0 Then
+            ms_fehler("Bitte einen Datensatz auswählen")
+            Exit Sub
+        End If
         If te_passwort1.Text = te_passwort2.Text Then
             If te_passwort1.Text = "leer" Then
                 If lbc_mitarbeiter.Items(lbc_mitarbeiter.SelectedIndex) = "Neuer Mitarbeiter" Then
@@ -446,6 +450,10 @@ Partial Public Class Form1
     End Sub
 
     Private Sub SimpleButton2_Click_1(sender As Object, e As EventArgs) Handles SimpleButton2.Click
+        If lbc_mitarbeiter.SelectedIndex < 0 Then
+            ms_fehler("Bitte einen Datensatz auswählen")
+            Exit Sub
+        End If
 
         If lbc_mitarbeiter.Items(lbc_mitarbeiter.SelectedIndex) = "Neuer Mitarbeiter" Then
             Rechteverwaltung_laden()

@@ -232,6 +232,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub lbc_kategorien_MouseDoubleClick(sender As Object, e As MouseEventArgs) Handles lbc_kategorien.MouseDoubleClick
+        If lbc_kategorien.SelectedIndex < 0 Then Exit Sub
         tb_kategorie.Text = lbc_kategorien.Items(lbc_kategorien.SelectedIndex)
         Kategorie_speichern()
     End Sub

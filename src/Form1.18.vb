@@ -170,7 +170,7 @@ Partial Public Class Form1
         ' Only the first selected row is deleted, even when several rows are selected.
         Dim ID As String = gv_über_offen.GetRowCellValue(selectedindex(0), "ID")
 
-        If MsgBox("Wollen sie wirklich ihre Auswahl löschen?", MsgBoxStyle.YesNo, MsgBoxStyle.SystemModal) = MsgBoxResult.Yes Then
+        If MsgBox("Wollen sie wirklich ihre Auswahl löschen?", MsgBoxStyle.YesNo + MsgBoxStyle.SystemModal) = MsgBoxResult.Yes Then
             ' OLE DB binds the ? placeholders by position, not by parameter name.
             access.ACCESSAusführen("delete from Bank where id = ?", New OleDbParameter("@ID", ID))
         End If
@@ -428,7 +428,7 @@ Partial Public Class Form1
 
 
                 If enter = 0 Then
-                    Dim ersetzVBCRLF As String = mytext.Replace(vbCrLf, String.Empty)
+                    mytext = mytext.Replace(vbCrLf, String.Empty)
 
                 ElseIf enter > 0 Then
                     ' Strips the trailing CR LF pair and relies on Enter being the last input. For
@@ -495,7 +495,7 @@ Partial Public Class Form1
             End If
         Catch ex As Exception
             lbl_rechnung.Text = String.Empty
-            tb_ergebnis.Text = "0"
+            mytext = "0"
         End Try
 
         tb_ergebnis.Text = mytext

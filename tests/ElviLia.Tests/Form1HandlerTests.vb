@@ -315,7 +315,7 @@ Public Class Form1HandlerTests
                       Dim salden = Sql("Select AcctNo, Betrag from Kontoauszug where PaymtPurpose = 'Amount'")
                       Assert.Equal({Konto & "=+1049,50"}, salden.Rows.Cast(Of DataRow).Select(Function(r) r("AcctNo") & "=" & r("Betrag")).ToArray())
                       Dim übersicht = CType(f.gcKontouebersicht.DataSource, DataTable).Rows.Cast(Of DataRow)
-                      Assert.Equal("+1049,50", übersicht.Single(Function(r) CStr(r("Kontonummer")) = Konto)("Guthaben"))
+                      Assert.Equal(Of Object)(1049.5D, übersicht.Single(Function(r) CStr(r("Kontonummer")) = Konto)("Guthaben"))
                   End Sub)
     End Sub
 

@@ -164,10 +164,17 @@ Public Class Form1MemberTests
                       Assert.DoesNotContain(Meldungen, Function(m) m.Contains("muss neu synchronisiert werden"))
                       Dim dt = CType(f.gcKontouebersicht.DataSource, DataTable)
                       Dim zeile = Function(k As String) dt.Rows.Cast(Of DataRow).Single(Function(r) CStr(r("Kontonummer")) = k)
-                      Assert.Equal("+1049,50", zeile(Konto)("Guthaben"))
+                      Assert.Equal(Of Object)(1049.5D, zeile(Konto)("Guthaben"))
                       Assert.Equal("04.03.2024", zeile(Konto)("Saldo vom"))
-                      Assert.Equal("-480,00", zeile("1234567")("Guthaben"))
+                      Assert.Equal(Of Object)(-480D, zeile("1234567")("Guthaben"))
                       Assert.Equal("03.03.2024", zeile("1234567")("Saldo vom"))
+                      ' Die Kontodetails öffnen sich nach dem Schließen wieder.
+                      Dim knopf = CType(f.LayoutControl1.Controls(Konto), DevExpress.XtraEditors.SimpleButton)
+                      Dim details = CType(knopf.Tag, Form)
+                      knopf.PerformClick()
+                      details.Close()
+                      knopf.PerformClick()
+                      Assert.True(details.Visible And Not details.IsDisposed)
                   End Sub)
     End Sub
 
@@ -191,6 +198,14 @@ Public Class Form1MemberTests
                           Aufruf(f.clb_konten, "OnKeyDown", New KeyEventArgs(Keys.Space))
                       Next
                       Assert.Equal({"0532013000=True", "0001234567=False"}, f.ChartControl1.Series.Select(Function(s) s.Name & "=" & s.Visible).ToArray())
+                      ' Eine Kontonummer, die sich nur in inneren Nullen unterscheidet, bleibt ein eigenes Konto.
+                      Sql("INSERT INTO Kontoauszug (EntryDate,ValueDate,EntryText,Betrag,PaymtPurpose,AccountIdentification,AcctNo,Geprüft) VALUES (?,?,'Amount','+5,00','Amount',?,?,'Amount')", "05.03.2024", "05.03.2024", "1023004567", "1023004567")
+                      f.dtp_diagramm_bis.Value = #3/30/2024#
+                      Assert.Equal(1, Sql("Select ID from Kontoauszug where AcctNo = '1023004567'").Rows.Count)
+                      ' Sind alle Konten ausgeblendet, bleibt die Kontenliste leer.
+                      File.WriteAllText(Path.Combine(BankingTools, "Settings", "inv.dll"), "#0532013000#1234567#")
+                      f.dtp_diagramm_bis.Value = #3/29/2024#
+                      Assert.Equal(0, f.clb_konten.Items.Count)
                   End Sub)
     End Sub
 
@@ -362,6 +377,13 @@ Public Class Form1MemberTests
                       f.lbc_mitarbeiter.SelectedIndex = f.lbc_mitarbeiter.Items.IndexOf("Kasse")
                       Assert.Equal("Kasse", f.te_name.Text)
                       Assert.True(f.ce_recht_kontostand_einsehen.Checked)
+                      ' Speichern und Löschen ohne gewählten Mitarbeiter ändern nichts.
+                      f.lbc_mitarbeiter.SelectedIndex = -1
+                      f.te_passwort1.Text = ""
+                      f.te_passwort2.Text = ""
+                      Aufruf(f, "SimpleButton1_Click", Nothing, EventArgs.Empty)
+                      Aufruf(f, "SimpleButton2_Click_1", Nothing, EventArgs.Empty)
+                      Assert.Equal(1, Sql("Select * from Rechteverwaltung").Rows.Count)
                   End Sub)
     End Sub
 
