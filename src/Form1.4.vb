@@ -446,10 +446,9 @@ Partial Public Class Form1
         st_db.Close()
         f_db.Close()
         sz_db = sz_db.Replace(".", ",")
-        ' The file holds dot notation, which is turned into a comma before CDbl. CDbl parses with
-        ' the current culture, so these version checks assume a culture whose decimal separator is
-        ' the comma.
-        Dim db_version As Double = CDbl(sz_db)
+        ' The file holds dot notation, which is turned into a comma and parsed with the German
+        ' culture, whatever the current culture is.
+        Dim db_version As Double = Double.Parse(sz_db, Globalization.CultureInfo.GetCultureInfo("de-DE"))
         ' The steps run in ascending order within one call. Each step rewrites the file before the
         ' next one reads it again, so a database at 2.1 passes through 2.2, 2.3 and 2.4 and ends
         ' at 2.5. A new step goes at the end and must match the last version written.
@@ -463,7 +462,7 @@ Partial Public Class Form1
         End If
         sz_db = System.IO.File.ReadAllText(pfad_update)
         sz_db = sz_db.Replace(".", ",")
-        db_version = CDbl(sz_db)
+        db_version = Double.Parse(sz_db, Globalization.CultureInfo.GetCultureInfo("de-DE"))
         If db_version = 2.1 Then
             ACCESSAusführen("ALTER TABLE e_Kontoauszug ADD COLUMN Zeitspanne Text(255)")
             f_db = New FileStream(pfad_update, FileMode.Create)
@@ -474,7 +473,7 @@ Partial Public Class Form1
         End If
         sz_db = System.IO.File.ReadAllText(pfad_update)
         sz_db = sz_db.Replace(".", ",")
-        db_version = CDbl(sz_db)
+        db_version = Double.Parse(sz_db, Globalization.CultureInfo.GetCultureInfo("de-DE"))
         If db_version = 2.2 Then
             ACCESSAusführen("ALTER TABLE Bank ADD COLUMN Lastschriftart Text(255)")
             ACCESSAusführen("ALTER TABLE Bank_erledigt ADD COLUMN Lastschriftart Text(255)")
@@ -486,7 +485,7 @@ Partial Public Class Form1
         End If
         sz_db = System.IO.File.ReadAllText(pfad_update)
         sz_db = sz_db.Replace(".", ",")
-        db_version = CDbl(sz_db)
+        db_version = Double.Parse(sz_db, Globalization.CultureInfo.GetCultureInfo("de-DE"))
         If db_version = 2.3 Then
             ACCESSAusführen("ALTER TABLE Kontoauszug ADD COLUMN Kategorie Text(255) DEFAULT ''")
             f_db = New FileStream(pfad_update, FileMode.Create)
@@ -497,7 +496,7 @@ Partial Public Class Form1
         End If
         sz_db = System.IO.File.ReadAllText(pfad_update)
         sz_db = sz_db.Replace(".", ",")
-        db_version = CDbl(sz_db)
+        db_version = Double.Parse(sz_db, Globalization.CultureInfo.GetCultureInfo("de-DE"))
         If db_version = 2.4 Then
             ACCESSAusführen("ALTER TABLE Rechteverwaltung ADD COLUMN Recht_ueberweisung_ausfuehren yesno")
             ACCESSAusführen("ALTER TABLE Rechteverwaltung ADD COLUMN Recht_lastschrift_ausfuehren yesno")

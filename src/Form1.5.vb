@@ -91,7 +91,7 @@ Partial Public Class Form1
     Public Sub lade_frm1(übergabe As String)
 
         If fcf.Count = 0 Then
-            If MsgBox("Um das SYRINEX-Banking verwenden zu können muss pro User mindestens ein Bankzugang angelegt sein." & vbCrLf & "Wollen Sie jetzt einen neuen Bankzugang anlegen?", MsgBoxStyle.YesNo, MsgBoxStyle.Information) = MsgBoxResult.Yes Then
+            If MsgBox("Um das SYRINEX-Banking verwenden zu können muss pro User mindestens ein Bankzugang angelegt sein." & vbCrLf & "Wollen Sie jetzt einen neuen Bankzugang anlegen?", MsgBoxStyle.YesNo Or MsgBoxStyle.Information) = MsgBoxResult.Yes Then
                 Me.michbeenden = True
                 Me.FORM_AFSADMIN.Run()
                 Me.michbeenden = True
@@ -119,13 +119,13 @@ Partial Public Class Form1
                 access.ACCESSAusführen("ALTER table Bank add execute_date date")
                 access.ACCESSAusführen("ALTER table Bank_erledigt add execute_date date")
             End If
-            dt_anzeigen = access.ACCESSAusführen("Select * from bank where execute_date IS NULL and debit_remitt = 1 or debit_remitt = 3")
+            dt_anzeigen = access.ACCESSAusführen("Select * from bank where execute_date IS NULL and (debit_remitt = 1 or debit_remitt = 3)")
             If dt_anzeigen.Rows.Count > 0 Then
                 For index = 0 To dt_anzeigen.Rows.Count - 1
                     access.ACCESSAusführen("update Bank set execute_date = ? where ID = ?", New OleDbParameter("@datum", dt_anzeigen.Rows(index).Item("datum")), New OleDbParameter("@ID", dt_anzeigen.Rows(index).Item("ID")))
                 Next
             End If
-            dt_anzeigen = access.ACCESSAusführen("Select * from bank_erledigt where execute_date IS NULL and debit_remitt = 1 or debit_remitt = 3")
+            dt_anzeigen = access.ACCESSAusführen("Select * from bank_erledigt where execute_date IS NULL and (debit_remitt = 1 or debit_remitt = 3)")
             If dt_anzeigen.Rows.Count > 0 Then
                 For index = 0 To dt_anzeigen.Rows.Count - 1
                     access.ACCESSAusführen("update bank_erledigt set execute_date = ? where ID = ?", New OleDbParameter("@datum", dt_anzeigen.Rows(index).Item("datum")), New OleDbParameter("@ID", dt_anzeigen.Rows(index).Item("ID")))
@@ -298,7 +298,7 @@ Partial Public Class Form1
                         Dim Dateipfad = übergabe.Split(" ")(1).Replace(Chr(34), String.Empty)
                         If System.IO.File.Exists(Dateipfad) Then
                             Dim txt_pruefsumme As String = System.IO.File.ReadAllText(Dateipfad)
-                            If txt_pruefsumme(txt_pruefsumme.Length - 1) = ";" Then
+                            If txt_pruefsumme.EndsWith(";") Then
                                 txt_pruefsumme = txt_pruefsumme.Remove(txt_pruefsumme.Length - 1)
                             End If
                             Dim splitarray() As String = txt_pruefsumme.Split(";")
@@ -339,7 +339,7 @@ Partial Public Class Form1
                         Dim Dateipfad = übergabe.Split(" ")(1).Replace(Chr(34), String.Empty)
                         If System.IO.File.Exists(Dateipfad) Then
                             Dim txt_pruefsumme As String = System.IO.File.ReadAllText(Dateipfad)
-                            If txt_pruefsumme(txt_pruefsumme.Length - 1) = ";" Then
+                            If txt_pruefsumme.EndsWith(";") Then
                                 txt_pruefsumme = txt_pruefsumme.Remove(txt_pruefsumme.Length - 1)
                             End If
                             Dim splitarray() As String = txt_pruefsumme.Split(";")
@@ -366,7 +366,7 @@ Partial Public Class Form1
                                 sepa_lastschrift_2013(mylist(0))
                             Else
                                 sepa_sammel_lastschrift_2013(mylist.ToArray, True)
-                                access.ACCESSAusführen("Delete from Bank")
+                                access.ACCESSAusführen("Delete from Bank where debit_remitt=5")
                             End If
                         End If
                         If lade_fertig = False Then

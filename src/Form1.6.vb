@@ -16,7 +16,7 @@ Partial Public Class Form1
         For Each fc As FinContact In fcf
             If fc.IsSynchronised = False Then
                 ms_fehler("Ihr Kono '" + fc.ContactName + "' ist nicht synchronisiert. Dies können sie im SYRINEX-Bankingadmin nachholen.")
-            Else
+            ElseIf fc.UPD.FindAccount(cn) IsNot Nothing Then
                 d = True
             End If
         Next
@@ -261,7 +261,7 @@ Partial Public Class Form1
 
         ' End
         If (Me.Visible) Then Me.BringToFront()
-        Return True
+        Return aOrder.Success
 
     End Function
 
@@ -285,13 +285,15 @@ Partial Public Class Form1
 #Region "Auswahlbank löschen"
     Private Sub Button4_Click(sender As System.Object, e As System.EventArgs)
         Dim rows() As Integer = gv_über_offen.GetSelectedRows()
-        Dim id As String = gv_über_offen.GetRowCellValue(rows(0), "ID")
+        If rows.Length = 0 Then ms_fehler("Bitte einen Datensatz auswählen") : Exit Sub
 
         If MsgBox("Wollen sie wirklich ihre Auswahl löschen?", MsgBoxStyle.YesNo + MsgBoxStyle.SystemModal) = MsgBoxResult.Yes Then
-            access.ACCESSAusführen("delete from Bank where id = " & id)
+            For Each row In rows
+                access.ACCESSAusführen("delete from Bank where id = ?", New OleDbParameter("@ID", gv_über_offen.GetRowCellValue(row, "ID")))
+            Next
         End If
 
-        gc_über_offen.DataSource = access.ACCESSAusführen("Select ID,empName as An_Name,empaccnr as An_Kontonummer,empblz as An_Bankleitzahl,betrag as Betrag_in_€,ueberwzweck1 as Überwzweck_1,ueberwzweck2 as Überwzweck_2,name as Von_Name,konummer as Von_Kontonummer,datum as Eintragsdatum,debit_remitt from Bank")
+        gc_über_offen.DataSource = access.ACCESSAusführen("Select ID,empName as An_Name,empaccnr as An_IBAN,empblz as An_BIC,betrag as Betrag_in_€,ueberwzweck1 as Überwzweck_1,ueberwzweck2 as Überwzweck_2,name as Von_Name,konummer as Von_Kontonummer,Terminausführung,execute_date as Ausführungsdatum,debit_remitt from Bank where debit_remitt = 4")
     End Sub
 #End Region
 
@@ -321,7 +323,7 @@ Partial Public Class Form1
         sbBuilder.Append(sValueDate)
         sbBuilder.Append(" "c)
         sbBuilder.Append(sEntryText)
-        sbBuilder.Append(" "c, 43 - sEntryText.Length - sAmt.Length)
+        sbBuilder.Append(" "c, Math.Max(0, 43 - sEntryText.Length - sAmt.Length))
         sbBuilder.Append(sAmt)
         sbBuilder.Append(ch)
         sbBuilder.Append(ControlChars.NewLine)

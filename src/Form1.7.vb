@@ -86,7 +86,7 @@ Partial Public Class Form1
                     ' mvmts, because the results are taken from that object afterwards.
                     _SendOrder(mvmts, bank, konto)
 
-                    Dim aMT940() As Swift9xxBase = New Swift9xxBase(0) {}
+                    Dim aMT940() As Swift9xxBase = New Swift9xxBase() {}
 
                     If Not mvmts.BookedTrans Is Nothing Then
                         aMT940 = Swift9xxBase.ReadAllMessages(mvmts.BookedTrans, 940)
@@ -163,10 +163,12 @@ Partial Public Class Form1
             pKEY.SetValue(String.Empty, name1)
             pKEY.SetValue(contenttyp, typ)
             pKEY.SetValue(Anwahlidl, text)
+            pKEY.Close()
             pKEY = My.Computer.Registry.ClassesRoot.CreateSubKey(shell)
             ' An empty ShellNew\Nullfile value lets the Explorer "New" menu create an empty file
             ' of this type.
             pKEY.SetValue(neudatei, String.Empty)
+            pKEY.Close()
             Dim name2 As String = namedesdateityps
             Dim name3 As String = namedesdateityps & "\shell\open\command"
             Dim name5 As String = namedesdateityps & "\DefaultIcon"
@@ -183,6 +185,7 @@ Partial Public Class Form1
             Dim ico_ As Microsoft.Win32.RegistryKey
             ico_ = My.Computer.Registry.ClassesRoot.CreateSubKey(name5)
             ico_.SetValue(String.Empty, pfadtoico)
+            pKEY.Close() : shell_.Close() : ico_.Close()
             Registerfile = True
         Catch ex As Exception
             Registerfile = False
@@ -223,19 +226,20 @@ Partial Public Class Form1
             If selectedRows(0) < 0 Then
                 ms_fehler("Bitte einen Datensatz auswählen")
             Else
-                ' Only the first selected row is deleted, even when more rows are selected.
-                Dim ID As String = gv_über_offen.GetRowCellValue(selectedRows(0), "ID")
+                ' Every selected row is deleted.
                 If MsgBox("Wollen sie wirklich ihre Auswahl löschen?", MsgBoxStyle.YesNo, MsgBoxStyle.SystemModal) = MsgBoxResult.Yes Then
-                    Dim idParameter As New OleDbParameter("@id", OleDbType.Integer)
-                    idParameter.Value = ID
-                    ' OleDb binds "?" placeholders by position, so the parameter name plays no
-                    ' part in the match.
-                    access.ACCESSAusführen("delete from Bank where id = ?", idParameter)
+                    For Each row In selectedRows
+                        Dim idParameter As New OleDbParameter("@id", OleDbType.Integer)
+                        idParameter.Value = gv_über_offen.GetRowCellValue(row, "ID")
+                        ' OleDb binds "?" placeholders by position, so the parameter name plays no
+                        ' part in the match.
+                        access.ACCESSAusführen("delete from Bank where id = ?", idParameter)
+                    Next
                 End If
 
-                ' The grid is reloaded whatever the answer was. The aliases become the grid column
-                ' names, and only rows with debit_remitt = 1 are listed.
-                gc_über_offen.DataSource = access.ACCESSAusführen("Select ID,empName as An_Name,empaccnr as An_Kontonummer,empblz as An_Bankleitzahl,betrag as Betrag_in_€,ueberwzweck1 as Überwzweck_1,ueberwzweck2 as Überwzweck_2,name as Von_Name,konummer as Von_Kontonummer,datum as Eintragsdatum,debit_remitt from Bank where debit_remitt = 1")
+                ' The grid is reloaded whatever the answer was, with the columns and the open
+                ' transfers (debit_remitt = 4) that laden shows.
+                gc_über_offen.DataSource = access.ACCESSAusführen("Select ID,empName as An_Name,empaccnr as An_IBAN,empblz as An_BIC,betrag as Betrag_in_€,ueberwzweck1 as Überwzweck_1,ueberwzweck2 as Überwzweck_2,name as Von_Name,konummer as Von_Kontonummer,Terminausführung,execute_date as Ausführungsdatum,debit_remitt from Bank where debit_remitt = 4")
             End If
 
         End If

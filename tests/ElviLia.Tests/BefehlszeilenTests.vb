@@ -140,11 +140,13 @@ Public Class BefehlszeilenTests
 
                           Auftrag(5, Date.Today.AddDays(2), "Erika Musterfrau", "DE02120300000000202051", 7D)
                           Auftrag(5, Date.Today.AddDays(2), "Hans Schuldner", "DE12500105170648489890", 8D)
+                          Auftrag(4, Date.Today.AddDays(2))
                           f.lade_frm1("sepa_sammellastschrift_alle")
                           Assert.Equal({2, 2}, vorschau)
                           Assert.Equal(2, Ausgang().Length)
                           Assert.True(Eingereicht("<CtrlSum>15.00</CtrlSum>"))
-                          Assert.Equal(0, Sql("Select * from Bank").Rows.Count)
+                          ' Die offene Überweisung bleibt.
+                          Assert.Equal(4, Sql("Select debit_remitt from Bank").Rows.Cast(Of DataRow).Single()(0))
                       Finally
                           Environment.CurrentDirectory = vorher
                       End Try
@@ -269,7 +271,11 @@ Public Class BefehlszeilenTests
     Public Sub Abbu_meldet_nach_der_Einstellung_Termin()
         Ausführen(Sub()
                       Dim f = NeuesForm1()
+                      ' Ein Auftrag der Art 3 behält beim Start sein Ausführungsdatum.
+                      Dim tabellen = {"Bank", "Bank_erledigt"}
+                      For Each t In tabellen : Auftrag(3, Date.Today.AddDays(5), tabelle:=t) : Next
                       f.lade_frm1("abbu 7")
+                      Assert.All(tabellen, Sub(t) Assert.Equal(Date.Today.AddDays(5), Sql("Select execute_date from " & t).Rows(0)(0)))
                       Assert.Contains(Meldungen, Function(m) m.Contains("Lastschrift nicht mehr möglich"))
                       Einstellungen("Termin=true")
                       f.lade_frm1("abbu 7")

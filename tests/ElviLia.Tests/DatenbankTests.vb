@@ -42,6 +42,11 @@ Public Class DatenbankTests
                       Aufruf(f, "db_felder_testen")
                       Assert.Equal(vorher, Schema())
                       Assert.Equal("2.5", File.ReadAllText(update).Trim)
+                      ' Unter einer Kultur mit Dezimalpunkt ebenso.
+                      Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+                      File.Delete(update)
+                      Aufruf(f, "db_felder_testen")
+                      Assert.Equal("2.5", File.ReadAllText(update).Trim)
                   End Sub)
     End Sub
 

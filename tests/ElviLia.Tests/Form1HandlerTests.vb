@@ -363,4 +363,41 @@ Public Class Form1HandlerTests
                       Assert.Same(f.XtraTabPage3, f.XtraTabControlme.SelectedTabPage)
                   End Sub)
     End Sub
+
+    ' Löschen der offenen Überweisungen (Button4_Click): ohne Auswahl nichts, sonst die ganze Auswahl;
+    ' die Tabelle zeigt danach wieder nur die offenen Überweisungen.
+    <Fact>
+    Public Sub Überweisungen_löschen_löscht_die_Auswahl()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      Aufruf(f, "Button4_Click", Nothing, EventArgs.Empty)
+                      Dim behalten = Auftrag(4, Date.Today)
+                      Auftrag(4, Date.Today, "Hans Schuldner")
+                      Auftrag(4, Date.Today, "Otto Normal")
+                      Auftrag(5, Date.Today)
+                      f.laden()
+                      Dim gv = Feld(f, "gv_über_offen")
+                      GetType(GridView).GetField("_auswahl", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(gv, New List(Of Integer) From {1, 2})
+                      Antwort = DialogResult.Yes
+                      Aufruf(f, "Button4_Click", Nothing, EventArgs.Empty)
+                      Assert.Equal(2, Sql("Select * from Bank").Rows.Count)
+                      Assert.Equal(behalten, CInt(Tabelle(f, "gc_über_offen").Rows.Cast(Of DataRow).Single()("ID")))
+                      Assert.True(Tabelle(f, "gc_über_offen").Columns.Contains("An_IBAN"))
+                  End Sub)
+    End Sub
+
+    ' Umsatzabruf (statementButton_Click) ohne gebuchte Umsätze: kein Fehler. Ohne erreichbare Bank meldet _SendOrder den Fehlschlag.
+    <Fact>
+    Public Sub Umsatzabruf_ohne_Umsätze_und_ohne_Bank()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      KontoWählen(f)
+                      Dim c As FinContact = f.bei_ekonoauszüge_bankwählen.EditValue
+                      Dim abruf = New FinAcctMvmtsSpecifiedPeriodBuilder(c).Build(c.UPD.FindAccount(Konto).Acct, False, New Subsembly.Swift.SwiftDate, New Subsembly.Swift.SwiftDate, 0, Nothing)
+                      Assert.False(CBool(Aufruf(f, "_SendOrder", abruf, c, Konto)))
+                      Bankordner()
+                      Aufruf(f, "statementButton_Click", Nothing, EventArgs.Empty)
+                      Assert.Empty(Meldungen)
+                  End Sub)
+    End Sub
 End Class
