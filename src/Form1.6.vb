@@ -16,7 +16,7 @@ Partial Public Class Form1
         For Each fc As FinContact In fcf
             If fc.IsSynchronised = False Then
                 ms_fehler("Ihr Kono '" + fc.ContactName + "' ist nicht synchronisiert. Dies können sie im SYRINEX-Bankingadmin nachholen.")
-            ElseIf fc.UPD.FindAccount(cn) IsNot Nothing Then
+            Else
                 d = True
             End If
         Next
