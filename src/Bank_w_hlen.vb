@@ -77,7 +77,8 @@ Public Class Bank_wählen
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        ' Uses the first selected row; the grid needs at least one row.
+        ' Uses the first selected row; with no row to choose, the dialog closes without a bank access.
+        If GridView1.SelectedRowsCount = 0 Then Me.Close() : Exit Sub
         Dim Bankzugang As String = GridView1.GetRowCellValue(GridView1.GetSelectedRows()(0), "Bankzugang")
         Form1.resum_contactname = Bankzugang
         If CheckBox1.Checked Then

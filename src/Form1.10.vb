@@ -158,8 +158,8 @@ Partial Public Class Form1
                     End If
 
                 End If
-                ' A row that throws while its transaction is built, such as one with an amount
-                ' that cannot be parsed, is left out of the batch with no message.
+                ' A row that throws while its transaction is built, such as one with an invalid
+                ' IBAN, is reported and ends the whole batch before anything is sent.
                 Try
                     Dim txninfo As New SepaDirectDebitTransactionInformation
                     txninfo.CreditorSchemeIdentification = glaeubigerid
@@ -184,7 +184,8 @@ Partial Public Class Form1
 
                     creditorinfoforpayment.TransactionInformations.Add(txninfo)
                 Catch ex As Exception
-
+                    MsgBox("Die Lastschrift an " & name & " ist fehlerhaft, die Sammellastschrift wurde nicht ausgeführt: " & ex.Message, vbCritical)
+                    Exit Sub
                 End Try
 
             Next
@@ -225,7 +226,8 @@ Partial Public Class Form1
                     Exit Sub
                 End If
             Catch ex As Exception
-
+                MsgBox("Die Vorschau der Sammellastschrift konnte nicht angezeigt werden, die Sammellastschrift wurde nicht ausgeführt: " & ex.Message, vbCritical)
+                Exit Sub
             End Try
 
             Try
@@ -358,7 +360,7 @@ Partial Public Class Form1
 
         values(4) = GridView8.GetRowCellValue(selectedrows(0), "Betrag_in_€")
         values(5) = GridView8.GetRowCellValue(selectedrows(0), "Überwzweck_1")
-        values(6) = GridView8.GetRowCellValue(selectedrows(0), "Überwzweck_2")
+        values(6) = GridView8.GetRowCellValue(selectedrows(0), "Überwzweck_2").ToString
         values(7) = GridView8.GetRowCellValue(selectedrows(0), "Von_Name")
         values(8) = GridView8.GetRowCellValue(selectedrows(0), "Von_Kontonummer")
         values(9) = GridView8.GetRowCellValue(selectedrows(0), "Eintragsdatum")
@@ -367,9 +369,9 @@ Partial Public Class Form1
         gv10.Rows.Add(values(0), values(1), values(2), values(3), values(4), values(5), values(6), values(7), values(8), values(9), values(10))
         GridControl6.DataSource = gv10
 
-        ' RemoveAt uses the view's row handle as the DataTable index. The two agree only while the
-        ' grid shows the table's rows in their stored order, with no sorting or filtering.
-        gv8.Rows.RemoveAt(selectedrows(0))
+        ' The row is found by its ID, because the view's row handle is no DataTable index once the
+        ' grid is sorted, grouped or filtered.
+        gv8.Rows.Remove(gv8.Select("ID = " & values(0))(0))
         GridControl5.DataSource = gv8
 
         ausblenden("ID")
@@ -400,8 +402,8 @@ Partial Public Class Form1
         gv8.Rows.Add(values(0), values(1), values(2), values(3), values(4), values(5), values(6), values(7), values(8), values(9), values(10))
         GridControl5.DataSource = gv8
 
-        ' This has the same handle-as-index rule as the removal from gv8.
-        gv10.Rows.RemoveAt(selectedrows(0))
+        ' The row is found by its ID, as for the removal from gv8.
+        gv10.Rows.Remove(gv10.Select("ID = " & values(0))(0))
         GridControl6.DataSource = gv10
 
     End Sub

@@ -24,17 +24,16 @@ Partial Public Class Form1
             inhalt = inhalt & gv10.Rows(i)(1) & "$" & gv10.Rows(i)(2) & "$" & gv10.Rows(i)(3) & "$" & gv10.Rows(i)(4) & "$" & gv10.Rows(i)(5) & "$" & gv10.Rows(i)(6) & "$" & gv10.Rows(i)(7) & "$" & gv10.Rows(i)(8) & "$" & gv10.Rows(i)(9) & "$" & gv10.Rows(i)(10) & "$" & emp & "%"
 
         Next
-        ' This becomes True only after the save dialog is confirmed. Cancelling the dialog skips
-        ' the delete prompt, the return to the tab and the reload.
+        ' This becomes True only after the file is written. Cancelling the dialog or a failed write
+        ' skips the delete prompt, the return to the tab and the reload.
         Dim gespeichert As Boolean = False
         Try
 
             SaveFileDialog1.Filter = "SYRINEX Bankingfiles (*.syrinexB)|*.syrinexB"
-            ' The short date and time depend on the current culture. "." and ":" are replaced so
-            ' the name is valid on Windows, because ":" is not allowed in file names.
-            SaveFileDialog1.FileName = "SYRINEX_Bankingfile_" & System.DateTime.Now.ToShortDateString.Replace(".", "-") + "_" & System.DateTime.Now.ToShortTimeString.Replace(":", "-") & ".syrinexB"
+            ' The short date and time depend on the current culture. ".", "/" and ":" are replaced so
+            ' the name is valid, because "/" and ":" are not allowed in file names.
+            SaveFileDialog1.FileName = "SYRINEX_Bankingfile_" & System.DateTime.Now.ToShortDateString.Replace(".", "-").Replace("/", "-") + "_" & System.DateTime.Now.ToShortTimeString.Replace(":", "-") & ".syrinexB"
             If SaveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
-                gespeichert = True
                 Dim datei As String = SaveFileDialog1.FileName
                 ' FileMode.Create overwrites an existing file of the same name.
                 Dim filestream As New System.IO.FileStream(datei, System.IO.FileMode.Create)
@@ -42,6 +41,7 @@ Partial Public Class Form1
                 streamwriter.WriteLine(inhalt)
                 streamwriter.Close()
                 filestream.Close()
+                gespeichert = True
             End If
         Catch ex As Exception
             ms_fehler(ex.Message)
@@ -99,7 +99,7 @@ Partial Public Class Form1
 
     Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.Click, PictureBox9.Click
         ' This leaves the export without writing or deleting and goes back to the view it came
-        ' from. For "sepa" the tab is left unchanged.
+        ' from.
         Select Case emp
             Case "über"
                 XtraTabControlme.SelectedTabPageIndex = 0
@@ -109,6 +109,8 @@ Partial Public Class Form1
                 XtraTabControlme.SelectedTabPageIndex = 3
             Case "abbu_f"
                 XtraTabControlme.SelectedTabPageIndex = 4
+            Case "sepa"
+                XtraTabControlme.SelectedTabPageIndex = 6
         End Select
         RibbonControl1.Enabled = True
     End Sub

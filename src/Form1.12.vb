@@ -89,7 +89,7 @@ Partial Public Class Form1
         Dim id As String
         id = GridView12.GetRowCellValue(lRowHandles(0), "ID")
         Dim antwort As MsgBoxResult
-        antwort = MsgBox("Wollen sie wirklich ihre Auswahl löschen?", MsgBoxStyle.YesNo, MsgBoxStyle.SystemModal)
+        antwort = MsgBox("Wollen sie wirklich ihre Auswahl löschen?", MsgBoxStyle.YesNo Or MsgBoxStyle.SystemModal)
         If antwort = MsgBoxResult.Yes Then
             ' The ID is passed as a parameter rather than concatenated into the SQL.
             access.ACCESSAusführen("delete from Bank where id = ?", New OleDb.OleDbParameter("@id", id))
@@ -170,7 +170,7 @@ Partial Public Class Form1
         vonBlz = gv_über_offen.GetRowCellValue(i, "An_Bankleitzahl")
         betrag = gv_über_offen.GetRowCellValue(i, "Betrag_in_€")
         zweck1 = gv_über_offen.GetRowCellValue(i, "Überwzweck_1")
-        zweck2 = gv_über_offen.GetRowCellValue(i, "Überwzweck_2")
+        zweck2 = gv_über_offen.GetRowCellValue(i, "Überwzweck_2").ToString
 
         ' The ordering account comes from Von_Kontonummer, and its bank name selects the FinTS
         ' contact below.
@@ -191,10 +191,11 @@ Partial Public Class Form1
             account = contact.UPD.FindAccount(eigenIban)
         Catch ex As Exception
             Dim antwort As MsgBoxResult
-            antwort = MsgBox("Der Vorgang konnte nicht fortgesetzt werden. Wollen sie die Einstellungen im SYRINEX-Bankingadmin überprüfen?", MsgBoxStyle.YesNo, MsgBoxStyle.SystemModal)
+            antwort = MsgBox("Der Vorgang konnte nicht fortgesetzt werden. Wollen sie die Einstellungen im SYRINEX-Bankingadmin überprüfen?", MsgBoxStyle.YesNo Or MsgBoxStyle.SystemModal)
             If antwort = MsgBoxResult.Yes Then
                 FORM_AFSADMIN.Run()
             End If
+            Exit Sub
         End Try
 
 
@@ -212,7 +213,8 @@ Partial Public Class Form1
         builder.AppendRecordA(remitt.OrderingCustAcct, CType(4, FinDtaBase.DtausType), vWertstellung, remitt.DtausReferenceNumber, vWertstellung)
 
         Dim j As Integer
-        For j = 0 To 10
+        ' One C record for the one transfer.
+        For j = 0 To 0
             builder.AppendRecordC(remitt, Nothing)
         Next
 
@@ -287,7 +289,7 @@ Partial Public Class Form1
                 'es wird gefragt ob das Konto nun angelegt werden soll  
 
                 If MsgBox("Das verwendete Konto für die Dtaus-Datei konnte nicht gefunden werden." & vbNewLine &
-                               "Wollen sie dies jetzt anlegen oder Synchronisieren?", vbYesNo, vbSystemModal) = vbYes Then
+                               "Wollen sie dies jetzt anlegen oder Synchronisieren?", vbYesNo Or vbSystemModal) = vbYes Then
 
 
                     ' This keeps reopening the banking admin until the IBAN is known. If the user
@@ -298,7 +300,7 @@ Partial Public Class Form1
 
                         If MsgBox("Das verwendete Konto für die Dtaus-Datei konnte nicht gefunden werden." & vbNewLine &
                                        "Wollen sie dies jetzt anlegen oder Synchronisieren?",
-                                       vbYesNo, vbSystemModal) = vbYes Then
+                                       vbYesNo Or vbSystemModal) = vbYes Then
                             FORM_AFSADMIN.Run()
 
                         Else

@@ -50,6 +50,7 @@ Public Class SYRINEX_Admin
         ctlLogo.Anchor = Windows.Forms.AnchorStyles.Right Or Windows.Forms.AnchorStyles.Top
 
         frm.ShowDialog()
+        frm.Dispose()
 
         ' ShowDialog blocks, so this runs only after the dialog closes.
         If Form1.lade_fertig Then Form1.laden()

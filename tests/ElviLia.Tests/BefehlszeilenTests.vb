@@ -145,6 +145,16 @@ Public Class BefehlszeilenTests
                           Assert.Equal(2, Ausgang().Length)
                           Assert.True(Eingereicht("<CtrlSum>15.00</CtrlSum>"))
                           Assert.Equal(0, Sql("Select * from Bank").Rows.Count)
+
+                          ' Eine Zeile mit ungültiger IBAN oder eine Vorschau, die nicht geschrieben werden kann, halten die ganze Sammellastschrift an.
+                          File.WriteAllText(datei, Auftrag(5, Date.Today.AddDays(2), "Erika Musterfrau", "DE02120300000000202051", 5D) & ";" & Auftrag(5, Date.Today.AddDays(2), "Hans Schuldner", "DE00500105170648489890", 6D))
+                          f.lade_frm1("sepa_sammellastschrift " & datei)
+                          Sql("UPDATE Bank SET empaccnr = 'DE12500105170648489890'")
+                          Directory.Delete(Path.Combine(HomeOrdner, "C:"), True)
+                          f.lade_frm1("sepa_sammellastschrift " & datei)
+                          Assert.Equal({2, 2}, vorschau)
+                          Assert.Equal(2, Ausgang().Length)
+                          Assert.Equal(2, Sql("Select * from Bank").Rows.Count)
                       Finally
                           Environment.CurrentDirectory = vorher
                       End Try

@@ -336,17 +336,40 @@ Public Class Form1HandlerTests
                   End Sub)
     End Sub
 
-    ' BarButtonItem8: die Auswahl für die .syrinexB-Datei (daten_auswählen "über").
+    ' BarButtonItem8: die Auswahl für die .syrinexB-Datei (daten_auswählen "über"). Verschoben wird die
+    ' gezeigte Zeile, auch ohne Zweck 2; ein Export, der nicht geschrieben werden kann (zu langer Name), löscht nichts.
     <Fact>
     Public Sub Überweisungen_in_Datei_exportieren_öffnet_die_Auswahl()
         Ausführen(Sub()
                       Dim f = NeuesForm1()
-                      Sql("INSERT INTO Bank (empName,empaccnr,empblz,betrag,ueberwzweck1,name,konummer,datum,debit_remitt) VALUES (?,?,?,?,?,?,?,?,1)",
-                          "Erika Musterfrau", "0532013001", Blz, 12.5D, "Alt", "Max Mustermann", Konto, #3/1/2024#)
+                      For Each name In {"Erika Musterfrau", "Hans Schuldner"}
+                          Sql("INSERT INTO Bank (empName,empaccnr,empblz,betrag,ueberwzweck1,name,konummer,datum,debit_remitt) VALUES (?,?,?,?,?,?,?,?,1)",
+                              name, "0532013001", Blz, 12.5D, "Alt", "Max Mustermann", Konto, #3/1/2024#)
+                      Next
                       f.BarButtonItem8.PerformClick()
                       Assert.Same(f.XtraTabPage6, f.XtraTabControlme.SelectedTabPage)
                       Assert.False(f.RibbonControl1.Enabled)
                       Assert.Equal("Erika Musterfrau", Tabelle(f, "GridControl5").Rows(0)("An_Name"))
+
+                      BeiDialog = Sub(d)
+                                      d.Controls.OfType(Of TextBox)().Single().Text = "Hans"
+                                      d.DialogResult = DialogResult.OK
+                                  End Sub
+                      f.GridView8.ShowFilterEditor(f.GridView8.Columns("An_Name"))
+                      Aufruf(f, "Button12_Click", Nothing, EventArgs.Empty)
+                      Assert.Equal("Hans Schuldner", Tabelle(f, "GridControl6").Rows.Cast(Of DataRow).Single()("An_Name"))
+                      Assert.Equal("Erika Musterfrau", Tabelle(f, "GridControl5").Rows.Cast(Of DataRow).Single()("An_Name"))
+
+                      Antwort = DialogResult.Yes
+                      Dim datei = Path.Combine(HomeOrdner, New String("x"c, 300) & ".syrinexB")
+                      BeiDialog = Sub(d) Form1MemberTests.SpeichernUnter(d, datei)
+                      Aufruf(f, "Button13_Click", Nothing, EventArgs.Empty)
+                      Assert.Equal(2, Sql("Select * from Bank").Rows.Count)
+                      Threading.Thread.Sleep(100) : Application.DoEvents() ' der Wächter sieht den Dialog geschlossen
+                      datei = Path.Combine(HomeOrdner, "Export.syrinexB")
+                      Aufruf(f, "Button13_Click", Nothing, EventArgs.Empty)
+                      Assert.StartsWith("Hans Schuldner$", File.ReadAllText(datei))
+                      Assert.Equal("Erika Musterfrau", Sql("Select empName from Bank").Rows.Cast(Of DataRow).Single()(0))
                   End Sub)
     End Sub
 

@@ -95,7 +95,7 @@ Public Class Form1MemberTests
     End Class
 
     ' Gibt im Speichern-Dialog (Mono) den Dateinamen ein und klickt "Speichern".
-    Private Shared Sub SpeichernUnter(d As Form, datei As String)
+    Friend Shared Sub SpeichernUnter(d As Form, datei As String)
         Dim flags = BindingFlags.Instance Or BindingFlags.NonPublic
         Dim dialog = d.GetType.GetField("owner", flags).GetValue(d)
         CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dialog), ComboBox).Text = datei
@@ -379,6 +379,19 @@ Public Class Form1MemberTests
                       Assert.Equal("Erika Musterfrau", ü.te_name.Text)
                       Assert.Equal("", ü.te_referenz.Text)
                       Assert.Equal(Date.Today, ü.dtp_ausführung.Value.Date)
+                  End Sub)
+    End Sub
+
+    ' Hat das Konto der Überweisung keinen Bankzugang, bricht dtaus_ausführen nach der Meldung ab.
+    <Fact>
+    Public Sub Dtaus_ausführen_ohne_Bankzugang_bricht_ab()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      Überweisung(Date.Today, False)
+                      Sql("UPDATE Bank SET konummer = '4711'")
+                      f.laden()
+                      Aufruf(f, "dtaus_ausführen")
+                      Assert.Contains(Meldungen, Function(m) m.Contains("Der Vorgang konnte nicht fortgesetzt werden."))
                   End Sub)
     End Sub
 End Class

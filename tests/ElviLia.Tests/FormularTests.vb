@@ -296,4 +296,16 @@ Public Class FormularTests
                       Assert.Equal("Beitrag" & vbCrLf & "E2E-1", zeilen.Rows(0)("zweck"))
                   End Sub)
     End Sub
+
+    ' Findet Bank_wählen keinen Bankzugang zum Konto, schließt OK den Dialog ohne Auswahl.
+    <Fact>
+    Public Sub Bank_wählen_ohne_passenden_Zugang_schließt_ohne_Auswahl()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      Dim d As New Bank_wählen
+                      d.start("4711")
+                      Aufruf(d, "Button1_Click", Nothing, EventArgs.Empty)
+                      Assert.Equal("", f.resum_contactname)
+                  End Sub)
+    End Sub
 End Class
