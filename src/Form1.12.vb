@@ -370,7 +370,7 @@ jump1:
                         order = builder.Build(acctinfo.Acct, sepadoc)
 
                     Case "HKDSE"
-                        builder = New FinSepaSubmitPostdatedMultDirDebBuilder(cont)
+                        builder = New FinSepaSubmitPostdatedSingDirDebBuilder(cont)
                         order = builder.Build(acctinfo.Acct, sepadoc)
 
                     Case "HKDSC"

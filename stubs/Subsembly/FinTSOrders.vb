@@ -371,6 +371,13 @@ Namespace Subsembly.FinTS
         End Sub
     End Class
 
+    Public Class FinSepaSubmitPostdatedSingDirDebBuilder
+        Inherits FinSepaOrderBuilder
+        Public Sub New(ByVal aContact As FinContact)
+            MyBase.New(aContact, "HKDSE", True)
+        End Sub
+    End Class
+
     Public Class FinSepaSubmitPostdatedBusinessMultDirDebBuilder
         Inherits FinSepaOrderBuilder
         Public Sub New(ByVal aContact As FinContact)

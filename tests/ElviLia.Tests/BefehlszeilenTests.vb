@@ -194,6 +194,17 @@ Public Class BefehlszeilenTests
                       Assert.Equal("True", File.ReadAllText(Path.Combine(HomeOrdner, "fertig.txt")))
                       Assert.True(Eingereicht("ohne Vorschau"))
                       Assert.True(Eingereicht("mit Vorschau"))
+                      ' Eine einzelne Lastschrift geht als HKDSE an die Bank.
+                      Dim mi = SepaMessageInfo.Create(SepaWellKnownMessageInfos.Pain_008_001_02)
+                      Dim msg As SepaDirectDebitPaymentInitiation = mi.NewMessage()
+                      Dim pi As New SepaDirectDebitPaymentInformation With {.CreditorAccountIBAN = New SepaIBAN(Iban), .CreditorAgentBIC = New SepaBIC("COBADEFFXXX"), .RequestedCollectionDate = Date.Today.AddDays(5)}
+                      pi.TransactionInformations.Add(New SepaDirectDebitTransactionInformation With {.Amount = 9D, .MandateIdentification = "M-1", .MandateDateOfSignature = #1/15/2020#, .CreditorSchemeIdentification = "DE98ZZZ09999999999", .DebtorAccountIBAN = New SepaIBAN("DE12500105170648489890"), .DebtorAgentBIC = New SepaBIC(""), .RemittanceInformation = "Einzel"})
+                      msg.PaymentInformations.Add(pi)
+                      Using w As New Xml.XmlTextWriter(Path.Combine(HomeOrdner, "lastschrift.xml"), New System.Text.UnicodeEncoding)
+                          Call New SepaDocument(mi, msg).WriteXml(w)
+                      End Using
+                      f.lade_frm1("sepa_xml " & Path.Combine(HomeOrdner, "lastschrift.xml"))
+                      Assert.Single(Ausgang(), Function(d) d.EndsWith("_HKDSE.xml") AndAlso File.ReadAllText(d).Contains("Einzel"))
                   End Sub)
     End Sub
 
