@@ -24,8 +24,8 @@ Partial Public Class Form1
     End Sub
     ''' <summary>
     ''' Exports the statement grid gc. The format follows the ending of the chosen file name, not
-    ''' the selected filter. The comparison is case-sensitive, so a name ending in ".CSV" or in any
-    ''' other ending writes nothing.
+    ''' the selected filter. The comparison ignores case; a name with any other ending writes
+    ''' nothing.
     ''' </summary>
     Private Sub export_kontoauszug(gc As GridControl)
         Dim save_file_dialog As New SaveFileDialog
@@ -42,15 +42,15 @@ Partial Public Class Form1
         ' format. It always ends in .csv, matching FilterIndex 1.
         save_file_dialog.FileName = ("Kontoauszüge " & von.ToShortDateString & "-" & bis.ToShortDateString & ".csv")
         If save_file_dialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            If save_file_dialog.FileName.EndsWith("csv") Then
+            If save_file_dialog.FileName.ToLower.EndsWith("csv") Then
                 gc.ExportToCsv(save_file_dialog.FileName)
-            ElseIf save_file_dialog.FileName.EndsWith("html") Then
+            ElseIf save_file_dialog.FileName.ToLower.EndsWith("html") Then
                 gc.ExportToHtml(save_file_dialog.FileName)
-            ElseIf save_file_dialog.FileName.EndsWith("pdf") Then
+            ElseIf save_file_dialog.FileName.ToLower.EndsWith("pdf") Then
                 gc.ExportToPdf(save_file_dialog.FileName)
-            ElseIf save_file_dialog.FileName.EndsWith("xls") Then
+            ElseIf save_file_dialog.FileName.ToLower.EndsWith("xls") Then
                 gc.ExportToXls(save_file_dialog.FileName)
-            ElseIf save_file_dialog.FileName.EndsWith("txt") Then
+            ElseIf save_file_dialog.FileName.ToLower.EndsWith("txt") Then
                 gc.ExportToText(save_file_dialog.FileName)
 
             End If
@@ -158,15 +158,18 @@ Partial Public Class Form1
             If MsgBox("Der Vorgang konnte nicht fortgesetzt werden. Wollen sie die Einstellungen im SYRINEX-Bankingadmin überprüfen?", MsgBoxStyle.YesNo Or MsgBoxStyle.SystemModal) = MsgBoxResult.Yes Then
                 FORM_AFSADMIN.Run()
             End If
+            Me.Cursor = Cursors.Default : Me.Enabled = True
             Exit Sub
         End Try
         Dim aufttraggeberaccount As FinAcct = aufttraggeberaccountinfo.Acct
         If aufttraggeberaccount.IBAN Is Nothing Then
             MessageBox.Show("IBAN des Auftraggeberkontos ist nicht vorhanden. Versuchen Sie den Bankkontakt zu synchronisieren um die IBAN zu erhalten. Besteht das Problem weiterhin, dann ist das Konto möglicherweise nicht für SEPA Zahlungen geeignet.")
+            Me.Cursor = Cursors.Default : Me.Enabled = True
             Exit Sub
         End If
         If aufttraggeberaccount.BIC Is Nothing Then
             MessageBox.Show("BIC des Auftraggeberkontos ist nicht vorhanden. Versuchen Sie den Bankkontakt zu synchronisieren um die BIC zu erhalten. Besteht das Problem weiterhin, dann ist das Konto möglicherweise nicht für SEPA Zahlungen geeignet.")
+            Me.Cursor = Cursors.Default : Me.Enabled = True
             Exit Sub
         End If
         Dim builder As New FinSepaSingRemittBuilder(ag)
@@ -182,6 +185,7 @@ Partial Public Class Form1
         End If
         If supp_formats.Length = 0 Then
             MessageBox.Show("SEPA Überweisungen werden nicht unterstützt.")
+            Me.Cursor = Cursors.Default : Me.Enabled = True
             Exit Sub
         End If
 
@@ -190,6 +194,7 @@ Partial Public Class Form1
         Dim zkamessageinfo As SepaWellKnownMessageInfos = SepaMessageInfo.GetZkaWellKnownMessageInfo(supp_formats(0))
         If zkamessageinfo = Nothing Then
             MessageBox.Show("Unbekanntes Format für SEPA Überweisungen.")
+            Me.Cursor = Cursors.Default : Me.Enabled = True
             Exit Sub
         End If
         Dim messageinfo As SepaMessageInfo = SepaMessageInfo.Create(zkamessageinfo)
@@ -277,8 +282,8 @@ Partial Public Class Form1
 
     ''' <summary>
     ''' Writes the document as UTF-16 XML, because UnicodeEncoding with default settings is
-    ''' little-endian with a byte order mark. Cancelling writes nothing and any exception is
-    ''' swallowed. Cursor and form are re-enabled in every case, since both save paths return right
+    ''' little-endian with a byte order mark. Cancelling writes nothing and an error is shown in a
+    ''' message. Cursor and form are re-enabled in every case, since both save paths return right
     ''' after this call.
     ''' </summary>
     Private Sub SepaSpeichern(aDoc As SepaDocument)
@@ -290,12 +295,13 @@ Partial Public Class Form1
                 sfd.RestoreDirectory = True
                 sfd.Filter = "XML (*.xml)|*.xml"
                 If sfd.ShowDialog() = DialogResult.OK Then
-                    Dim writer As New System.Xml.XmlTextWriter(sfd.FileName, enc)
-                    aDoc.WriteDocumentXml(writer)
-                    writer.Close()
+                    Using writer As New System.Xml.XmlTextWriter(sfd.FileName, enc)
+                        aDoc.WriteDocumentXml(writer)
+                    End Using
                 End If
             End Using
         Catch ex As Exception
+            MsgBox("Die SEPA-Datei konnte nicht gespeichert werden: " & ex.Message, MsgBoxStyle.Critical)
         End Try
 
         Me.Cursor = Cursors.Default
@@ -304,9 +310,10 @@ Partial Public Class Form1
 
 
     ''' <summary>
-    ''' Builds one bulk SEPA transfer from several Bank rows. All rows must use the same account,
-    ''' scheduled flag and execution date, otherwise nothing is sent. NurSpeichern only saves XML, and
-    ''' NichtUmfüllen keeps the records from being moved after success.
+    ''' Builds one bulk SEPA transfer from several Bank rows. All rows must be valid and use the same
+    ''' account and scheduled flag, scheduled ones also the same execution date, otherwise nothing is
+    ''' sent. NurSpeichern only saves XML, and NichtUmfüllen keeps the records from being moved
+    ''' after success.
     ''' </summary>
     Private Sub sepa_sammel_überweisung_2013(ids() As String, Optional NichtUmfüllen As Boolean = False, Optional NurSpeichern As Boolean = False)
 
@@ -427,7 +434,7 @@ Partial Public Class Form1
                         MsgBox("Normale Überweisungen und Terminüberweisungen können nicht gemischt werden", MsgBoxStyle.Critical)
                         Exit Sub
                     End If
-                    If execute_date <> Ausführungsdatum Then
+                    If istterminauftrag AndAlso execute_date <> Ausführungsdatum Then
                         MsgBox("Bei einer Sammelüberweisung müssen alle Terminüberweisungen das selbe Ausführungsdatum haben.", MsgBoxStyle.Critical)
                         Exit Sub
                     End If
@@ -456,6 +463,8 @@ Partial Public Class Form1
 
 
                 Catch ex As Exception
+                    MsgBox("Die Überweisung " & id & " kann nicht ausgeführt werden: " & ex.Message, MsgBoxStyle.Critical)
+                    Exit Sub
                 End Try
 
             Next

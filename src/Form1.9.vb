@@ -91,10 +91,11 @@ Partial Public Class Form1
 
             accountInfo = hausbank.UPD.FindAccount(kontonummer)
         Catch ex As Exception
-            If MsgBox("Der Vorgang konnte nicht fortgesetzt werden. Wollen sie die Einstellungen im SYRINEX-Bankingadmin überprüfen?", MsgBoxStyle.YesNo, MsgBoxStyle.SystemModal) = MsgBoxResult.Yes Then
+            If MsgBox("Der Vorgang konnte nicht fortgesetzt werden. Wollen sie die Einstellungen im SYRINEX-Bankingadmin überprüfen?", MsgBoxStyle.YesNo Or MsgBoxStyle.SystemModal) = MsgBoxResult.Yes Then
                 FORM_AFSADMIN.Run()
 
             End If
+            Cursor = Cursors.Default : Me.Enabled = True
             Return
         End Try
         ' Mind you that you can also specify account numbers that aren't listed in the
@@ -104,11 +105,13 @@ Partial Public Class Form1
         ' IBAN and BIC are both needed as the creditor account and agent in the document.
         If account.IBAN Is Nothing Then
             MessageBox.Show("IBAN des Auftraggeberkontos ist nicht vorhanden. Versuchen Sie den Bankkontakt zu synchronisieren um die IBAN zu erhalten. Besteht das Problem weiterhin, dann ist das Konto möglicherweise nicht für SEPA Zahlungen geeignet.")
+            Cursor = Cursors.Default : Me.Enabled = True
             Exit Sub
         End If
 
         If account.BIC Is Nothing Then
             MessageBox.Show("BIC des Auftraggeberkontos ist nicht vorhanden. Versuchen Sie den Bankkontakt zu synchronisieren um die BIC zu erhalten. Besteht das Problem weiterhin, dann ist das Konto möglicherweise nicht für SEPA Zahlungen geeignet.")
+            Cursor = Cursors.Default : Me.Enabled = True
             Exit Sub
         End If
 
@@ -128,6 +131,7 @@ Partial Public Class Form1
 
         If supportedFormats.Length = 0 Then
             MessageBox.Show("SEPA Lastschriften werden nicht unterstützt.")
+            Cursor = Cursors.Default : Me.Enabled = True
             Exit Sub
         End If
 
@@ -137,6 +141,7 @@ Partial Public Class Form1
         Dim messageType As SepaWellKnownMessageInfos = SepaMessageInfo.GetZkaWellKnownMessageInfo(supportedFormats(0))
         If messageType = SepaWellKnownMessageInfos.None Then
             MessageBox.Show("Unbekanntes Format für SEPA Lastschriften.")
+            Cursor = Cursors.Default : Me.Enabled = True
             Exit Sub
         End If
 
@@ -147,7 +152,7 @@ Partial Public Class Form1
         ' Now, we need to build the SEPA XML document.
         Dim supdoc As SepaDocument = Nothing
 
-        ' If any step here throws, supdoc remains Nothing.
+        ' If any step here throws, the error is shown and nothing is saved or sent.
         Try
 
             Dim painmsg As SepaDirectDebitPaymentInitiation =
@@ -221,6 +226,9 @@ Partial Public Class Form1
 
             supdoc = New SepaDocument(messageInfo, painmsg)
         Catch exc As Exception
+            MessageBox.Show(exc.Message, "Exception")
+            Cursor = Cursors.Default : Me.Enabled = True
+            Exit Sub
         End Try
 
 
@@ -231,11 +239,11 @@ Partial Public Class Form1
             ' run, and a failed write does not stop the submission.
             Dim coding As System.Text.UnicodeEncoding = New System.Text.UnicodeEncoding()
 
-            Dim writer As System.Xml.XmlTextWriter = _
+            Using writer As System.Xml.XmlTextWriter = _
                 New System.Xml.XmlTextWriter("C:\Temp\lastsch2014.xml", coding)
 
-            supdoc.WriteXml(writer)
-            writer.Close()
+                supdoc.WriteXml(writer)
+            End Using
         Catch exc As Exception
         End Try
 
@@ -245,8 +253,9 @@ Partial Public Class Form1
 
 
             Dim order As FinOrder
-            ' Art 1 builds a business order; every other value builds a core order.
-            If art = 1 Then
+            ' Art 0 builds a core order; every other value builds a business order, like the
+            ' formats and the instrument code above.
+            If art <> 0 Then
                 order = impb2.Build(account, supdoc)
             Else
                 order = impb1.Build(account, supdoc)

@@ -303,12 +303,13 @@ Public Class Form1MemberTests
                   End Sub)
     End Sub
 
-    ' Nach einer Sammelüberweisung bleibt das Hauptfenster nicht gesperrt.
+    ' Nach einer Sammelüberweisung bleibt das Hauptfenster nicht gesperrt; das Eintragsdatum
+    ' sofortiger Überweisungen trennt sie nicht.
     <Fact>
     Public Sub Sammelüberweisung_gibt_das_Fenster_wieder_frei()
         Ausführen(Sub()
                       Dim f = NeuesForm1()
-                      Dim ids = {Überweisung(Date.Today, False), Überweisung(Date.Today, False)}
+                      Dim ids = {Überweisung(Date.Today, False), Überweisung(Date.Today.AddDays(-1), False)}
                       Aufruf(f, "sepa_sammel_überweisung_2013", ids, False, False)
                       Assert.Single(Ausgang())
                       Assert.True(f.Enabled)
@@ -325,6 +326,32 @@ Public Class Form1MemberTests
                       Assert.Contains(Meldungen, Function(m) m.Contains("das selbe Ausführungsdatum"))
                       Assert.Empty(Ausgang())
                       Assert.Equal(2, Sql("Select * from Bank").Rows.Count)
+
+                      ' Ebenso eine Zeile mit ungültiger IBAN: keine geht ein, keine wird erledigt.
+                      ids = {Überweisung(Date.Today, False), CStr(Auftrag(4, Date.Today, empfängerIban:="DE02120300000000202052"))}
+                      Aufruf(f, "sepa_sammel_überweisung_2013", ids, False, False)
+                      Assert.Contains(Meldungen, Function(m) m.Contains("Ungültige IBAN"))
+                      Assert.Empty(Ausgang())
+                      Assert.Equal(4, Sql("Select * from Bank").Rows.Count)
+                      Assert.True(f.Enabled)
+                  End Sub)
+    End Sub
+
+    ' Kann die SEPA-Datei nicht geschrieben werden (hier von einem anderen Programm gesperrt), sagt es eine Meldung.
+    <Fact>
+    Public Sub Überweisung_als_SEPA_Datei_meldet_den_Fehler_beim_Speichern()
+        Ausführen(Sub()
+                      Dim f = NeuesForm1()
+                      Dim datei = Path.Combine(HomeOrdner, "sepa.xml")
+                      Dim sperre As FileStream = Nothing
+                      BeiDialog = Sub(d)
+                                      SpeichernUnter(d, datei)
+                                      sperre = New FileStream(datei, FileMode.Create, FileAccess.Write, FileShare.None)
+                                  End Sub
+                      Aufruf(f, "sepa_überweisung_2013", Überweisung(Date.Today, False), True)
+                      sperre.Dispose()
+                      Assert.Contains(Meldungen, Function(m) m.Contains("nicht gespeichert"))
+                      Assert.True(f.Enabled)
                   End Sub)
     End Sub
 

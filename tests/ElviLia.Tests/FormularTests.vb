@@ -63,6 +63,15 @@ Public Class FormularTests
                       Assert.Contains(eingereicht, Function(x) x.Contains("DE12500105170648489890") AndAlso x.Contains("MANDAT-7") AndAlso x.Contains("FRST") AndAlso x.Contains("B2B"))
                       Assert.Equal(0, Sql("Select * from Bank").Rows.Count)
                       Assert.Equal(2, Sql("Select * from Bank_erledigt").Rows.Count)
+
+                      ' Ein Auftrag von einem Konto ohne Bankkontakt hält an und gibt das Fenster wieder frei.
+                      Dim ohneKontakt = {Auftrag(4, Date.Today), Auftrag(5, Date.Today)}
+                      Sql("Update Bank set konummer = '999'")
+                      Aufruf(f, "sepa_überweisung_2013", ohneKontakt(0).ToString, False)
+                      Assert.True(f.Enabled)
+                      Aufruf(f, "sepa_lastschrift_2013", ohneKontakt(1).ToString)
+                      Assert.True(f.Enabled)
+                      Assert.Equal(Cursors.Default, f.Cursor)
                   End Sub)
     End Sub
 
