@@ -264,10 +264,10 @@ Partial Public Class Form1
         ' Repeats until bankname_b returns a name. Each "Yes" opens the admin tool and checks
         ' again, and "No" returns an empty string.
         While bankname_b(cn) = String.Empty
-            If MsgBox("Der Vorgang konnte nicht fortgesetzt werden. Wollen sie die Einstellungen im SYRINEX-Bankingadmin überprüfen?", MsgBoxStyle.YesNo, vbSystemModal) = MsgBoxResult.Yes Then
+            If MsgBox("Der Vorgang konnte nicht fortgesetzt werden. Wollen sie die Einstellungen im SYRINEX-Bankingadmin überprüfen?", MsgBoxStyle.YesNo Or vbSystemModal) = MsgBoxResult.Yes Then
                 FORM_AFSADMIN.Run()
             Else
-                MsgBox("Der Vorgang wurde abgebrochen!", MsgBoxStyle.Critical, vbSystemModal)
+                MsgBox("Der Vorgang wurde abgebrochen!", MsgBoxStyle.Critical Or vbSystemModal)
                 Return String.Empty
             End If
         End While

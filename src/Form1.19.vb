@@ -38,7 +38,7 @@ Partial Public Class Form1
         ' Wie bei den Überweisungen wird nur die erste ausgewählte Zeile gelöscht.
         Dim ID As String = GridView4.GetRowCellValue(selectedindex(0), "ID")
 
-        If MsgBox("Wollen sie wirklich ihre Auswahl löschen?", MsgBoxStyle.YesNo, MsgBoxStyle.SystemModal) = MsgBoxResult.Yes Then
+        If MsgBox("Wollen sie wirklich ihre Auswahl löschen?", MsgBoxStyle.YesNo Or MsgBoxStyle.SystemModal) = MsgBoxResult.Yes Then
             access.ACCESSAusführen("delete from Bank where id = ?", New OleDbParameter("@ID", ID))
         End If
         laden()

@@ -227,7 +227,7 @@ Partial Public Class Form1
                 ms_fehler("Bitte einen Datensatz auswählen")
             Else
                 ' Every selected row is deleted.
-                If MsgBox("Wollen sie wirklich ihre Auswahl löschen?", MsgBoxStyle.YesNo, MsgBoxStyle.SystemModal) = MsgBoxResult.Yes Then
+                If MsgBox("Wollen sie wirklich ihre Auswahl löschen?", MsgBoxStyle.YesNo Or MsgBoxStyle.SystemModal) = MsgBoxResult.Yes Then
                     For Each row In selectedRows
                         Dim idParameter As New OleDbParameter("@id", OleDbType.Integer)
                         idParameter.Value = gv_über_offen.GetRowCellValue(row, "ID")
