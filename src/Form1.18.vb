@@ -167,12 +167,13 @@ Partial Public Class Form1
             Exit Sub
         End If
 
-        ' Only the first selected row is deleted, even when several rows are selected.
-        Dim ID As String = gv_über_offen.GetRowCellValue(selectedindex(0), "ID")
-
+        ' Every selected row is deleted.
         If MsgBox("Wollen sie wirklich ihre Auswahl löschen?", MsgBoxStyle.YesNo + MsgBoxStyle.SystemModal) = MsgBoxResult.Yes Then
-            ' OLE DB binds the ? placeholders by position, not by parameter name.
-            access.ACCESSAusführen("delete from Bank where id = ?", New OleDbParameter("@ID", ID))
+            For Each zeile In selectedindex
+                Dim ID As String = gv_über_offen.GetRowCellValue(zeile, "ID")
+                ' OLE DB binds the ? placeholders by position, not by parameter name.
+                access.ACCESSAusführen("delete from Bank where id = ?", New OleDbParameter("@ID", ID))
+            Next
         End If
         ' Reloads whether or not the deletion was confirmed.
         laden()

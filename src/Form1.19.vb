@@ -35,11 +35,12 @@ Partial Public Class Form1
             Exit Sub
         End If
 
-        ' Wie bei den Überweisungen wird nur die erste ausgewählte Zeile gelöscht.
-        Dim ID As String = GridView4.GetRowCellValue(selectedindex(0), "ID")
-
+        ' Wie bei den Überweisungen wird jede ausgewählte Zeile gelöscht.
         If MsgBox("Wollen sie wirklich ihre Auswahl löschen?", MsgBoxStyle.YesNo Or MsgBoxStyle.SystemModal) = MsgBoxResult.Yes Then
-            access.ACCESSAusführen("delete from Bank where id = ?", New OleDbParameter("@ID", ID))
+            For Each zeile In selectedindex
+                Dim ID As String = GridView4.GetRowCellValue(zeile, "ID")
+                access.ACCESSAusführen("delete from Bank where id = ?", New OleDbParameter("@ID", ID))
+            Next
         End If
         laden()
     End Sub

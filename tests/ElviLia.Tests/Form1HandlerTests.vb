@@ -219,6 +219,12 @@ Public Class Form1HandlerTests
                       Assert.Equal(1, rest.Rows.Count)
                       Assert.NotEqual(id, CInt(rest.Rows(0)("ID")))
                       Assert.Equal(1, Tabelle(f, "GridControl3").Rows.Count)
+                      ' Eine Auswahl mehrerer Zeilen wird ganz gelöscht.
+                      Lastschrift("Bank", "M-3")
+                      Aufruf(f, "laden")
+                      GetType(GridView).GetField("_auswahl", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f.GridView4, New List(Of Integer) From {0, 1})
+                      f.bbi_lastschrift_löschen.PerformClick()
+                      Assert.Empty(Sql("Select ID from Bank where debit_remitt = 5").Rows)
                   End Sub)
     End Sub
 
