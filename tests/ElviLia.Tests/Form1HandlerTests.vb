@@ -46,6 +46,10 @@ Public Class Form1HandlerTests
                       Assert.Same(f.XtraTabPage15, f.XtraTabControlme.SelectedTabPage)
                       Assert.StartsWith("Speichern unter: ", f.BarButtonItem5.Caption)
                       Assert.Equal(3, CInt(Tabelle(f, "gc_e_auszüge").Rows(0)("Nummer")))
+                      ' Öffnen im Kontextmenü meldet die fehlende Datei.
+                      f.gv_e_auszüge.FocusedRowHandle = 0
+                      Aufruf(f, "ÖffnenToolStripMenuItem_Click", Nothing, EventArgs.Empty)
+                      Assert.Contains(Meldungen, Function(m) m.Contains("Die Datei exestiert nicht mehr."))
                   End Sub)
     End Sub
 
