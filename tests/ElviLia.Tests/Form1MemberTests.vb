@@ -8,7 +8,7 @@ Imports DevExpress.XtraGrid.Views.Grid
 Imports Subsembly.FinTS
 Imports Subsembly.Swift
 
-' Die ergänzten Mitglieder von Form1 (Form1.1.vb) und die Abläufe, die auf ihnen aufbauen.
+' Die Mitglieder von Form1 aus Form1.Kontoauszüge_speichern_und_drucken.vb und die Abläufe, die auf ihnen aufbauen.
 Public Class Form1MemberTests
 
     ' MT940 der Bank: je Buchung (Tag, Betrag mit Vorzeichen, Zweck, Name) eine Nachricht mit Schlusssaldo; Saldo ab 1000,00.

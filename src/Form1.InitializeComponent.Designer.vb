@@ -11,7 +11,7 @@ Partial Public Class Form1
     End Sub
 
     'Hinweis: Die folgende Prozedur ist für den Windows Form-Designer erforderlich.
-    'Die Felder sind in Form1.vb, Form1.2.vb, Form1.3.vb und den Form1.*.Designer.vb deklariert;
+    'Die Felder sind in Form1.vb, Form1.Textansicht.vb, Form1.Konstruktor.vb und den Form1.*.Designer.vb deklariert;
     'bgw legt der Konstruktor an.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
