@@ -295,7 +295,7 @@ Partial Public Class Form1
                         If übergabe.Split(" ").Count < 2 Then
                             Exit Sub
                         End If
-                        Dim Dateipfad = übergabe.Split(" ")(1).Replace(Chr(34), String.Empty)
+                        Dim Dateipfad = übergabe.Split(" ")(1).Replace(ControlChars.Quote, String.Empty)
                         If System.IO.File.Exists(Dateipfad) Then
                             Dim txt_pruefsumme As String = System.IO.File.ReadAllText(Dateipfad)
                             If txt_pruefsumme.EndsWith(";") Then
@@ -336,7 +336,7 @@ Partial Public Class Form1
                         If übergabe.Split(" ").Count < 2 Then
                             Exit Sub
                         End If
-                        Dim Dateipfad = übergabe.Split(" ")(1).Replace(Chr(34), String.Empty)
+                        Dim Dateipfad = übergabe.Split(" ")(1).Replace(ControlChars.Quote, String.Empty)
                         If System.IO.File.Exists(Dateipfad) Then
                             Dim txt_pruefsumme As String = System.IO.File.ReadAllText(Dateipfad)
                             If txt_pruefsumme.EndsWith(";") Then
@@ -399,7 +399,7 @@ Partial Public Class Form1
                     Case "sepa_xml"
                         anmelden = False
                         übergabe = übergabe.Remove(0, übergabe.IndexOf(" ") + 1)
-                        übergabe = übergabe.Replace(Chr(34), String.Empty)
+                        übergabe = übergabe.Replace(ControlChars.Quote, String.Empty)
                         dtaus_sepa((übergabe.Split(";")(0)))
                         If lade_fertig = False Then
                             beenden_nachüb = True
@@ -408,7 +408,7 @@ Partial Public Class Form1
                     Case "sepa_xml_show"
                         anmelden = False
                         übergabe = übergabe.Remove(0, übergabe.IndexOf(" ") + 1)
-                        übergabe = übergabe.Replace(Chr(34), String.Empty)
+                        übergabe = übergabe.Replace(ControlChars.Quote, String.Empty)
                         Dim frm_show_doc As New frm_Sepadoc_anzeigen
                         frm_show_doc.pfad_sepadoc = übergabe.Split(";")(0)
                         frm_show_doc.ShowDialog()

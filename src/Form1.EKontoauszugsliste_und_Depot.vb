@@ -378,13 +378,13 @@ Partial Public Class Form1
             If SoH Is Nothing = False Then
 
                 statementTextBox.AppendText(_MakePageNumberLine(SoH))
-                statementTextBox.AppendText((ChrW(13)) + (ChrW(10)))
+                statementTextBox.AppendText(vbCrLf)
 
                 statementTextBox.AppendText(_MakeSecuritiesAccountLine(SoH))
-                statementTextBox.AppendText((ChrW(13)) + (ChrW(10)))
+                statementTextBox.AppendText(vbCrLf)
 
                 statementTextBox.AppendText(_MakeTotalValueLine(SoH))
-                statementTextBox.AppendText((ChrW(13)) + (ChrW(10)))
+                statementTextBox.AppendText(vbCrLf)
 
                 ' Removes today's total-value row for this account first, so there is at most one
                 ' 'Amount' row per account per day.
@@ -439,7 +439,7 @@ Partial Public Class Form1
                 sb.Append(" / letzte Seite")
         End Select
 
-        sb.Append((ChrW(13)) + (ChrW(10)))
+        sb.Append(vbCrLf)
 
         Return sb.ToString()
     End Function
@@ -456,7 +456,7 @@ Partial Public Class Form1
         sb.Append("Depotbankcode:")
         sb.Append(aStatementOfHoldings.SecuritiesBankCode)
 
-        sb.Append((ChrW(13)) + (ChrW(10)))
+        sb.Append(vbCrLf)
 
         Return sb.ToString()
     End Function
@@ -478,14 +478,14 @@ Partial Public Class Form1
         Dim sb As New System.Text.StringBuilder()
 
         sb.Append(aFinancialInstrument.SecurityName.Pack())
-        sb.Append((ChrW(13)) + (ChrW(10)))
+        sb.Append(vbCrLf)
 
         sb.Append(securityNumber)
         sb.Append("  ")
         sb.Append(quantity)
         sb.Append("  ")
         sb.Append(price)
-        sb.Append((ChrW(13)) + (ChrW(10)))
+        sb.Append(vbCrLf)
 
         sb.Append("    Kurswert")
         sb.Append("  ")
@@ -494,8 +494,8 @@ Partial Public Class Form1
         sb.Append(New System.String(" "c, 20))
         sb.Append("  ")
         sb.Append(holdingValue)
-        sb.Append((ChrW(13)) + (ChrW(10)))
-        sb.Append((ChrW(13)) + (ChrW(10)))
+        sb.Append(vbCrLf)
+        sb.Append(vbCrLf)
 
         Return sb.ToString()
     End Function
@@ -508,14 +508,14 @@ Partial Public Class Form1
         sb.Append("     Anzahl/Nominale")
         sb.Append("  ")
         sb.Append("            Kurs    ")
-        sb.Append((ChrW(13)) + (ChrW(10)))
+        sb.Append(vbCrLf)
 
         sb.Append((New String("-"c, 12)))
         sb.Append("  ")
         sb.Append((New String("-"c, 20)))
         sb.Append("  ")
         sb.Append((New String("-"c, 20)))
-        sb.Append((ChrW(13)) + (ChrW(10)))
+        sb.Append(vbCrLf)
 
         Return sb.ToString()
     End Function
@@ -533,7 +533,7 @@ Partial Public Class Form1
             sb.Append(aSwiftStatementOfHoldings.TotalValueCurrency)
         End If
 
-        sb.Append((ChrW(13)) + (ChrW(10)))
+        sb.Append(vbCrLf)
 
         Return sb.ToString()
     End Function

@@ -115,7 +115,7 @@ Partial Public Class Form1
                     ' library does not recognise it.
                     Dim painversion = SepaMessageInfo.GetZkaWellKnownMessageInfo(supformat(0))
 
-                    If painversion = 0 Then
+                    If painversion = SepaWellKnownMessageInfos.None Then
                         MessageBox.Show("Unbekanntes Format für SEPA Lastschriften.")
                         Exit Sub
                     End If

@@ -189,10 +189,8 @@ Partial Public Class Form1
             Exit Sub
         End If
 
-        ' Comparing this value type with Nothing compares it with its default value, which is
-        ' treated as an unknown format.
         Dim zkamessageinfo As SepaWellKnownMessageInfos = SepaMessageInfo.GetZkaWellKnownMessageInfo(supp_formats(0))
-        If zkamessageinfo = Nothing Then
+        If zkamessageinfo = SepaWellKnownMessageInfos.None Then
             MessageBox.Show("Unbekanntes Format für SEPA Überweisungen.")
             Me.Cursor = Cursors.Default : Me.Enabled = True
             Exit Sub
@@ -412,7 +410,7 @@ Partial Public Class Form1
                     End If
 
                     Dim zkamessageinfo As SepaWellKnownMessageInfos = SepaMessageInfo.GetZkaWellKnownMessageInfo(supp_formats(0))
-                    If zkamessageinfo = Nothing Then
+                    If zkamessageinfo = SepaWellKnownMessageInfos.None Then
                         MessageBox.Show("Unbekanntes Format für SEPA Überweisungen.")
                         Exit Sub
                     End If
