@@ -169,7 +169,6 @@ Partial Public Class Form1
                             übergabestring += acct.ContactName & ";"
                             übergabestring += acct.BankCode & ";"
 
-                            Dim list As New List(Of Integer)
                             For Each acctInfo As FinAcctInfo In acct.UPD
                                 übergabestring += acctInfo.AcctNo & ";"
                             Next

@@ -33,7 +33,6 @@ Partial Public Class Form1
 
         Dim swifts As Swift9xxBase()
         bgw_fertig = False
-        swifts = Nothing
         swifts = e.Argument
 
         If swifts IsNot Nothing Then
@@ -220,8 +219,6 @@ Partial Public Class Form1
 
 
         builder.AppendRecordE()
-
-        Dim remitts(6) As FinRemitt
 
     End Sub
 

@@ -12,9 +12,6 @@ Partial Public Class Form1
     ''' folder, records it in e_Kontoauszug and refreshes the grid.
     ''' </summary>
     Private Sub SimpleButton10_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles SimpleButton10.ItemClick
-        Dim bi As DevExpress.XtraEditors.Repository.RepositoryItemComboBox = bei_ekonoauszüge_bankwählen.Edit
-        Dim ki As DevExpress.XtraEditors.Repository.RepositoryItemComboBox = bei_ekonoauszüge_Kontowählen.Edit
-
         Dim alleInfo As Boolean = False
         Dim FinContactInfo As FinContact = DirectCast(bei_ekonoauszüge_bankwählen.EditValue, FinContact)
         Dim BankName As String = FinContactInfo?.ContactName
@@ -274,8 +271,6 @@ Partial Public Class Form1
 
     Private Sub GridView5_RowStyle(sender As Object, e As DevExpress.XtraGrid.Views.Grid.RowStyleEventArgs) Handles GridView5.RowStyle
         Try
-            Dim View As DevExpress.XtraGrid.Views.Grid.GridView = CType(sender, DevExpress.XtraGrid.Views.Grid.GridView)
-
             ' Even row handles get a light gray band.
             If e.RowHandle Mod 2 = 0 Then
                 e.Appearance.BackColor = Color.FromArgb(233, 233, 233)
@@ -388,7 +383,7 @@ Partial Public Class Form1
 
                 ' Removes today's total-value row for this account first, so there is at most one
                 ' 'Amount' row per account per day.
-                Dim de_datatable As DataTable = access.ACCESSAusführen("Delete from Kontoauszug where EntryDate = '" + DateTime.Now.ToString("dd.MM.yyyy") + "' and Geprüft = 'Amount' and AcctNo = ?", New OleDbParameter() {New OleDbParameter("@AcctNo", BankAccountNumber)})
+                access.ACCESSAusführen("Delete from Kontoauszug where EntryDate = '" + DateTime.Now.ToString("dd.MM.yyyy") + "' and Geprüft = 'Amount' and AcctNo = ?", New OleDbParameter() {New OleDbParameter("@AcctNo", BankAccountNumber)})
 
                 Dim gesamtwert As String = SoH.TotalValue.ToString
                 ' Decimal.ToString without a format has no group separator, so replacing "." only

@@ -42,7 +42,7 @@ Partial Public Class Form1
             SR.Close()
             FS.Close()
             'Überprüfen ob der Wert dem Hash von "True" entspricht
-            If Wert = get_md5($"True") Then
+            If Wert = get_md5("True") Then
                 Return True
             Else
                 Return False
@@ -102,8 +102,6 @@ Partial Public Class Form1
 
         If Banknehmer_name = String.Empty Then ms_fehler("Bitte ein gültiges Konto auswählen") : Exit Sub
         If Kontonummer = String.Empty Then ms_fehler("Bitte ein gültiges Konto auswählen") : Exit Sub
-
-        Dim isComplete As Boolean = False
 
         Dim acctInfo As FinTS.FinAcctInfo =
     contact.UPD.FindAccount(Kontonummer)
@@ -209,8 +207,6 @@ Partial Public Class Form1
     Private Sub e_kontoauszüge()
 
         Dim isComplete As Boolean = False
-        Dim CBOK As DevExpress.XtraEditors.Repository.RepositoryItemComboBox = bei_ekonoauszüge_bankwählen.Edit
-        Dim CBKonto As DevExpress.XtraEditors.Repository.RepositoryItemComboBox = bei_ekonoauszüge_Kontowählen.Edit
 
         Dim contact As FinTS.FinContact = bei_ekonoauszüge_bankwählen.EditValue
         Dim Banknehmer As String = contact?.ContactName
@@ -226,8 +222,6 @@ Partial Public Class Form1
         If isComplete = False Then
             MsgBox("Keine gültiges Konto ausgewählt", MsgBoxStyle.SystemModal, Nothing) : Exit Sub
         End If
-
-        Dim neuer_eKontoauszug As Boolean = False
 
 
         Dim acctInfo As FinTS.FinAcctInfo

@@ -521,7 +521,7 @@ Partial Public Class Form1
                 ms_fehler("Bitte einen Datensatz auswählen")
                 Exit Sub
             End If
-            Dim kn As String = CType(gvKontouebersicht.GetRowCellValue(rows(0), "Kontonummer"), String)
+            Dim kn As String = gvKontouebersicht.GetRowCellValue(rows(0), "Kontonummer")
             If Bankkonto_synchro_cn(kn) = False Then
                 Exit Sub
             End If

@@ -48,15 +48,6 @@ Partial Public Class Form1
         End Try
         If gespeichert = True Then
             If MsgBox("Wollen sie die Daten aus der Tablelle löschen?", MsgBoxStyle.YesNo + MsgBoxStyle.SystemModal) = MsgBoxResult.Yes Then
-                Dim sql As String = String.Empty
-                sql = gv10.Rows(0)(1)
-                sql = gv10.Rows(0)(2)
-                sql = gv10.Rows(0)(3)
-                sql = gv10.Rows(0)(4)
-                sql = gv10.Rows(0)(5)
-                sql = gv10.Rows(0)(6)
-                sql = gv10.Rows(0)(7)
-                sql = gv10.Rows(0)(8)
                 For i As Integer = 0 To gv10.Rows.Count - 1
                     ' The table to delete from follows the view being exported: "über", "abbu" and
                     ' "sepa" delete from Bank, while "über_f" and "abbu_f" delete from

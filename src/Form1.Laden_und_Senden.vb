@@ -107,7 +107,6 @@ Partial Public Class Form1
 
     Private Sub erledigt_umfüllen2(ByVal id As Integer)
         Dim ausführen As DateTime = DateTime.Now
-        Dim ausführung As String = DateTime.Now.ToString.Split(" ")(0)
         access.ACCESSAusführen("INSERT INTO bank_erledigt SELECT empName,empaccnr,empblz,betrag,ueberwzweck1,ueberwzweck2,name,konummer,datum,debit_remitt,Art,execute_date,Terminausführung from bank WHERE ID =" & id.ToString)
         Dim dt1 As DataTable = access.ACCESSAusführen("select top 1 id from bank_erledigt order by id desc")
         access.ACCESSAusführen("update bank_erledigt set execute_date = '" & ausführen.ToString.Split(" ")(0) & "' where id = " & dt1.Rows(0)(0))
@@ -272,8 +271,7 @@ Partial Public Class Form1
         If (sCustID = String.Empty) Then sCustID = Nothing
 
         ' Execute FinTS dialog
-        With Subsembly.FinTS.Forms.FinScriptSendOrder.Execute(Me, acontact, aOrder, sCustID)
-        End With
+        Subsembly.FinTS.Forms.FinScriptSendOrder.Execute(Me, acontact, aOrder, sCustID)
 
         ' End
         If (Me.Visible) Then Me.BringToFront()

@@ -577,7 +577,7 @@ Partial Public Class Form1
             If e.KeyChar = vbCr Then
                 tb_ergebnis.Text &= vbCrLf
             Else
-                tb_ergebnis.Text &= mystringchar.ToString
+                tb_ergebnis.Text &= mystringchar
 
             End If
         End If

@@ -220,11 +220,7 @@ Partial Public Class Form1
                 form.ShowDialog()
                 ' Sending continues only if the user confirmed the file in the preview. Otherwise
                 ' the method returns without sending.
-                If form.ausführen = True Then
-                    Dim bestätigung = String.Empty
-                Else
-                    Exit Sub
-                End If
+                If form.ausführen = False Then Exit Sub
             Catch ex As Exception
                 MsgBox("Die Vorschau der Sammellastschrift konnte nicht angezeigt werden, die Sammellastschrift wurde nicht ausgeführt: " & ex.Message, vbCritical)
                 Exit Sub
@@ -296,7 +292,7 @@ Partial Public Class Form1
                                New OleDbParameter("@ueberwzweck2", getvalues.Rows(0).Item(6)),
                                New OleDbParameter("@name", getvalues.Rows(0).Item(7)),
                                New OleDbParameter("@konummer", getvalues.Rows(0).Item(8)),
-                               New OleDbParameter("@datum", CObj(Date.Now.Date)))
+                               New OleDbParameter("@datum", Date.Now.Date))
         laden()
     End Sub
     ''' <summary>

@@ -257,10 +257,9 @@ Partial Public Class Form1
             End If
 
             _SendOrderSEPA(order, ag, aufttraggeberaccountinfo.IBAN, aufttraggeberaccountinfo)
-            Dim ok As Boolean = order.Success
             ' The record is moved with erledigt_umfüllen only after the order reports success. On
             ' failure it stays where it is.
-            If ok Then
+            If order.Success Then
                 ms_fehler("Auftrag erfolgreich ausgeführt")
                 erledigt_umfüllen(id)
             Else
@@ -487,8 +486,7 @@ Partial Public Class Form1
                 order = builder.Build(aufttraggeberaccount, sepadocument)
             End If
             _SendOrderSEPA(order, ag, aufttraggeberaccountinfo.IBAN, aufttraggeberaccountinfo)
-            Dim ok As Boolean = order.Success
-            If ok Then
+            If order.Success Then
                 ms_fehler("Auftrag erfolgreich ausgeführt")
                 If NichtUmfüllen = False Then
                     ' ids still holds strings, so each one is converted again.

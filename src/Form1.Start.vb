@@ -29,9 +29,6 @@ Partial Public Class Form1
             My.Settings.lUpgraded = True
         End If
         Me.TableLayoutPanel1.ColumnStyles(0).Width = 0
-        Dim sx As String
-        sx = Application.StartupPath
-        sx = sx.Remove(sx.LastIndexOf(Path.DirectorySeparatorChar))
 
         ' FinBanks.dat is replaced from the resource on every start. Failures are ignored and
         ' startup continues.
@@ -287,7 +284,6 @@ Partial Public Class Form1
                 If dt_rechte_angemeldet.Rows(0)("Recht_BEinstellungen") = True Then
                     Me.BBI_Einstellungen.Enabled = True
                 End If
-                Dim version_programm As String = String.Empty
                 Try
                     Dim path_prog As String = IO.Path.Combine(Application.StartupPath, "de")
                     If System.IO.Directory.Exists(path_prog) = False Then

@@ -92,7 +92,7 @@ Partial Public Class Form1
                         aMT940 = Swift9xxBase.ReadAllMessages(mvmts.BookedTrans, 940)
                     End If
                     If aMT940.Count > 0 Then
-                        statementTextBox.Text = String.Concat("Datum  Wert  Informationen                    Betrag EUR" & ControlChars.CrLf)
+                        statementTextBox.Text = "Datum  Wert  Informationen                    Betrag EUR" & ControlChars.CrLf
                         statementTextBox.AppendText(ControlChars.CrLf)
 
                         ' Only the statement lines of the first MT940 message are written to the
@@ -350,7 +350,7 @@ Partial Public Class Form1
                     dt.Columns.Add("Verwendungszweck")
                     dt.Columns.Add("Betrag '+'")
                     dt.Columns.Add("Betrag '-'")
-                    dt.Columns.Add("Betrag", System.Type.GetType("System.Double"))
+                    dt.Columns.Add("Betrag", GetType(Double))
 
                     aMT940 = Nothing
                     If Not dtwaitform Is Nothing Then
@@ -380,7 +380,7 @@ Partial Public Class Form1
                         ' With BCI_verwaltung checked, the text box gets no header and no lines,
                         ' but the grids are still filled.
                         If BCI_verwaltung.Checked = False Then
-                            tb_kontoauszüge = String.Concat("Datum  Wert  Informationen                    Betrag EUR" & ControlChars.CrLf)
+                            tb_kontoauszüge = "Datum  Wert  Informationen                    Betrag EUR" & ControlChars.CrLf
                             tb_kontoauszüge = tb_kontoauszüge & ControlChars.CrLf
                             tb_kontoauszüge = tb_kontoauszüge & "___________________________________________________________________"
                             tb_kontoauszüge = tb_kontoauszüge & ControlChars.CrLf
@@ -468,7 +468,7 @@ Partial Public Class Form1
                         aaLine(0) = String.Format("{0:D2}.{1:D2}.{2:D2}", lne.EntryDate.Day, lne.EntryDate.Month, lne.EntryDate.Year)
                         aaLine(1) = String.Format("{0:D2}.{1:D2}.{2:D2}", lne.ValueDate.Day, lne.ValueDate.Month, lne.ValueDate.Year)
                     Catch ex As Exception
-                        MsgBox(ex.Message.ToString, MsgBoxStyle.SystemModal)
+                        MsgBox(ex.Message, MsgBoxStyle.SystemModal)
                     End Try
 
 
@@ -595,7 +595,6 @@ Partial Public Class Form1
     ''' only leaves the inner loop, so the outer loop still visits the remaining contacts.
     ''' </summary>
     Private Function bankname_bool(ByVal AcctNum As String) As Object
-        Dim kontaktname As String = String.Empty
         Dim treffer As Integer = 0
         For Each bank As FinContact In fcf
             If bank.IsSynchronised Then
@@ -603,7 +602,6 @@ Partial Public Class Form1
                     If acctinfo.AcctNo <> Nothing And acctinfo.AcctNo <> String.Empty Then
                         Dim vergleich As Integer = FinUtil.CompareAcctNo(AcctNum, acctinfo.AcctNo)
                         If vergleich = 0 Then
-                            kontaktname = bank.ContactName
                             treffer = treffer + 1
                             Exit For
                         End If
@@ -622,7 +620,6 @@ Partial Public Class Form1
     ''' IBAN form of bankname_bool, returning True on the first match per contact.
     ''' </summary>
     Private Function bankname_sqpa_bool(ByVal IBAN As String) As Object
-        Dim kontaktname As String = String.Empty
         Dim treffer As Integer = 0
         For Each bank As FinContact In fcf
             If bank.IsSynchronised Then
@@ -630,7 +627,6 @@ Partial Public Class Form1
                     If acctinfo.IBAN <> Nothing And acctinfo.IBAN <> String.Empty Then
                         Dim vergleich As Integer = FinUtil.CompareAcctNo(IBAN, acctinfo.IBAN)
                         If vergleich = 0 Then
-                            kontaktname = bank.ContactName
                             treffer = treffer + 1
                             Exit For
                         End If

@@ -132,7 +132,7 @@ Partial Public Class Form1
                     For ii = 0 To loknrbez.Count - 1
 
                         If ChartControl1.Series(loknr.Item(i)) IsNot Nothing Then
-                            If loknrbez.Item(i) = DirectCast(clb_konten.Items(i), DevExpress.XtraEditors.Controls.ListBoxItem).Value Then
+                            If loknrbez.Item(i) = clb_konten.Items(i).Value Then
                                 ChartControl1.Series(loknr.Item(i)).Visible = True
                                 ChartControl1.Series(loknr.Item(i)).Label.ResolveOverlappingMode = ResolveOverlappingMode.HideOverlapped
                             End If
@@ -142,7 +142,7 @@ Partial Public Class Form1
                     For ii = 0 To loknrbez.Count - 1
 
                         If ChartControl1.Series(loknr.Item(i)) IsNot Nothing Then
-                            If loknrbez.Item(i) = DirectCast(clb_konten.Items(i), DevExpress.XtraEditors.Controls.ListBoxItem).Value Then
+                            If loknrbez.Item(i) = clb_konten.Items(i).Value Then
                                 Try
 
                                     ChartControl1.Series(loknr.Item(i)).Visible = False
@@ -159,13 +159,6 @@ Partial Public Class Form1
 
         End Try
 
-
-        For i = 0 To ChartControl1.Series.Count - 1
-
-
-            Dim bov As String = ChartControl1.Series.Item(i).Name
-
-        Next
 
     End Sub
 
@@ -318,11 +311,8 @@ Partial Public Class Form1
 
         rechte_akti_deakti()
 
-        Dim afsold As String
         Dim ordneraltesbanking As String
         Dim autrostart As String
-
-        afsold = System.IO.Path.Combine(settings_ordner, "syrinex_old")
 
         ordneraltesbanking = Environment.GetFolderPath(Environment.SpecialFolder.Startup)
         autrostart = System.IO.Path.Combine(ordneraltesbanking, "ElviLia2019.lnk")
@@ -358,7 +348,6 @@ Partial Public Class Form1
         End If
 
         te_name.Text = db_accounts.Rows(lbc_mitarbeiter.SelectedIndex)("Anmeldename")
-        Dim x As String = db_accounts.Rows(lbc_mitarbeiter.SelectedIndex)("Passwort").ToString
         te_passwort1.Text = "leer"
         te_passwort2.Text = "leer"
         ce_recht_b_starten.Checked = db_accounts.Rows(lbc_mitarbeiter.SelectedIndex)("Recht_Banking_starten")
@@ -367,7 +356,6 @@ Partial Public Class Form1
         ce_recht_lastschrift_erstellen.Checked = db_accounts.Rows(lbc_mitarbeiter.SelectedIndex)("Recht_Lastschriften")
         ce_recht_kontostand_einsehen.Checked = db_accounts.Rows(lbc_mitarbeiter.SelectedIndex)("Recht_Kontostand")
         ce_recht_kontoauszüge_einsehen.Checked = db_accounts.Rows(lbc_mitarbeiter.SelectedIndex)("Recht_Kontoauszüge")
-        Dim r As Boolean = db_accounts.Rows(lbc_mitarbeiter.SelectedIndex)("Recht_E_Kontoauszüge")
         ce_recht_ekontoauszüge.Checked = db_accounts.Rows(lbc_mitarbeiter.SelectedIndex)("Recht_E_Kontoauszüge")
         ce_recht_überwei_ausführen.Checked = db_accounts.Rows(lbc_mitarbeiter.SelectedIndex)("Recht_ueberweisung_ausfuehren")
         ce_recht_lastschrift_ausführen.Checked = db_accounts.Rows(lbc_mitarbeiter.SelectedIndex)("Recht_lastschrift_ausfuehren")
@@ -414,7 +402,7 @@ Partial Public Class Form1
                 End If
             Else
 
-                Dim miene = get_md5(te_passwort1.Text).ToString.Replace("-", String.Empty)
+                Dim miene = get_md5(te_passwort1.Text)
                 If lbc_mitarbeiter.Items(lbc_mitarbeiter.SelectedIndex) = "Neuer Mitarbeiter" Then
                     access.ACCESSAusführen("Insert into Rechteverwaltung (Anmeldename,Passwort,Recht_Banking_starten,Recht_BEinstellungen,Recht_Überweißungen,Recht_Lastschriften,Recht_Kontostand,Recht_Kontoauszüge,Recht_E_Kontoauszüge,Recht_ueberweisung_ausfuehren,Recht_lastschrift_ausfuehren) " &
                                            "VALUES (?,?," & ce_recht_b_starten.Checked.ToString & "," & ce_recht_einstellung_öffnen.Checked.ToString & "," & ce_recht_überwei_erstellen.Checked.ToString & "," & ce_recht_lastschrift_erstellen.Checked.ToString & "," & ce_recht_kontostand_einsehen.Checked.ToString & "," & ce_recht_kontoauszüge_einsehen.Checked.ToString & "," & ce_recht_ekontoauszüge.Checked.ToString & "," & ce_recht_überwei_ausführen.Checked.ToString & "," & ce_recht_lastschrift_ausführen.Checked.ToString & ")",

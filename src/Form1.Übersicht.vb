@@ -47,7 +47,7 @@ Partial Public Class Form1
         End Try
         konto = String.Empty
         Try
-            konto = CStr(bei_ekonoauszüge_Kontowählen.EditValue)
+            konto = bei_ekonoauszüge_Kontowählen.EditValue
         Catch ex As Exception
 
         End Try
@@ -215,12 +215,12 @@ Partial Public Class Form1
                 If bci_kontoauszüge_zeitraum.Checked = True Then
                     ' The SELECT column order must stay as it is, because the columns are renamed
                     ' by position right after the query.
-                    dtAnsicht = access.ACCESSAusführen(String.Empty & "Select EntryDate as Eintragsdatum,ValueDate as Ausführdatum,EntryText as Aktion,AcctNo as Kontonummer,BankCode as BLZ,Name1 as Name,PaymtPurpose as Verwendungszweck,IIF(Betrag like '-%','',Betrag) as 'Betragp',IIF(Betrag like '-%',Betrag,'') as 'Betragm',Cdbl(Betrag)," & "ID,Kategorie" &
+                    dtAnsicht = access.ACCESSAusführen("Select EntryDate as Eintragsdatum,ValueDate as Ausführdatum,EntryText as Aktion,AcctNo as Kontonummer,BankCode as BLZ,Name1 as Name,PaymtPurpose as Verwendungszweck,IIF(Betrag like '-%','',Betrag) as 'Betragp',IIF(Betrag like '-%',Betrag,'') as 'Betragm',Cdbl(Betrag)," & "ID,Kategorie" &
   " FROM kontoauszug where (AccountIdentification = ? or AccountIdentification = ?)" & " and " & "CDate(EntryDate)" & " BETWEEN #" & Format(von, "yyyy MM dd") & "# and #" & Format(bis, "yyyy MM dd") & "# and PaymtPurpose <> 'Amount' order by " & "CDate(EntryDate)", New OleDbParameter("@konto", konto), New OleDbParameter("@d", d))
 
 
                 Else
-                    dtAnsicht = access.ACCESSAusführen(String.Empty & "Select EntryDate as Eintragsdatum,ValueDate as Ausführdatum,EntryText as Aktion,AcctNo as Kontonummer,BankCode as BLZ,Name1 as Name,PaymtPurpose as Verwendungszweck,IIF(Betrag like '-%','',Betrag) as 'Betragp',IIF(Betrag like '-%',Betrag,'') as 'Betragm',Cdbl(Betrag)," & "ID,Kategorie" &
+                    dtAnsicht = access.ACCESSAusführen("Select EntryDate as Eintragsdatum,ValueDate as Ausführdatum,EntryText as Aktion,AcctNo as Kontonummer,BankCode as BLZ,Name1 as Name,PaymtPurpose as Verwendungszweck,IIF(Betrag like '-%','',Betrag) as 'Betragp',IIF(Betrag like '-%',Betrag,'') as 'Betragm',Cdbl(Betrag)," & "ID,Kategorie" &
 " FROM kontoauszug where (AccountIdentification = ? or AccountIdentification = ?) and PaymtPurpose <> 'Amount' order by " & "CDate(EntryDate)", New OleDbParameter("@konto", konto), New OleDbParameter("@d", d))
                 End If
 
