@@ -149,37 +149,28 @@ Partial Public Class Form1
         Try
 
             Dim pKEY As Microsoft.Win32.RegistryKey
-            Dim name1 As String = namedesdateityps
-            Dim endung1 As String = endung
             Dim shell As String = endung & "\ShellNew"
-            Dim contenttyp As String = "Content Type"
-            Dim typ As String = "text/plain"
-            Dim Anwahlidl As String = "PerceivedType"
-            Dim text As String = "text"
-            Dim neudatei As String = "Nullfile"
-            pKEY = My.Computer.Registry.ClassesRoot.CreateSubKey(endung1)
+            pKEY = My.Computer.Registry.ClassesRoot.CreateSubKey(endung)
             ' The extension's default value is the type name, which links the extension to the
             ' type key created below.
-            pKEY.SetValue(String.Empty, name1)
-            pKEY.SetValue(contenttyp, typ)
-            pKEY.SetValue(Anwahlidl, text)
+            pKEY.SetValue(String.Empty, namedesdateityps)
+            pKEY.SetValue("Content Type", "text/plain")
+            pKEY.SetValue("PerceivedType", "text")
             pKEY.Close()
             pKEY = My.Computer.Registry.ClassesRoot.CreateSubKey(shell)
             ' An empty ShellNew\Nullfile value lets the Explorer "New" menu create an empty file
             ' of this type.
-            pKEY.SetValue(neudatei, String.Empty)
+            pKEY.SetValue("Nullfile", String.Empty)
             pKEY.Close()
-            Dim name2 As String = namedesdateityps
             Dim name3 As String = namedesdateityps & "\shell\open\command"
             Dim name5 As String = namedesdateityps & "\DefaultIcon"
-            Dim textvonshell As String = namedesdateityps
             ' The program path is quoted so paths with spaces work, and %1 passes the opened file.
             ' For example, C:\App\x.exe becomes "C:\App\x.exe" %1.
             Dim pfadtoexe As String = """" & pfadzuprogramm & """" & " %1"
             Dim pfadtoico As String = """" & pfadzuicon & """"
 
-            pKEY = My.Computer.Registry.ClassesRoot.CreateSubKey(name2)
-            pKEY.SetValue(String.Empty, textvonshell)
+            pKEY = My.Computer.Registry.ClassesRoot.CreateSubKey(namedesdateityps)
+            pKEY.SetValue(String.Empty, namedesdateityps)
             Dim shell_ As Microsoft.Win32.RegistryKey = My.Computer.Registry.ClassesRoot.CreateSubKey(name3)
             shell_.SetValue(String.Empty, pfadtoexe)
             Dim ico_ As Microsoft.Win32.RegistryKey
