@@ -442,7 +442,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub CheckButton2_CheckedChanged(sender As Object, e As EventArgs) Handles cb_auszüge_fußzeile.CheckedChanged
+    Private Sub cb_auszüge_fußzeile_CheckedChanged(sender As Object, e As EventArgs) Handles cb_auszüge_fußzeile.CheckedChanged
         If cb_auszüge_fußzeile.Checked = True Then
             GridView3.OptionsView.ShowFooter = True
         Else

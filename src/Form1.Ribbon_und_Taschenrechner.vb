@@ -283,7 +283,7 @@ Partial Public Class Form1
 
         End Try
     End Sub
-    Private Sub BarButtonItem2_ItemClick_1(sender As Object, e As ItemClickEventArgs) Handles BBI_Einstellungen.ItemClick
+    Private Sub BBI_Einstellungen_ItemClick(sender As Object, e As ItemClickEventArgs) Handles BBI_Einstellungen.ItemClick
         XtraTabControlme.SelectedTabPageIndex = 8
     End Sub
 
@@ -507,16 +507,16 @@ Partial Public Class Form1
         lbl_rechnung.Text = String.Empty
     End Sub
 
-    Private Sub SimpleButton3_Click_1(sender As Object, e As EventArgs) Handles SimpleButton3.Click
+    Private Sub SimpleButton3_Click(sender As Object, e As EventArgs) Handles SimpleButton3.Click
         tb_ergebnis.Text &= "1"
 
     End Sub
 
-    Private Sub SimpleButton4_Click_1(sender As Object, e As EventArgs) Handles SimpleButton4.Click
+    Private Sub SimpleButton4_Click(sender As Object, e As EventArgs) Handles SimpleButton4.Click
         tb_ergebnis.Text &= "2"
     End Sub
 
-    Private Sub SimpleButton5_Click_1(sender As Object, e As EventArgs) Handles SimpleButton5.Click
+    Private Sub SimpleButton5_Click(sender As Object, e As EventArgs) Handles SimpleButton5.Click
         tb_ergebnis.Text &= "3"
     End Sub
 

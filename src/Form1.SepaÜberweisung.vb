@@ -62,7 +62,7 @@ Partial Public Class Form1
     ''' Tab 0 exports MT940, tab 1 the grid GridControl10 and tab 2 GridControl9. Any other tab does
     ''' nothing.
     ''' </summary>
-    Private Sub SimpleButton11_Click_1(sender As Object, e As EventArgs) Handles BarButtonItem7.ItemClick
+    Private Sub BarButtonItem7_ItemClick(sender As Object, e As EventArgs) Handles BarButtonItem7.ItemClick
 
         Select Case XtraTabControl1.SelectedTabPageIndex
             Case 0

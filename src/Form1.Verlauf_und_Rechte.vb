@@ -166,7 +166,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub PictureBox14_Click(sender As Object, e As EventArgs) Handles SimpleButton34.Click
+    Private Sub SimpleButton34_Click(sender As Object, e As EventArgs) Handles SimpleButton34.Click
 
 
         If MsgBox("Wollen sie die Verknüpfungen zwischen Kontonummern und den Standardaccounts zurücksetzen.", MsgBoxStyle.YesNo + MsgBoxStyle.SystemModal) = MsgBoxResult.Yes Then
@@ -230,11 +230,11 @@ Partial Public Class Form1
 
 
     End Sub
-    Private Sub fromDateTimePicker_ValueChanged(sender As Object, e As EventArgs) Handles bei_kontoauszüge_datum_start.EditValueChanged
+    Private Sub bei_kontoauszüge_datum_start_EditValueChanged(sender As Object, e As EventArgs) Handles bei_kontoauszüge_datum_start.EditValueChanged
         Kontoauszüge_laden()
     End Sub
 
-    Private Sub toDateTimePicker_ValueChanged(sender As Object, e As EventArgs) Handles bei_kontoauszüge_datum_ende.EditValueChanged
+    Private Sub bei_kontoauszüge_datum_ende_EditValueChanged(sender As Object, e As EventArgs) Handles bei_kontoauszüge_datum_ende.EditValueChanged
         Kontoauszüge_laden()
     End Sub
 
@@ -324,7 +324,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub ListBoxControl1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lbc_mitarbeiter.SelectedIndexChanged
+    Private Sub lbc_mitarbeiter_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lbc_mitarbeiter.SelectedIndexChanged
 
         If lbc_mitarbeiter.SelectedIndex < 0 Then
             Exit Sub

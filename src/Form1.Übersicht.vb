@@ -284,11 +284,11 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub gc_über_offen_DoubleClick(sender As Object, e As EventArgs) Handles gv_über_offen.DoubleClick
+    Private Sub gv_über_offen_DoubleClick(sender As Object, e As EventArgs) Handles gv_über_offen.DoubleClick
         überweißung_bearbeiten()
     End Sub
 
-    Private Sub GridControl3_DoubleClick(sender As Object, e As EventArgs) Handles GridView4.DoubleClick
+    Private Sub GridView4_DoubleClick(sender As Object, e As EventArgs) Handles GridView4.DoubleClick
         lastschrift_bearbeiten()
     End Sub
 
@@ -542,19 +542,19 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub SimpleButton5_Click(sender As Object, e As EventArgs) Handles bbi_übersicht_neueÜberweisung.ItemClick
+    Private Sub bbi_übersicht_neueÜberweisung_ItemClick(sender As Object, e As EventArgs) Handles bbi_übersicht_neueÜberweisung.ItemClick
         RibbonControl1.SelectedPage = RibbonPage_Überweisung
         überweisung.Close()
         überweisung.starten("über")
     End Sub
 
-    Private Sub SimpleButton3_Click(sender As Object, e As EventArgs) Handles bbi_übersicht_neueLastschrift.ItemClick
+    Private Sub bbi_übersicht_neueLastschrift_ItemClick(sender As Object, e As EventArgs) Handles bbi_übersicht_neueLastschrift.ItemClick
         RibbonControl1.SelectedPage = RibbonPage_lastschrift
         überweisung.Close()
         überweisung.starten("abbu")
     End Sub
 
-    Private Sub SimpleButton4_Click(sender As Object, e As EventArgs) Handles bbi_übersicht_kontoauszug.ItemClick
+    Private Sub bbi_übersicht_kontoauszug_ItemClick(sender As Object, e As EventArgs) Handles bbi_übersicht_kontoauszug.ItemClick
         RibbonControl1.SelectedPage = RibbonPage_Kontoauszüge
     End Sub
 
@@ -686,7 +686,7 @@ Partial Public Class Form1
 
     End Function
 
-    Private Sub XtraTabControl2_SelectedPageChanged(sender As Object, e As DevExpress.XtraTab.TabPageChangedEventArgs) Handles xtpKonto.SelectedPageChanged
+    Private Sub xtpKonto_SelectedPageChanged(sender As Object, e As DevExpress.XtraTab.TabPageChangedEventArgs) Handles xtpKonto.SelectedPageChanged
         übersich_laden()
     End Sub
 End Class

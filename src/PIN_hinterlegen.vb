@@ -17,7 +17,7 @@ Public Class PIN_hinterlegen
     Public iban As String
     Public bic As String
     Public konummer As String = String.Empty
-    Private Sub Kontenauswahl_regestrieren_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub PIN_hinterlegen_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         start()
     End Sub
     Private Sub start()

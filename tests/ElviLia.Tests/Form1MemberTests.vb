@@ -315,7 +315,7 @@ Public Class Form1MemberTests
                       For Each endung In {"csv", "pdf"}
                           Dim datei = Path.Combine(HomeOrdner, "export." & endung)
                           BeiDialog = Sub(d) SpeichernUnter(d, datei)
-                          Aufruf(f, "SimpleButton11_Click_1", Nothing, EventArgs.Empty)
+                          Aufruf(f, "BarButtonItem7_ItemClick", Nothing, EventArgs.Empty)
                           Dim inhalt = If(endung = "csv", File.ReadAllText(datei),
                                           String.Join(" ", UglyToad.PdfPig.PdfDocument.Open(datei).GetPages().Select(Function(seite) seite.Text)))
                           Assert.Contains("Miete März", inhalt)
