@@ -101,11 +101,11 @@ Partial Public Class Form1
         Else
 
             Dim dt_anzeigen As DataTable = access.ACCESSAusführen("Select top 1 * from Bank")
-            Dim excecute As Boolean = False
+            Dim execute As Boolean = False
             Dim terminausführung As Boolean = False
             For index = 0 To dt_anzeigen.Columns.Count - 1
                 If dt_anzeigen.Columns(index).Caption = "execute_date" Then
-                    excecute = True
+                    execute = True
                 End If
                 If dt_anzeigen.Columns(index).Caption = "Terminausführung" Then
                     terminausführung = True
@@ -115,7 +115,7 @@ Partial Public Class Form1
                 access.ACCESSAusführen("ALTER table Bank add Terminausführung YesNo")
                 access.ACCESSAusführen("ALTER table Bank_erledigt add Terminausführung YesNo")
             End If
-            If excecute = False Then
+            If execute = False Then
                 access.ACCESSAusführen("ALTER table Bank add execute_date date")
                 access.ACCESSAusführen("ALTER table Bank_erledigt add execute_date date")
             End If
@@ -250,17 +250,17 @@ Partial Public Class Form1
                     Case "db"
                         'Ausgabe Datenbank
                         If übergabe.Split(" ").Count = 2 Then
-                            Dim listanhalten As DataTable = access.ACCESSAusführen("Select debit_remitt from Bank where ID = ?", New OleDbParameter("@ID", übergabe.Split(" ")(1)))
-                            If listanhalten.Rows.Count = 0 Then
+                            Dim dt_art As DataTable = access.ACCESSAusführen("Select debit_remitt from Bank where ID = ?", New OleDbParameter("@ID", übergabe.Split(" ")(1)))
+                            If dt_art.Rows.Count = 0 Then
                                 MessageBox.Show("Aktion konnte nicht ausgeführt werden!", "Fehler")
                                 If lade_fertig = False Then
                                     beenden_nachüb = True
                                 End If
                                 Exit Sub
                             End If
-                            Dim test = listanhalten.Rows(0).Item(0)
+                            Dim art = dt_art.Rows(0).Item(0)
 
-                            Select Case test
+                            Select Case art
                                 Case 4
                                     'Überweisung'
                                     If übergabe.Split(" ").Count < 2 Then
@@ -491,7 +491,7 @@ Partial Public Class Form1
                         Try
                             Dim datei As String = übergabe.Split(".").Last
                             If datei = "syrinexB" Then
-                                lsese_afsb(übergabe)
+                                lese_afsb(übergabe)
                                 Call laden()
 
                             End If

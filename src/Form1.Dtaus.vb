@@ -163,18 +163,18 @@ Partial Public Class Form1
         ' throws.
         i = arr_i(0)
 
-        Dim vonIban, vonName, vonBlz, betrag, zweck1, zweck2, eigenIban As String
-        vonIban = gv_über_offen.GetRowCellValue(i, "An_Kontonummer")
-        vonName = gv_über_offen.GetRowCellValue(i, "An_Name")
-        vonBlz = gv_über_offen.GetRowCellValue(i, "An_Bankleitzahl")
+        Dim anKonto, anName, anBlz, betrag, zweck1, zweck2, eigenKonto As String
+        anKonto = gv_über_offen.GetRowCellValue(i, "An_Kontonummer")
+        anName = gv_über_offen.GetRowCellValue(i, "An_Name")
+        anBlz = gv_über_offen.GetRowCellValue(i, "An_Bankleitzahl")
         betrag = gv_über_offen.GetRowCellValue(i, "Betrag_in_€")
         zweck1 = gv_über_offen.GetRowCellValue(i, "Überwzweck_1")
         zweck2 = gv_über_offen.GetRowCellValue(i, "Überwzweck_2").ToString
 
         ' The ordering account comes from Von_Kontonummer, and its bank name selects the FinTS
         ' contact below.
-        eigenIban = gv_über_offen.GetRowCellValue(i, "Von_Kontonummer")
-        Dim bankName As String = bankname_b(eigenIban)
+        eigenKonto = gv_über_offen.GetRowCellValue(i, "Von_Kontonummer")
+        Dim bankName As String = bankname_b(eigenKonto)
 
         Dim contact As New FinContact
         ' The last contact whose name matches wins. If none matches, the new empty FinContact is
@@ -185,9 +185,9 @@ Partial Public Class Form1
             End If
         Next
 
-        Dim account As FinAcctInfo
+        Dim kontoinfo As FinAcctInfo
         Try
-            account = contact.UPD.FindAccount(eigenIban)
+            kontoinfo = contact.UPD.FindAccount(eigenKonto)
         Catch ex As Exception
             Dim antwort As MsgBoxResult
             antwort = MsgBox("Der Vorgang konnte nicht fortgesetzt werden. Wollen sie die Einstellungen im SYRINEX-Bankingadmin überprüfen?", MsgBoxStyle.YesNo Or MsgBoxStyle.SystemModal)
@@ -198,14 +198,14 @@ Partial Public Class Form1
         End Try
 
 
-        Dim acctinfo As FinAcct = account.Acct
+        Dim konto As FinAcct = kontoinfo.Acct
 
         ' remitt.OrderingCustParty - Ist immer der Kontoinhaber 
         ' remitt.OrderingCustAcct - Ist das Konto von dem das Geld abgebucht wird 
         ' remitt.BeneficiaryAcct - Ist das Zielkonto 
         ' remitt.BeneficiaryParty - Ist der Empfänger 
         Dim remitt As FinRemitt
-        remitt = New FinRemitt(acctinfo, New FinAcct(vonIban, "280", vonBlz), vonName, New SwiftAmt(betrag, "EUR"), "51")
+        remitt = New FinRemitt(konto, New FinAcct(anKonto, "280", anBlz), anName, New SwiftAmt(betrag, "EUR"), "51")
         remitt.PaymtPurpose = {zweck1, zweck2}
 
 
@@ -281,7 +281,7 @@ Partial Public Class Form1
 
             End If
 
-            If bankname_sqpa_bool(thisIBAN) = False Then        'Prüfen ob diese IBAN von irgendeinem Konto in SYRINEX-Sepa übereinstimmt -> Nein
+            If bankname_sepa_bool(thisIBAN) = False Then        'Prüfen ob diese IBAN von irgendeinem Konto in SYRINEX-Sepa übereinstimmt -> Nein
 
                 'es wird gefragt ob das Konto nun angelegt werden soll  
 
@@ -292,7 +292,7 @@ Partial Public Class Form1
                     ' This keeps reopening the banking admin until the IBAN is known. If the user
                     ' declines, the form closes and an empty string is returned without writing
                     ' fertig.txt.
-                    Do While bankname_sqpa_bool(thisIBAN) = False
+                    Do While bankname_sepa_bool(thisIBAN) = False
 
 
                         If MsgBox("Das verwendete Konto für die Dtaus-Datei konnte nicht gefunden werden." & vbNewLine &

@@ -286,7 +286,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub GridView3_RowStyle(sender As Object, e As DevExpress.XtraGrid.Views.Grid.RowStyleEventArgs) Handles GridView3.RowStyle
         Try
-            Dim MachweisIn As Boolean = False
+            Dim farbe_gesetzt As Boolean = False
             If BCI_verwaltung.Checked Then
                 Dim Kategorie As String = String.Empty
                 If IsDBNull(GridView3.GetRowCellValue(e.RowHandle, "Kategorie")) = False Then
@@ -298,14 +298,14 @@ Partial Public Class Form1
                         If x_Kategorie.Name = Kategorie Then
                             ' Farbe is used as a packed ARGB value.
                             e.Appearance.BackColor = Color.FromArgb(x_Kategorie.Farbe)
-                            MachweisIn = True
+                            farbe_gesetzt = True
                             Exit For
                         End If
                     Next
                 End If
             End If
 
-            If e.RowHandle Mod 2 = 0 And (MachweisIn = False) Then
+            If e.RowHandle Mod 2 = 0 And (farbe_gesetzt = False) Then
                 e.Appearance.BackColor = Color.FromArgb(233, 233, 233)
             End If
         Catch ex As Exception

@@ -87,9 +87,9 @@ Partial Public Class Form1
         ' This transaction still goes to the bank, so we need an authorised
         ' account for this to work.
 
-        Dim Banknehmer_name As String = String.Empty
+        Dim bankzugang As String = String.Empty
         Try
-            Banknehmer_name = contact.ContactName
+            bankzugang = contact.ContactName
         Catch ex As Exception
 
         End Try
@@ -100,7 +100,7 @@ Partial Public Class Form1
 
         End Try
 
-        If Banknehmer_name = String.Empty Then ms_fehler("Bitte ein gültiges Konto auswählen") : Exit Sub
+        If bankzugang = String.Empty Then ms_fehler("Bitte ein gültiges Konto auswählen") : Exit Sub
         If Kontonummer = String.Empty Then ms_fehler("Bitte ein gültiges Konto auswählen") : Exit Sub
 
         Dim acctInfo As FinTS.FinAcctInfo =
@@ -209,10 +209,10 @@ Partial Public Class Form1
         Dim isComplete As Boolean = False
 
         Dim contact As FinTS.FinContact = bei_ekonoauszüge_bankwählen.EditValue
-        Dim Banknehmer As String = contact?.ContactName
+        Dim bankzugang As String = contact?.ContactName
         Dim Kontonummer As String = bei_ekonoauszüge_Kontowählen.EditValue
 
-        If Banknehmer = String.Empty Or Kontonummer = String.Empty Then
+        If bankzugang = String.Empty Or Kontonummer = String.Empty Then
             isComplete = False
         Else
             isComplete = True
@@ -333,8 +333,6 @@ Partial Public Class Form1
 
     Private Sub bei_ekonoauszüge_bankwählen_EditValueChanged(sender As Object, e As EventArgs) Handles bei_ekonoauszüge_bankwählen.EditValueChanged
         Dim contact As FinTS.FinContact = bei_ekonoauszüge_bankwählen.EditValue
-        Dim Banknehmer As String = contact?.ContactName
-        Dim Kontonummer As String = bei_ekonoauszüge_Kontowählen.EditValue
         Try
             If contact.IsSynchronised = False Then
                 MsgBox("Konto nicht gültig") : Exit Sub

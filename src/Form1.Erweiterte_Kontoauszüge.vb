@@ -55,7 +55,7 @@ Partial Public Class Form1
             k.Farbe = farbe
             lo_Kategorien.Add(k)
         Next
-        lb_kategoriene_laden()
+        lb_kategorien_laden()
         For Each spalte As DevExpress.XtraGrid.Columns.GridColumn In GridView3.Columns
             ' The ID column is never offered in the column chooser or the grouping list.
             If Not spalte.Name = "ID" Then
@@ -138,7 +138,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub lb_kategoriene_laden()
+    Private Sub lb_kategorien_laden()
         lbc_kategorien.Items.Clear()
         For Each k As Struc_Kategorien In lo_Kategorien
             lbc_kategorien.Items.Add(k.Name)
@@ -542,9 +542,9 @@ Partial Public Class Form1
                 End If
             Next
 
-            Dim faib As FinAcctInfo
+            Dim kontoinfo As FinAcctInfo
             Try
-                faib = contact.UPD.FindAccount(kn)
+                kontoinfo = contact.UPD.FindAccount(kn)
             Catch ex As Exception
 
                 Me.Cursor = Cursors.Default
@@ -558,7 +558,7 @@ Partial Public Class Form1
             End Try
 
             status = "Vor Abruf"
-            Dim acct As FinAcct = faib.Acct
+            Dim acct As FinAcct = kontoinfo.Acct
             Dim builder As New FinAcctBalBuilder(contact)
             Dim res As FinAcctBal = builder.Build(acct, False)
 
@@ -584,16 +584,16 @@ Partial Public Class Form1
                     Exit Sub
                 End If
 
-                Dim sb As Subsembly.Swift.SwiftBalance = response.CurrentBal
+                Dim saldo As Subsembly.Swift.SwiftBalance = response.CurrentBal
 
                 Dim EntryDate As String
                 Dim amount_str As String
                 Dim sign As Char
                 ' Day 5 of month 3 gives "05.03." plus the four-digit year. This is the same text
                 ' format CDate reads in the date filters.
-                EntryDate = String.Format("{0:D2}.{1:D2}.{2:D4}", sb.Date.Day, sb.Date.Month, sb.Date.Year)
-                amount_str = Subsembly.Swift.SwiftAmt.Format(sb.Amount, ","c, 2)
-                sign = If(sb.IsDebit, "-"c, "+"c)
+                EntryDate = String.Format("{0:D2}.{1:D2}.{2:D4}", saldo.Date.Day, saldo.Date.Month, saldo.Date.Year)
+                amount_str = Subsembly.Swift.SwiftAmt.Format(saldo.Amount, ","c, 2)
+                sign = If(saldo.IsDebit, "-"c, "+"c)
 
                 status = "Insert DB"
                 ' Each account and date keeps one balance row, marked by Geprüft = 'Amount'. An

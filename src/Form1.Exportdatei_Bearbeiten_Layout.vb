@@ -11,17 +11,17 @@ Partial Public Class Form1
     Inherits DevExpress.XtraBars.Ribbon.RibbonForm
 
     Private Sub Button13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button13.Click, PictureBox8.Click
-        ' gv10 holds the rows staged for export. Nothing is written when it is empty.
-        If gv10.Rows.Count < 1 Then
+        ' dt_export holds the rows staged for export. Nothing is written when it is empty.
+        If dt_export.Rows.Count < 1 Then
             ms_fehler("Sie haben keine Daten zu der unteren Datenbank hinzugefügt")
             Exit Sub
         End If
         Dim inhalt As String = String.Empty
-        For i As Integer = 0 To gv10.Rows.Count - 1
-            ' Each record is columns 1 to 10 joined by "$", followed by the current emp value and
+        For i As Integer = 0 To dt_export.Rows.Count - 1
+            ' Each record is columns 1 to 10 joined by "$", followed by the current exportart value and
             ' a closing "%". Column 0, the id, is not exported but is used for the delete below. A
             ' row a..j exported from the "über" view becomes "a$b$c$d$e$f$g$h$i$j$über%".
-            inhalt = inhalt & gv10.Rows(i)(1) & "$" & gv10.Rows(i)(2) & "$" & gv10.Rows(i)(3) & "$" & gv10.Rows(i)(4) & "$" & gv10.Rows(i)(5) & "$" & gv10.Rows(i)(6) & "$" & gv10.Rows(i)(7) & "$" & gv10.Rows(i)(8) & "$" & gv10.Rows(i)(9) & "$" & gv10.Rows(i)(10) & "$" & emp & "%"
+            inhalt = inhalt & dt_export.Rows(i)(1) & "$" & dt_export.Rows(i)(2) & "$" & dt_export.Rows(i)(3) & "$" & dt_export.Rows(i)(4) & "$" & dt_export.Rows(i)(5) & "$" & dt_export.Rows(i)(6) & "$" & dt_export.Rows(i)(7) & "$" & dt_export.Rows(i)(8) & "$" & dt_export.Rows(i)(9) & "$" & dt_export.Rows(i)(10) & "$" & exportart & "%"
 
         Next
         ' This becomes True only after the file is written. Cancelling the dialog or a failed write
@@ -48,29 +48,29 @@ Partial Public Class Form1
         End Try
         If gespeichert = True Then
             If MsgBox("Wollen sie die Daten aus der Tablelle löschen?", MsgBoxStyle.YesNo + MsgBoxStyle.SystemModal) = MsgBoxResult.Yes Then
-                For i As Integer = 0 To gv10.Rows.Count - 1
+                For i As Integer = 0 To dt_export.Rows.Count - 1
                     ' The table to delete from follows the view being exported: "über", "abbu" and
                     ' "sepa" delete from Bank, while "über_f" and "abbu_f" delete from
-                    ' Bank_erledigt. Any other emp value deletes nothing.
-                    Select Case emp
+                    ' Bank_erledigt. Any other exportart value deletes nothing.
+                    Select Case exportart
                         Case "über"
                             ' OleDb binds "?" placeholders by position, not by name, so the
                             ' parameter name is only a label.
-                            ACCESSAusführen("delete from Bank where id = ?", New System.Data.OleDb.OleDbParameter("@id", gv10.Rows(i)(0)))
+                            ACCESSAusführen("delete from Bank where id = ?", New System.Data.OleDb.OleDbParameter("@id", dt_export.Rows(i)(0)))
                         Case "über_f"
-                            ACCESSAusführen("delete from Bank_erledigt where id = ?", New System.Data.OleDb.OleDbParameter("@id", gv10.Rows(i)(0)))
+                            ACCESSAusführen("delete from Bank_erledigt where id = ?", New System.Data.OleDb.OleDbParameter("@id", dt_export.Rows(i)(0)))
                         Case "abbu"
-                            ACCESSAusführen("delete from Bank where id = ?", New System.Data.OleDb.OleDbParameter("@id", gv10.Rows(i)(0)))
+                            ACCESSAusführen("delete from Bank where id = ?", New System.Data.OleDb.OleDbParameter("@id", dt_export.Rows(i)(0)))
                         Case "abbu_f"
-                            ACCESSAusführen("delete from Bank_erledigt where id = ?", New System.Data.OleDb.OleDbParameter("@id", gv10.Rows(i)(0)))
+                            ACCESSAusführen("delete from Bank_erledigt where id = ?", New System.Data.OleDb.OleDbParameter("@id", dt_export.Rows(i)(0)))
                         Case "sepa"
-                            ACCESSAusführen("delete from Bank where id = ?", New System.Data.OleDb.OleDbParameter("@id", gv10.Rows(i)(0)))
+                            ACCESSAusführen("delete from Bank where id = ?", New System.Data.OleDb.OleDbParameter("@id", dt_export.Rows(i)(0)))
                     End Select
                 Next
             End If
-            ' This runs whether or not the rows were deleted and returns to the tab matching emp.
+            ' This runs whether or not the rows were deleted and returns to the tab matching exportart.
             ' The indices must stay in step with the tab order of XtraTabControlme.
-            Select Case emp
+            Select Case exportart
                 Case "über"
                     XtraTabControlme.SelectedTabPageIndex = 0
                 Case "über_f"
@@ -91,7 +91,7 @@ Partial Public Class Form1
     Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.Click, PictureBox9.Click
         ' This leaves the export without writing or deleting and goes back to the view it came
         ' from.
-        Select Case emp
+        Select Case exportart
             Case "über"
                 XtraTabControlme.SelectedTabPageIndex = 0
             Case "über_f"
@@ -221,7 +221,7 @@ Partial Public Class Form1
     Private Sub NavBarItem16_LinkClicked(ByVal sender As System.Object, ByVal e As DevExpress.XtraNavBar.NavBarLinkEventArgs)
 
     End Sub
-    Private Sub überweißung_bearbeiten()
+    Private Sub überweisung_bearbeiten()
         ' Only the first selected row is edited, even when several are selected.
         If Me.gv_über_offen.SelectedRowsCount = 0 Then
             ms_fehler("Bitte einen Datensatz auswählen")

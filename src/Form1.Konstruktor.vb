@@ -33,7 +33,7 @@ Partial Public Class Form1
         appData = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
         ' Roaming per-user folder, e.g. C:\Users\<user>\AppData\Roaming\Subsembly\FinTS.
         FinTsPfad = Path.Combine(appData, "Subsembly", "FinTS")
-        angemelderter_mitarbeiter = String.Empty
+        angemeldeter_mitarbeiter = String.Empty
         ' Unlike ini_pfad, this folder sits beside the executable, so it is shared by every user
         ' of that installation and moves with it.
         settings_ordner = Path.Combine(Application.StartupPath, "BankingTools")
@@ -72,10 +72,10 @@ Partial Public Class Form1
         ini_pfad = Path.Combine(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "SYRINEX_Banking"), "Einstellungen.sav")
         loknrbez = New List(Of String)()
         loknr = New List(Of String)()
-        lo_checked_lonten = New List(Of String)()
+        lo_checked_konten = New List(Of String)()
         my_ini_Einstellungen = Nothing
         boo_einmal = False
-        zeichenfole = String.Empty
+        zeichenfolge = String.Empty
         klick = String.Empty
         ' Saving settings is on unless something turns it off before the save runs.
         soll_settings_speichern = True

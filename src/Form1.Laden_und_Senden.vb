@@ -35,13 +35,13 @@ Partial Public Class Form1
                 laden()
             Case Else
                 If übergabe.Split(".").Length > 1 AndAlso übergabe.Split(".").Last = "syrinexB" Then
-                    lsese_afsb(übergabe)
+                    lese_afsb(übergabe)
                     laden()
                 End If
         End Select
     End Sub
 
-    Private Sub lsese_afsb(ByVal pfad As String)
+    Private Sub lese_afsb(ByVal pfad As String)
         Dim f As New FileStream(pfad, FileMode.Open)
         Dim s As New StreamReader(f)
         Dim inhalt As String = String.Empty

@@ -120,10 +120,10 @@ Partial Public Class Form1
         Try
             For Each objfincontact As FinContact In fcf
                 If objfincontact.ContactName = bankzugang And objfincontact.IsSynchronised = True Then
-                    Dim kontonummer As FinAcctInfo = objfincontact.UPD(0)
-                    If kontonummer.AcctNo <> String.Empty Then
-                        Dim objKontoSaldo As FinAcctBal = New FinAcctBalBuilder(objfincontact).Build(kontonummer.Acct, True)
-                        _SendOrder(objKontoSaldo, objfincontact, kontonummer.AcctNo)
+                    Dim kontoinfo As FinAcctInfo = objfincontact.UPD(0)
+                    If kontoinfo.AcctNo <> String.Empty Then
+                        Dim objKontoSaldo As FinAcctBal = New FinAcctBalBuilder(objfincontact).Build(kontoinfo.Acct, True)
+                        _SendOrder(objKontoSaldo, objfincontact, kontoinfo.AcctNo)
                         If objKontoSaldo.AcctBals IsNot Nothing Then
                             For Each kontostand As FinAcctBalResp In objKontoSaldo.AcctBals
                                 KontostandEintragen(kontostand.Account.AcctNo, kontostand.CurrentBal)

@@ -29,12 +29,12 @@ Partial Public Class Form1
             For Each objfincontact As FinTS.FinContact In fcf
                 If objfincontact.IsSynchronised = True Then
                     ' Only the first account entry of each contact is refreshed.
-                    Dim kontonummer As FinTS.FinAcctInfo = objfincontact.UPD(0)
-                    If kontonummer.AcctNo <> String.Empty Then
-                        Dim konto As FinTS.FinAcct = kontonummer.Acct
-                        Dim steuerbares_konto As New FinTS.FinAcctBalBuilder(objfincontact)
-                        Dim objKontoSaldo As FinTS.FinAcctBal = steuerbares_konto.Build(konto, True)
-                        _SendOrder(objKontoSaldo, objfincontact, kontonummer.AcctNo)
+                    Dim kontoinfo As FinTS.FinAcctInfo = objfincontact.UPD(0)
+                    If kontoinfo.AcctNo <> String.Empty Then
+                        Dim konto As FinTS.FinAcct = kontoinfo.Acct
+                        Dim saldo_builder As New FinTS.FinAcctBalBuilder(objfincontact)
+                        Dim objKontoSaldo As FinTS.FinAcctBal = saldo_builder.Build(konto, True)
+                        _SendOrder(objKontoSaldo, objfincontact, kontoinfo.AcctNo)
 
                         'Eintragen in das Konto Control
 
@@ -151,7 +151,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub bbi_überwei_Überw_bearbeiten_ItemClick(sender As Object, e As ItemClickEventArgs) Handles bbi_überwei_Überw_bearbeiten.ItemClick
-        überweißung_bearbeiten()
+        überweisung_bearbeiten()
     End Sub
 
 
@@ -438,7 +438,7 @@ Partial Public Class Form1
                     lbl_rechnung.Text += mytext
 
                     ' return value
-                    Dim ausenannt As Boolean = True
+                    Dim erste_zahl As Boolean = True
                     Dim retValue As Double = 0.0
                     ' temporare strings
                     Dim tmpNo As String = String.Empty
@@ -450,14 +450,14 @@ Partial Public Class Form1
 
                         ' A minus joins the number only as its sign, before the first operator
                         ' and before any digit. For example, "-5*2" gives -10 and "9-12" gives -3.
-                        If IsNumeric(zeichen) Or zeichen = "," Or ausenannt And tmpNo = "" And zeichen = "-" Then
+                        If IsNumeric(zeichen) Or zeichen = "," Or erste_zahl And tmpNo = "" And zeichen = "-" Then
                             tmpNo += zeichen.ToString()
                         Else
-                            If ausenannt Then
+                            If erste_zahl Then
                                 retValue = Convert.ToDouble(tmpNo)
                                 tmpOp = zeichen
                                 tmpNo = String.Empty
-                                ausenannt = False
+                                erste_zahl = False
                             Else
                                 Select Case tmpOp
                                     Case "+"

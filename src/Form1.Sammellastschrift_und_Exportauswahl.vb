@@ -33,8 +33,8 @@ Partial Public Class Form1
 
         Try
             Dim fc As New FinContact
-            Dim hbci As String = String.Empty
-            Dim art_fintx As Integer = 0
+            Dim sammelkonto As String = String.Empty
+            Dim sammel_art As Integer = 0
             Dim sequencetype As String = String.Empty
             Dim requestedexecutiondate As DateTime = New DateTime
             Dim sepadebmultbuilder As FinSepaSubmitPostdatedMultDirDebBuilder = Nothing
@@ -47,7 +47,7 @@ Partial Public Class Form1
                 Dim id = CInt(i)
                 Dim command = "Select * from Bank where ID = " & id
                 Dim tb1 As DataTable = access.ACCESSAusführen(command)
-                Dim GLÄUBIGERID As String = tb1.Rows(0).Item("empaccnr")
+                Dim schuldner_iban As String = tb1.Rows(0).Item("empaccnr")
                 Dim name As String = tb1.Rows(0).Item("empName")
                 Dim BLZ As String = tb1.Rows(0).Item("empblz")
                 Dim betrag As String = tb1.Rows(0).Item("betrag")
@@ -61,9 +61,9 @@ Partial Public Class Form1
                 Dim glaeubigerid As String = tb1.Rows(0).Item("GläubigerID")
                 Dim lastschriftart As String = tb1.Rows(0).Item("Lastschriftart")
                 Dim von_kontonummer As String = tb1.Rows(0).Item("konummer")
-                ' hbci is empty only while the first row is handled. The setup below runs once,
+                ' sammelkonto is empty only while the first row is handled. The setup below runs once,
                 ' and the later rows are checked against the values it stores.
-                If hbci = String.Empty Then
+                If sammelkonto = String.Empty Then
                     sequencetype = lastschriftart
                     requestedexecutiondate = executedate
 
@@ -97,8 +97,8 @@ Partial Public Class Form1
                     End If
 
 
-                    hbci = von_kontonummer
-                    art_fintx = art
+                    sammelkonto = von_kontonummer
+                    sammel_art = art
                     sepadebmultbuilder = New FinSepaSubmitPostdatedMultDirDebBuilder(fc)
                     sepadebmultbusinessbuilder = New FinSepaSubmitPostdatedBusinessMultDirDebBuilder(fc)
                     Dim supformat() As String
@@ -143,10 +143,10 @@ Partial Public Class Form1
                 Else
                     ' The checks run in a fixed order: account, then Art, then sequence type, then
                     ' date. The first mismatch ends the whole batch.
-                    If hbci <> von_kontonummer Then
+                    If sammelkonto <> von_kontonummer Then
                         MsgBox("Sammellastschriften müssen von dem gleichen Konto ausgehen!", vbCritical)
                         Exit Sub
-                    ElseIf art <> art_fintx Then
+                    ElseIf art <> sammel_art Then
                         MsgBox("CORE und B2B Lastschriften können nicht gemischt werden", vbCritical)
                         Exit Sub
                     ElseIf sequencetype <> lastschriftart Then
@@ -166,7 +166,7 @@ Partial Public Class Form1
                     txninfo.Debtor.Name = name.Trim
                     ' The debtor IBAN is read from the empaccnr column, and the debtor BIC from
                     ' empblz.
-                    txninfo.DebtorAccountIBAN = New SepaIBAN(SepaIBAN.Capture(GLÄUBIGERID))
+                    txninfo.DebtorAccountIBAN = New SepaIBAN(SepaIBAN.Capture(schuldner_iban))
                     txninfo.DebtorAgentBIC = New SepaBIC(BLZ.Trim)
                     ' Decimal.Parse follows the current culture. Under a German culture "12,50"
                     ' gives 12.50, under an English culture it gives 1250.
@@ -227,20 +227,20 @@ Partial Public Class Form1
             End Try
 
             Try
-                Dim finsoapsubmitdebit As FinOrder
+                Dim order As FinOrder
 
-                If art_fintx = 0 Then
-                    finsoapsubmitdebit = sepadebmultbuilder.Build(acctfrom, sepadoc)
+                If sammel_art = 0 Then
+                    order = sepadebmultbuilder.Build(acctfrom, sepadoc)
                 Else
-                    finsoapsubmitdebit = sepadebmultbusinessbuilder.Build(acctfrom, sepadoc)
+                    order = sepadebmultbusinessbuilder.Build(acctfrom, sepadoc)
 
 
                 End If
-                _SendOrderSEPA(finsoapsubmitdebit, fc, finacctfrom.IBAN, finacctfrom)
+                _SendOrderSEPA(order, fc, finacctfrom.IBAN, finacctfrom)
 
                 ' Rows are moved on only when the bank order reports success. A failed order
                 ' leaves every row in Bank.
-                If finsoapsubmitdebit.Success = True Then
+                If order.Success = True Then
                     ms_fehler("Auftrag erfolgreich ausgeführt")
                     If NichtUmfüllen = False Then
                         For Each i In ids
@@ -298,34 +298,34 @@ Partial Public Class Form1
     ''' <summary>
     ''' von selects the source: "über" and "abbu" read open rows from Bank with debit_remitt 1 or 2,
     ''' the "_f" variants read the same from Bank_erledigt, and "sepa" reads debit_remitt 3 with
-    ''' IBAN and BIC aliases. Any other value keeps the previous gv8.
+    ''' IBAN and BIC aliases. Any other value keeps the previous dt_auswahl.
     ''' </summary>
     Private Sub daten_auswählen(ByVal von As Object)
         XtraTabControlme.SelectedTabPageIndex = 5
-        emp = CType(von, String)
+        exportart = CType(von, String)
 
         ' The filter id = -1 yields an empty table with the same columns, which then collects the
         ' rows the user picks.
-        gv10 = access.ACCESSAusführen("select ID,empName as An_Name,empaccnr as An_Kontonummer,empblz as An_Bankleitzahl,betrag as Betrag_in_€,ueberwzweck1 as Überwzweck_1,ueberwzweck2 as Überwzweck_2,name as Von_Name,konummer as Von_Kontonummer,datum as Eintragsdatum,debit_remitt from bank where id = -1")
+        dt_export = access.ACCESSAusführen("select ID,empName as An_Name,empaccnr as An_Kontonummer,empblz as An_Bankleitzahl,betrag as Betrag_in_€,ueberwzweck1 as Überwzweck_1,ueberwzweck2 as Überwzweck_2,name as Von_Name,konummer as Von_Kontonummer,datum as Eintragsdatum,debit_remitt from bank where id = -1")
 
 
-        Select Case emp
+        Select Case exportart
             Case "über"
-                gv8 = access.ACCESSAusführen("Select ID,empName as An_Name,empaccnr as An_Kontonummer,empblz as An_Bankleitzahl,betrag as Betrag_in_€,ueberwzweck1 as Überwzweck_1,ueberwzweck2 as Überwzweck_2,name as Von_Name,konummer as Von_Kontonummer,datum as Eintragsdatum,debit_remitt from Bank where debit_remitt = 1")
+                dt_auswahl = access.ACCESSAusführen("Select ID,empName as An_Name,empaccnr as An_Kontonummer,empblz as An_Bankleitzahl,betrag as Betrag_in_€,ueberwzweck1 as Überwzweck_1,ueberwzweck2 as Überwzweck_2,name as Von_Name,konummer as Von_Kontonummer,datum as Eintragsdatum,debit_remitt from Bank where debit_remitt = 1")
             Case "über_f"
-                gv8 = access.ACCESSAusführen("Select ID,empName as An_Name,empaccnr as An_Kontonummer,empblz as An_Bankleitzahl,betrag as Betrag_in_€,ueberwzweck1 as Überwzweck_1,ueberwzweck2 as Überwzweck_2,name as Von_Name,konummer as Von_Kontonummer,datum as Eintragsdatum,debit_remitt from Bank_erledigt where debit_remitt = 1")
+                dt_auswahl = access.ACCESSAusführen("Select ID,empName as An_Name,empaccnr as An_Kontonummer,empblz as An_Bankleitzahl,betrag as Betrag_in_€,ueberwzweck1 as Überwzweck_1,ueberwzweck2 as Überwzweck_2,name as Von_Name,konummer as Von_Kontonummer,datum as Eintragsdatum,debit_remitt from Bank_erledigt where debit_remitt = 1")
             Case "abbu"
-                gv8 = access.ACCESSAusführen("Select ID,empName as An_Name,empaccnr as An_Kontonummer,empblz as An_Bankleitzahl,betrag as Betrag_in_€,ueberwzweck1 as Überwzweck_1,ueberwzweck2 as Überwzweck_2,name as Von_Name,konummer as Von_Kontonummer,datum as Eintragsdatum,debit_remitt from Bank where debit_remitt = 2")
+                dt_auswahl = access.ACCESSAusführen("Select ID,empName as An_Name,empaccnr as An_Kontonummer,empblz as An_Bankleitzahl,betrag as Betrag_in_€,ueberwzweck1 as Überwzweck_1,ueberwzweck2 as Überwzweck_2,name as Von_Name,konummer as Von_Kontonummer,datum as Eintragsdatum,debit_remitt from Bank where debit_remitt = 2")
             Case "abbu_f"
-                gv8 = access.ACCESSAusführen("Select ID,empName as An_Name,empaccnr as An_Kontonummer,empblz as An_Bankleitzahl,betrag as Betrag_in_€,ueberwzweck1 as Überwzweck_1,ueberwzweck2 as Überwzweck_2,name as Von_Name,konummer as Von_Kontonummer,datum as Eintragsdatum,debit_remitt from Bank_erledigt where debit_remitt = 2")
+                dt_auswahl = access.ACCESSAusführen("Select ID,empName as An_Name,empaccnr as An_Kontonummer,empblz as An_Bankleitzahl,betrag as Betrag_in_€,ueberwzweck1 as Überwzweck_1,ueberwzweck2 as Überwzweck_2,name as Von_Name,konummer as Von_Kontonummer,datum as Eintragsdatum,debit_remitt from Bank_erledigt where debit_remitt = 2")
             Case "sepa"
-                gv8 = access.ACCESSAusführen("Select ID,empName as An_Name,empaccnr as An_IBAN,empblz as An_BIC,betrag as Betrag_in_€,ueberwzweck1 as Überwzweck_1,ueberwzweck2 as Überwzweck_2,name as Von_Name,konummer as Von_Kontonummer,datum as Eintragsdatum,debit_remitt from Bank where debit_remitt = 3")
+                dt_auswahl = access.ACCESSAusführen("Select ID,empName as An_Name,empaccnr as An_IBAN,empblz as An_BIC,betrag as Betrag_in_€,ueberwzweck1 as Überwzweck_1,ueberwzweck2 as Überwzweck_2,name as Von_Name,konummer as Von_Kontonummer,datum as Eintragsdatum,debit_remitt from Bank where debit_remitt = 3")
                 ' For "sepa" the empty table is rebuilt with the IBAN and BIC aliases, so rows
                 ' moved into it keep matching column names.
-                gv10 = access.ACCESSAusführen("Select ID,empName as An_Name,empaccnr as An_IBAN,empblz as An_BIC,betrag as Betrag_in_€,ueberwzweck1 as Überwzweck_1,ueberwzweck2 as Überwzweck_2,name as Von_Name,konummer as Von_Kontonummer,datum as Eintragsdatum,debit_remitt from bank where id = -1")
+                dt_export = access.ACCESSAusführen("Select ID,empName as An_Name,empaccnr as An_IBAN,empblz as An_BIC,betrag as Betrag_in_€,ueberwzweck1 as Überwzweck_1,ueberwzweck2 as Überwzweck_2,name as Von_Name,konummer as Von_Kontonummer,datum as Eintragsdatum,debit_remitt from bank where id = -1")
         End Select
 
-        GridControl5.DataSource = gv8
+        GridControl5.DataSource = dt_auswahl
         ' The right grid shows a blank table until the first row is moved. The ribbon stays
         ' disabled during selection.
         GridControl6.DataSource = New DataTable
@@ -362,13 +362,13 @@ Partial Public Class Form1
         values(9) = GridView8.GetRowCellValue(selectedrows(0), "Eintragsdatum")
         values(10) = GridView8.GetRowCellValue(selectedrows(0), "debit_remitt")
 
-        gv10.Rows.Add(values(0), values(1), values(2), values(3), values(4), values(5), values(6), values(7), values(8), values(9), values(10))
-        GridControl6.DataSource = gv10
+        dt_export.Rows.Add(values(0), values(1), values(2), values(3), values(4), values(5), values(6), values(7), values(8), values(9), values(10))
+        GridControl6.DataSource = dt_export
 
         ' The row is found by its ID, because the view's row handle is no DataTable index once the
         ' grid is sorted, grouped or filtered.
-        gv8.Rows.Remove(gv8.Select("ID = " & values(0))(0))
-        GridControl5.DataSource = gv8
+        dt_auswahl.Rows.Remove(dt_auswahl.Select("ID = " & values(0))(0))
+        GridControl5.DataSource = dt_auswahl
 
         ausblenden("ID")
         ausblenden("debit_remitt")
@@ -395,12 +395,12 @@ Partial Public Class Form1
         values(9) = GridView10.GetRowCellValue(selectedrows(0), "Eintragsdatum")
         values(10) = GridView10.GetRowCellValue(selectedrows(0), "debit_remitt")
 
-        gv8.Rows.Add(values(0), values(1), values(2), values(3), values(4), values(5), values(6), values(7), values(8), values(9), values(10))
-        GridControl5.DataSource = gv8
+        dt_auswahl.Rows.Add(values(0), values(1), values(2), values(3), values(4), values(5), values(6), values(7), values(8), values(9), values(10))
+        GridControl5.DataSource = dt_auswahl
 
-        ' The row is found by its ID, as for the removal from gv8.
-        gv10.Rows.Remove(gv10.Select("ID = " & values(0))(0))
-        GridControl6.DataSource = gv10
+        ' The row is found by its ID, as for the removal from dt_auswahl.
+        dt_export.Rows.Remove(dt_export.Select("ID = " & values(0))(0))
+        GridControl6.DataSource = dt_export
 
     End Sub
 

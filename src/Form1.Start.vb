@@ -37,9 +37,9 @@ Partial Public Class Form1
             If File.Exists(ddd) Then
                 File.Delete(ddd)
             End If
-            Dim reader2 As New BinaryWriter(New FileStream(ddd, FileMode.Create))
-            reader2.Write(My.Resources.FinBanks)
-            reader2.Close()
+            Dim schreiber As New BinaryWriter(New FileStream(ddd, FileMode.Create))
+            schreiber.Write(My.Resources.FinBanks)
+            schreiber.Close()
         Catch ex As Exception
 
         End Try
@@ -201,11 +201,11 @@ Partial Public Class Form1
                             Anmeldung.ShowDialog()
 
                             If Anmeldung.erfolg = True Then
-                                angemelderter_mitarbeiter = Anmeldung.Mitarbeiter
+                                angemeldeter_mitarbeiter = Anmeldung.Mitarbeiter
                                 ' OLE DB binds ? by position, not by the parameter name. The
                                 ' Rows(0) reads below require that this ID exists in
                                 ' Rechteverwaltung.
-                                dt_rechte_angemeldet = ACCESSAusführen("Select * from Rechteverwaltung where ID=?", New OleDbParameter("@ID", angemelderter_mitarbeiter))
+                                dt_rechte_angemeldet = ACCESSAusführen("Select * from Rechteverwaltung where ID=?", New OleDbParameter("@ID", angemeldeter_mitarbeiter))
                                 Me.Text = Me.Text & " (" & dt_rechte_angemeldet.Rows(0)("Anmeldename") & ")"
                                 If dt_rechte_angemeldet.Rows(0)("Recht_Banking_starten") = False Then
                                     MsgBox("Sie dürfen das SYRINEX-Banking nicht benutzen.", MsgBoxStyle.Critical)

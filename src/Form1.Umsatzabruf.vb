@@ -329,8 +329,8 @@ Partial Public Class Form1
 
                     Dim aMT940() As Swift9xxBase
                     Dim avMT940() As Swift9xxBase
-                    Dim dtwaitform As SwiftStatementReader = mvmts.BookedTrans
-                    Dim dtwaitformv As SwiftStatementReader = mvmts.NonbookedTrans
+                    Dim gebuchte_umsätze As SwiftStatementReader = mvmts.BookedTrans
+                    Dim vorgemerkte_umsätze As SwiftStatementReader = mvmts.NonbookedTrans
                     Dim dt As New DataTable
                     dt.Columns.Add("Eintragsdatum")
                     dt.Columns.Add("Ausführdatum")
@@ -344,11 +344,11 @@ Partial Public Class Form1
                     dt.Columns.Add("Betrag", GetType(Double))
 
                     aMT940 = Nothing
-                    If Not dtwaitform Is Nothing Then
-                        aMT940 = Swift9xxBase.ReadAllMessages(dtwaitform, 940)
+                    If Not gebuchte_umsätze Is Nothing Then
+                        aMT940 = Swift9xxBase.ReadAllMessages(gebuchte_umsätze, 940)
                     End If
-                    If Not dtwaitformv Is Nothing Then
-                        avMT940 = Swift9xxBase.ReadAllMessages(dtwaitformv, 940)
+                    If Not vorgemerkte_umsätze Is Nothing Then
+                        avMT940 = Swift9xxBase.ReadAllMessages(vorgemerkte_umsätze, 940)
                     End If
                     ' Pending transactions are shown only when booked transactions were read as
                     ' well.
@@ -610,7 +610,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' IBAN form of bankname_bool, returning True on the first match per contact.
     ''' </summary>
-    Private Function bankname_sqpa_bool(ByVal IBAN As String) As Object
+    Private Function bankname_sepa_bool(ByVal IBAN As String) As Object
         Dim treffer As Integer = 0
         For Each bank As FinContact In fcf
             If bank.IsSynchronised Then

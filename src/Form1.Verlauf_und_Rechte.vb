@@ -7,14 +7,14 @@ Imports Subsembly.FinTS
 Partial Public Class Form1
     Inherits DevExpress.XtraBars.Ribbon.RibbonForm
 
-    Private Sub übersich_laden()
+    Private Sub verlauf_laden()
         Dim tab = access.ACCESSAusführen("select AcctNo from Kontoauszug where entryText = 'Amount' and PaymtPurpose = 'Amount' and CDate(EntryDate) BETWEEN #" & Format(dtp_diagramm_von.Value, "yyyy MM dd") & "# and #" & Format(dtp_diagramm_bis.Value, "yyyy MM dd") & "# group by AcctNo")
         If tab.Rows.Count = 0 Then
             Exit Sub
         End If
-        lo_checked_lonten.Clear()
+        lo_checked_konten.Clear()
         For i = 0 To clb_konten.Items.Count - 1
-            lo_checked_lonten.Add(clb_konten.Items(i).CheckState.ToString)
+            lo_checked_konten.Add(clb_konten.Items(i).CheckState.ToString)
         Next
 
         clb_konten.Items.Clear()
@@ -81,14 +81,14 @@ Partial Public Class Form1
 
 
         Try
-            For i = 0 To lo_checked_lonten.Count - 1
-                If lo_checked_lonten.Item(i) = "Checked" Then
+            For i = 0 To lo_checked_konten.Count - 1
+                If lo_checked_konten.Item(i) = "Checked" Then
                     clb_konten.Items(i).CheckState = CheckState.Checked
 
                 End If
             Next
-            For i = 0 To lo_checked_lonten.Count - 1
-                If lo_checked_lonten.Item(i) <> "Checked" Then
+            For i = 0 To lo_checked_konten.Count - 1
+                If lo_checked_konten.Item(i) <> "Checked" Then
                     clb_konten.Items(i).CheckState = CheckState.Unchecked
 
                 End If
@@ -172,9 +172,9 @@ Partial Public Class Form1
         If MsgBox("Wollen sie die Verknüpfungen zwischen Kontonummern und den Standardaccounts zurücksetzen.", MsgBoxStyle.YesNo + MsgBoxStyle.SystemModal) = MsgBoxResult.Yes Then
 
             Dim ordner = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "SYRINEX_Banking")
-            Dim kontatch = Path.Combine(ordner, "konten.sav")
-            If File.Exists(kontatch) Then
-                File.Delete(kontatch)
+            Dim konten_datei = Path.Combine(ordner, "konten.sav")
+            If File.Exists(konten_datei) Then
+                File.Delete(konten_datei)
             End If
 
         End If
@@ -256,23 +256,23 @@ Partial Public Class Form1
 
     Private Sub dtp_diagramm_von_ValueChanged(sender As Object, e As EventArgs) Handles dtp_diagramm_bis.ValueChanged, dtp_diagramm_von.ValueChanged
 
-        übersich_laden()
+        verlauf_laden()
 
     End Sub
 
     Private Sub Panel15_MouseUp(sender As Object, e As MouseEventArgs)
         If e.Button = MouseButtons.Left Then
-            zeichenfole &= "l"
+            zeichenfolge &= "l"
         ElseIf e.Button = MouseButtons.Middle Then
-            zeichenfole &= "a"
+            zeichenfolge &= "a"
         Else
-            zeichenfole &= "r"
+            zeichenfolge &= "r"
         End If
 
 
-        If zeichenfole.Contains("lral") Then
+        If zeichenfolge.Contains("lral") Then
             SQL_BOX.Show()
-            zeichenfole = String.Empty
+            zeichenfolge = String.Empty
 
         End If
 
@@ -311,14 +311,14 @@ Partial Public Class Form1
 
         rechte_akti_deakti()
 
-        Dim ordneraltesbanking As String
-        Dim autrostart As String
+        Dim autostart_ordner As String
+        Dim autostart As String
 
-        ordneraltesbanking = Environment.GetFolderPath(Environment.SpecialFolder.Startup)
-        autrostart = System.IO.Path.Combine(ordneraltesbanking, "ElviLia2019.lnk")
+        autostart_ordner = Environment.GetFolderPath(Environment.SpecialFolder.Startup)
+        autostart = System.IO.Path.Combine(autostart_ordner, "ElviLia2019.lnk")
 
 
-        If File.Exists(autrostart) Then
+        If File.Exists(autostart) Then
             Me.SimpleButton33.Text = "Programm aus " & vbCrLf & "Autostart löschen"
         End If
 
@@ -402,12 +402,12 @@ Partial Public Class Form1
                 End If
             Else
 
-                Dim miene = get_md5(te_passwort1.Text)
+                Dim passwort_md5 = get_md5(te_passwort1.Text)
                 If lbc_mitarbeiter.Items(lbc_mitarbeiter.SelectedIndex) = "Neuer Mitarbeiter" Then
                     access.ACCESSAusführen("Insert into Rechteverwaltung (Anmeldename,Passwort,Recht_Banking_starten,Recht_BEinstellungen,Recht_Überweißungen,Recht_Lastschriften,Recht_Kontostand,Recht_Kontoauszüge,Recht_E_Kontoauszüge,Recht_ueberweisung_ausfuehren,Recht_lastschrift_ausfuehren) " &
                                            "VALUES (?,?," & ce_recht_b_starten.Checked.ToString & "," & ce_recht_einstellung_öffnen.Checked.ToString & "," & ce_recht_überwei_erstellen.Checked.ToString & "," & ce_recht_lastschrift_erstellen.Checked.ToString & "," & ce_recht_kontostand_einsehen.Checked.ToString & "," & ce_recht_kontoauszüge_einsehen.Checked.ToString & "," & ce_recht_ekontoauszüge.Checked.ToString & "," & ce_recht_überwei_ausführen.Checked.ToString & "," & ce_recht_lastschrift_ausführen.Checked.ToString & ")",
                                            New OleDbParameter() {New OleDbParameter("@Anmeldename", te_name.Text),
-                                                                 New OleDbParameter("@Passwort", miene)})
+                                                                 New OleDbParameter("@Passwort", passwort_md5)})
 
 
                     Rechteverwaltung_laden()
@@ -426,7 +426,7 @@ Partial Public Class Form1
                         "Recht_lastschrift_ausfuehren=" & ce_recht_lastschrift_ausführen.Checked.ToString &
                         " where Anmeldename =?",
                         New OleDbParameter() {New OleDbParameter("@Anmeldename", te_name.Text),
-                                              New OleDbParameter("@Passwort", miene),
+                                              New OleDbParameter("@Passwort", passwort_md5),
                                               New OleDbParameter("@AlterName", db_accounts.Rows(lbc_mitarbeiter.SelectedIndex)("Anmeldename"))})
                     Rechteverwaltung_laden()
                 End If

@@ -169,7 +169,7 @@ Partial Public Class Form1
     ''' Starts as Nothing. The = operator treats Nothing and "" as equal for strings, but calling a
     ''' member such as Length on Nothing throws a NullReferenceException.
     ''' </summary>
-    Dim angemelderter_mitarbeiter As String
+    Dim angemeldeter_mitarbeiter As String
 
     Public settings_ordner As String
     Private Freischaltung As clFreischaltung
@@ -216,9 +216,9 @@ Partial Public Class Form1
 
     Dim db As datenbank
 
-    Dim emp As String
-    Dim gv8 As DataTable
-    Dim gv10 As DataTable
+    Dim exportart As String
+    Dim dt_auswahl As DataTable
+    Dim dt_export As DataTable
     ''' <summary>
     ''' DoWork of a BackgroundWorker runs on a thread-pool thread and must not touch controls.
     ''' ProgressChanged and RunWorkerCompleted are raised back on the UI thread when RunWorkerAsync
@@ -242,7 +242,7 @@ Partial Public Class Form1
 
     Dim loknrbez As List(Of String)
     Dim loknr As List(Of String)
-    Dim lo_checked_lonten As List(Of String)
+    Dim lo_checked_konten As List(Of String)
     Dim my_ini_Einstellungen As ini_Einstellungen
     Dim boo_einmal As Boolean
     ''' <summary>
@@ -250,7 +250,7 @@ Partial Public Class Form1
     ''' can only be recognised by comparing it with that.
     ''' </summary>
     Dim d_last As Date
-    Dim zeichenfole As String
+    Dim zeichenfolge As String
     Dim klick As String
     ''' <summary>
     ''' Nothing until a DataTable is assigned, so reading Rows before that throws.

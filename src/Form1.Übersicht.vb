@@ -56,7 +56,7 @@ Partial Public Class Form1
         ' nothing, not even show the wait form.
         If cname <> String.Empty And konto <> String.Empty Then
             'Einstellungen prüfen
-            Dim lade_auszuug2 As Boolean = True
+            Dim lade_auszug As Boolean = True
             'hast du die einstellungen
             Dim try_kontoEinstellungen As Boolean = False
             Dim kontoeinstellungen() As String
@@ -78,22 +78,22 @@ Partial Public Class Form1
                 For i As Integer = 0 To kontoeinstellungen.Length - 1
                     If kontoeinstellungen(i).StartsWith(cname & "_" & konto & "_Auszüge") Then
                         If kontoeinstellungen(i).Split("=")(1) = "true" Then
-                            lade_auszuug2 = True
+                            lade_auszug = True
                         Else
-                            lade_auszuug2 = False
+                            lade_auszug = False
                         End If
                         Exit For
 
                     Else
                         'hinzufügen
-                        lade_auszuug2 = True
+                        lade_auszug = True
                     End If
 
                 Next
 
             End If
 
-            If lade_auszuug2 = False Then Exit Sub
+            If lade_auszug = False Then Exit Sub
             Dim dt As DataTable
             ' An empty kontoauszug table ends the load here, before the wait form is shown.
             dt = access.ACCESSAusführen("Select count(*) from kontoauszug")
@@ -285,7 +285,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub gv_über_offen_DoubleClick(sender As Object, e As EventArgs) Handles gv_über_offen.DoubleClick
-        überweißung_bearbeiten()
+        überweisung_bearbeiten()
     End Sub
 
     Private Sub GridView4_DoubleClick(sender As Object, e As EventArgs) Handles GridView4.DoubleClick
@@ -687,6 +687,6 @@ Partial Public Class Form1
     End Function
 
     Private Sub xtpKonto_SelectedPageChanged(sender As Object, e As DevExpress.XtraTab.TabPageChangedEventArgs) Handles xtpKonto.SelectedPageChanged
-        übersich_laden()
+        verlauf_laden()
     End Sub
 End Class

@@ -18,7 +18,7 @@ Public Class überweisung
         ansicht()
     End Sub
 
-    ' Transfers pass 12 values, direct debits 16 (Form1.überweißung_bearbeiten and
+    ' Transfers pass 12 values, direct debits 16 (Form1.überweisung_bearbeiten and
     ' lastschrift_bearbeiten). For debits index 10 is the entry date, so the collection date is
     ' read again from the row.
     Public Sub startebearbeiten(ByVal werte() As String)

@@ -429,7 +429,7 @@ Public Class Form1MemberTests
                           "Erika Musterfrau", "DE02120300000000202051", "BYLADEM1001", 20.5D, "Rechnung 1", "Max Mustermann", Konto, Date.Today, False)
                       f.laden()
                       CType(Feld(f, "gv_über_offen"), GridView).FocusedRowHandle = 0
-                      Aufruf(f, "überweißung_bearbeiten")
+                      Aufruf(f, "überweisung_bearbeiten")
                       Dim ü = ElviLia.My.MyProject.Forms.überweisung
                       Assert.Equal("Erika Musterfrau", ü.te_name.Text)
                       Assert.Equal("", ü.te_referenz.Text)
