@@ -51,7 +51,6 @@ Public Class Bank_wählen
 
         DT.Columns.Add("Bankzugang")
         DT.Columns.Add("BLZ")
-        Dim ix As Integer = 0
         For Each x As FinContact In fcf
             For Each y As FinAcctInfo In x.UPD
                 Try

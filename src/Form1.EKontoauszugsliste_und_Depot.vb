@@ -105,11 +105,11 @@ Partial Public Class Form1
                     ' Refetching a number replaces only the same statement of this account.
                     access.ACCESSAusführen("Delete from e_Kontoauszug where Nummer = " + nummer.ToString + " and  Abholdatum BETWEEN #" + Date.Now.Year.ToString + " 01 01# and #" + Date.Now.AddDays(1).ToString("yyyy MM dd") + "# and Format = ? and Kontonummer = ? and Jahr = ?", New OleDbParameter() {New OleDbParameter("@Format", My.Settings.Kontoauszug_format), New OleDbParameter("@Kontonummer", BankAccountNumber), New OleDbParameter("@Jahr", CInt(te_eauszug_jahr.EditValue))})
                 End If
-                Dim dateiname = My.Settings.Kontoauszüge_pfad
+                Dim ordner = My.Settings.Kontoauszüge_pfad
 
                 ' Produces a name like "Kontoauszug5_2024_1234567_yyyyMMdd.Pdf", using the enum name of
                 ' StmtFormat. Fetching the same statement of an account twice on one day targets the same file.
-                Pfad = Path.Combine(dateiname, "Kontoauszug" + nummer.ToString + "_" + CInt(te_eauszug_jahr.EditValue).ToString + "_" + BankAccountNumber + "_" + Date.Now.ToString("yyyyMMdd") + "." + resultAcctStmt.StmtFormat.ToString)
+                Pfad = Path.Combine(ordner, "Kontoauszug" + nummer.ToString + "_" + CInt(te_eauszug_jahr.EditValue).ToString + "_" + BankAccountNumber + "_" + Date.Now.ToString("yyyyMMdd") + "." + resultAcctStmt.StmtFormat.ToString)
 
                 ' FileMode.Create truncates an existing file of the same name instead of failing.
                 Using fs = New FileStream(Pfad, FileMode.Create, FileAccess.Write)

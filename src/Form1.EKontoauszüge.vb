@@ -64,9 +64,9 @@ Partial Public Class Form1
     Private Sub Rechteverwaltung_aktivieren(value As Boolean)
         Dim Datei_Pfad = IO.Path.Combine(settings_ordner, "Banking.dll")
         Dim FS As New IO.FileStream(Datei_Pfad, IO.FileMode.Create)
-        Dim SR As New IO.StreamWriter(FS)
-        SR.Write(get_md5(value.ToString))
-        SR.Close()
+        Dim SW As New IO.StreamWriter(FS)
+        SW.Write(get_md5(value.ToString))
+        SW.Close()
         FS.Close()
     End Sub
 #End Region

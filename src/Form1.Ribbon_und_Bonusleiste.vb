@@ -139,7 +139,7 @@ Partial Public Class Form1
         Übersicht()
     End Sub
 
-    ' Die Exportauswahl (Seite 5) für .syrinexB-Dateien war nur über die alte Navigation erreichbar.
+    ' Öffnen die Exportauswahl (Seite 5) für .syrinexB-Dateien, wie die Einträge der Navigationsleiste.
     Private Sub BarButtonItem8_ItemClick(sender As Object, e As ItemClickEventArgs) Handles BarButtonItem8.ItemClick
         NavBarItem5_LinkClicked(sender, Nothing)
     End Sub

@@ -275,10 +275,10 @@ Partial Public Class Form1
         ' A negative handle is a DevExpress group row, not a data row. Only the first selected row
         ' is used.
         If selectedrows(0) < 0 Then ms_fehler("Bitte einen Datensatz auswählen") : Exit Sub
-        Dim i As String = GridView6.GetRowCellValue(selectedrows(0), "ID")
+        Dim id As String = GridView6.GetRowCellValue(selectedrows(0), "ID")
         Dim getvalues As DataTable
         ' Column 0 is ID and is not copied. Items 1 to 8 feed the insert parameters in order.
-        Dim command As String = "select ID,empName as An_Name,empaccnr as An_Kontonummer,empblz as An_Bankleitzahl,betrag as Betrag_in_€,ueberwzweck1 as Überwzweck_1,ueberwzweck2 as Überwzweck_2,name as Von_Name,konummer as Von_Kontonummer,datum as Eintragsdatum,debit_remitt from Bank_erledigt where ID =" & i.ToString
+        Dim command As String = "select ID,empName as An_Name,empaccnr as An_Kontonummer,empblz as An_Bankleitzahl,betrag as Betrag_in_€,ueberwzweck1 as Überwzweck_1,ueberwzweck2 as Überwzweck_2,name as Von_Name,konummer as Von_Kontonummer,datum as Eintragsdatum,debit_remitt from Bank_erledigt where ID =" & id.ToString
         getvalues = access.ACCESSAusführen(command)
         ' OLE DB binds the ? placeholders by position, not by parameter name, so the parameters
         ' must stay in the order of the column list. debit_remitt is fixed at 2, and datum is set

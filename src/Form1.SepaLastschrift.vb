@@ -116,17 +116,17 @@ Partial Public Class Form1
         End If
 
         ' We first create the appropriate FinSepaOrderBuilder instance.
-        Dim impb1 As New Subsembly.FinTS.FinSepaSubmitPostdatedMultDirDebBuilder(hausbank)
-        Dim impb2 As New Subsembly.FinTS.FinSepaSubmitPostdatedBusinessMultDirDebBuilder(hausbank)
+        Dim core_builder As New Subsembly.FinTS.FinSepaSubmitPostdatedMultDirDebBuilder(hausbank)
+        Dim b2b_builder As New Subsembly.FinTS.FinSepaSubmitPostdatedBusinessMultDirDebBuilder(hausbank)
         ' With the builder, we can query if the bank and the account support the message formats.
         ' Now, we just use the first message format reported to be supported by both the
         '	bank and the account.
         Dim supportedFormats As String()
         ' Art 0 selects core direct debit; any other value selects the business builder.
         If art = 0 Then
-            supportedFormats = impb1.SupportedPainFormats
+            supportedFormats = core_builder.SupportedPainFormats
         Else
-            supportedFormats = impb2.SupportedPainFormats
+            supportedFormats = b2b_builder.SupportedPainFormats
         End If
 
         If supportedFormats.Length = 0 Then
@@ -150,7 +150,7 @@ Partial Public Class Form1
         Me.Enabled = False
 
         ' Now, we need to build the SEPA XML document.
-        Dim supdoc As SepaDocument = Nothing
+        Dim sepadoc As SepaDocument = Nothing
 
         ' If any step here throws, the error is shown and nothing is saved or sent.
         Try
@@ -224,7 +224,7 @@ Partial Public Class Form1
             payinf.TransactionInformations.Add(txnfo)
             painmsg.PaymentInformations.Add(payinf)
 
-            supdoc = New SepaDocument(messageInfo, painmsg)
+            sepadoc = New SepaDocument(messageInfo, painmsg)
         Catch exc As Exception
             MessageBox.Show(exc.Message, "Exception")
             Cursor = Cursors.Default : Me.Enabled = True
@@ -242,7 +242,7 @@ Partial Public Class Form1
             Using writer As System.Xml.XmlTextWriter = _
                 New System.Xml.XmlTextWriter("C:\Temp\lastsch2014.xml", coding)
 
-                supdoc.WriteXml(writer)
+                sepadoc.WriteXml(writer)
             End Using
         Catch exc As Exception
         End Try
@@ -256,9 +256,9 @@ Partial Public Class Form1
             ' Art 0 builds a core order; every other value builds a business order, like the
             ' formats and the instrument code above.
             If art <> 0 Then
-                order = impb2.Build(account, supdoc)
+                order = b2b_builder.Build(account, sepadoc)
             Else
-                order = impb1.Build(account, supdoc)
+                order = core_builder.Build(account, sepadoc)
             End If
 
             Me._SendOrderSEPA(order, hausbank, accountInfo.IBAN, accountInfo)

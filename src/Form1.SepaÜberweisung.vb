@@ -151,9 +151,9 @@ Partial Public Class Form1
             End If
         Next
 
-        Dim aufttraggeberaccountinfo As FinAcctInfo
+        Dim auftraggeberaccountinfo As FinAcctInfo
         Try
-            aufttraggeberaccountinfo = ag.UPD.FindAccount(konto)
+            auftraggeberaccountinfo = ag.UPD.FindAccount(konto)
         Catch ex As Exception
             If MsgBox("Der Vorgang konnte nicht fortgesetzt werden. Wollen sie die Einstellungen im SYRINEX-Bankingadmin überprüfen?", MsgBoxStyle.YesNo Or MsgBoxStyle.SystemModal) = MsgBoxResult.Yes Then
                 FORM_AFSADMIN.Run()
@@ -161,13 +161,13 @@ Partial Public Class Form1
             Me.Cursor = Cursors.Default : Me.Enabled = True
             Exit Sub
         End Try
-        Dim aufttraggeberaccount As FinAcct = aufttraggeberaccountinfo.Acct
-        If aufttraggeberaccount.IBAN Is Nothing Then
+        Dim auftraggeberaccount As FinAcct = auftraggeberaccountinfo.Acct
+        If auftraggeberaccount.IBAN Is Nothing Then
             MessageBox.Show("IBAN des Auftraggeberkontos ist nicht vorhanden. Versuchen Sie den Bankkontakt zu synchronisieren um die IBAN zu erhalten. Besteht das Problem weiterhin, dann ist das Konto möglicherweise nicht für SEPA Zahlungen geeignet.")
             Me.Cursor = Cursors.Default : Me.Enabled = True
             Exit Sub
         End If
-        If aufttraggeberaccount.BIC Is Nothing Then
+        If auftraggeberaccount.BIC Is Nothing Then
             MessageBox.Show("BIC des Auftraggeberkontos ist nicht vorhanden. Versuchen Sie den Bankkontakt zu synchronisieren um die BIC zu erhalten. Besteht das Problem weiterhin, dann ist das Konto möglicherweise nicht für SEPA Zahlungen geeignet.")
             Me.Cursor = Cursors.Default : Me.Enabled = True
             Exit Sub
@@ -210,12 +210,12 @@ Partial Public Class Form1
 
             ' The holder name from the bank's account data names both the initiating party and the
             ' debtor. The stored record carries no sender name.
-            Dim auftr As String = aufttraggeberaccount.HolderName.Trim()
+            Dim auftr As String = auftraggeberaccount.HolderName.Trim()
             message.InitiatingParty.Name = auftr
             payinfo.Debtor.Name = auftr
 
-            payinfo.DebtorAccountIBAN = New SepaIBAN(aufttraggeberaccount.IBAN)
-            payinfo.DebtorAgentBIC = New SepaBIC(aufttraggeberaccount.BIC)
+            payinfo.DebtorAccountIBAN = New SepaIBAN(auftraggeberaccount.IBAN)
+            payinfo.DebtorAgentBIC = New SepaBIC(auftraggeberaccount.BIC)
             If terminausführung = True Then
                 ' The execution date is set only when it lies strictly after now. A past or
                 ' current date leaves the payment information's default date, yet the order is
@@ -251,12 +251,12 @@ Partial Public Class Form1
 
             Dim order As FinOrder
             If terminausführung = True Then
-                order = postdatedbuilder.Build(aufttraggeberaccount, sepadocument)
+                order = postdatedbuilder.Build(auftraggeberaccount, sepadocument)
             Else
-                order = builder.Build(aufttraggeberaccount, sepadocument)
+                order = builder.Build(auftraggeberaccount, sepadocument)
             End If
 
-            _SendOrderSEPA(order, ag, aufttraggeberaccountinfo.IBAN, aufttraggeberaccountinfo)
+            _SendOrderSEPA(order, ag, auftraggeberaccountinfo.IBAN, auftraggeberaccountinfo)
             ' The record is moved with erledigt_umfüllen only after the order reports success. On
             ' failure it stays where it is.
             If order.Success Then
@@ -323,8 +323,8 @@ Partial Public Class Form1
             Dim sepadocument As SepaDocument
             Dim builder As FinSepaMultRemittBuilder
             Dim postdatedbuilder As FinSepaSubmitPostdatedMultRemittBuilder
-            Dim aufttraggeberaccountinfo As FinAcctInfo
-            Dim aufttraggeberaccount As FinAcct
+            Dim auftraggeberaccountinfo As FinAcctInfo
+            Dim auftraggeberaccount As FinAcct
             Dim payinfo As New SepaCreditTransferPaymentInformation
             Dim messageinfo As SepaMessageInfo
             Dim message As SepaCreditTransferPaymentInitiation
@@ -380,19 +380,19 @@ Partial Public Class Form1
 
                     istterminauftrag = terminausführung
                     Try
-                        aufttraggeberaccountinfo = ag.UPD.FindAccount(konto)
+                        auftraggeberaccountinfo = ag.UPD.FindAccount(konto)
                     Catch ex As Exception
                         If MsgBox("Der Vorgang konnte nicht fortgesetzt werden. Wollen sie die Einstellungen im SYRINEX-Bankingadmin überprüfen?", MsgBoxStyle.YesNo Or MsgBoxStyle.SystemModal) = MsgBoxResult.Yes Then
                             FORM_AFSADMIN.Run()
                         End If
                         Exit Sub
                     End Try
-                    aufttraggeberaccount = aufttraggeberaccountinfo.Acct
-                    If aufttraggeberaccount.IBAN Is Nothing Then
+                    auftraggeberaccount = auftraggeberaccountinfo.Acct
+                    If auftraggeberaccount.IBAN Is Nothing Then
                         MessageBox.Show("IBAN des Auftraggeberkontos ist nicht vorhanden. Versuchen Sie den Bankkontakt zu synchronisieren um die IBAN zu erhalten. Besteht das Problem weiterhin, dann ist das Konto möglicherweise nicht für SEPA Zahlungen geeignet.")
                         Exit Sub
                     End If
-                    If aufttraggeberaccount.BIC Is Nothing Then
+                    If auftraggeberaccount.BIC Is Nothing Then
                         MessageBox.Show("BIC des Auftraggeberkontos ist nicht vorhanden. Versuchen Sie den Bankkontakt zu synchronisieren um die BIC zu erhalten. Besteht das Problem weiterhin, dann ist das Konto möglicherweise nicht für SEPA Zahlungen geeignet.")
                         Exit Sub
                     End If
@@ -414,9 +414,9 @@ Partial Public Class Form1
                         Exit Sub
                     End If
                     messageinfo = SepaMessageInfo.Create(zkamessageinfo)
-                    payinfo.Debtor.Name = aufttraggeberaccount.HolderName.Trim()
-                    payinfo.DebtorAccountIBAN = New SepaIBAN(aufttraggeberaccount.IBAN)
-                    payinfo.DebtorAgentBIC = New SepaBIC(aufttraggeberaccount.BIC)
+                    payinfo.Debtor.Name = auftraggeberaccount.HolderName.Trim()
+                    payinfo.DebtorAccountIBAN = New SepaIBAN(auftraggeberaccount.IBAN)
+                    payinfo.DebtorAgentBIC = New SepaBIC(auftraggeberaccount.BIC)
                     If terminausführung = True Then
                         ' Only a future date is requested here too. The choice of builder depends
                         ' solely on the flag of the first row.
@@ -471,7 +471,7 @@ Partial Public Class Form1
             message = messageinfo.NewMessage()
             ' Unlike the single transfer, the initiating party is set only after the loop, from
             ' the same holder name.
-            auftr = aufttraggeberaccount.HolderName.Trim()
+            auftr = auftraggeberaccount.HolderName.Trim()
             message.InitiatingParty.Name = auftr
             message.PaymentInformations.Add(payinfo)
             sepadocument = New SepaDocument(messageinfo, message)
@@ -481,11 +481,11 @@ Partial Public Class Form1
             End If
             Dim order As FinOrder
             If istterminauftrag = True Then
-                order = postdatedbuilder.Build(aufttraggeberaccount, sepadocument)
+                order = postdatedbuilder.Build(auftraggeberaccount, sepadocument)
             Else
-                order = builder.Build(aufttraggeberaccount, sepadocument)
+                order = builder.Build(auftraggeberaccount, sepadocument)
             End If
-            _SendOrderSEPA(order, ag, aufttraggeberaccountinfo.IBAN, aufttraggeberaccountinfo)
+            _SendOrderSEPA(order, ag, auftraggeberaccountinfo.IBAN, auftraggeberaccountinfo)
             If order.Success Then
                 ms_fehler("Auftrag erfolgreich ausgeführt")
                 If NichtUmfüllen = False Then

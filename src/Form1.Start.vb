@@ -32,12 +32,12 @@ Partial Public Class Form1
 
         ' FinBanks.dat is replaced from the resource on every start. Failures are ignored and
         ' startup continues.
-        Dim ddd As String = Path.Combine(Application.StartupPath, "FinBanks.dat")
+        Dim finbanks_pfad As String = Path.Combine(Application.StartupPath, "FinBanks.dat")
         Try
-            If File.Exists(ddd) Then
-                File.Delete(ddd)
+            If File.Exists(finbanks_pfad) Then
+                File.Delete(finbanks_pfad)
             End If
-            Dim schreiber As New BinaryWriter(New FileStream(ddd, FileMode.Create))
+            Dim schreiber As New BinaryWriter(New FileStream(finbanks_pfad, FileMode.Create))
             schreiber.Write(My.Resources.FinBanks)
             schreiber.Close()
         Catch ex As Exception
@@ -56,14 +56,14 @@ Partial Public Class Form1
             Try
 
                 If File.Exists(IO.Path.Combine(Application.StartupPath, "BankingTools\d_add.ico")) = False Then
-                    Dim file_d_skin As New StreamWriter(IO.Path.Combine(Application.StartupPath, "BankingTools\d_add.ico"))
-                    My.Resources.d_add.Save(file_d_skin.BaseStream)
-                    file_d_skin.Close()
+                    Dim icon_datei As New StreamWriter(IO.Path.Combine(Application.StartupPath, "BankingTools\d_add.ico"))
+                    My.Resources.d_add.Save(icon_datei.BaseStream)
+                    icon_datei.Close()
                 End If
                 If File.Exists(IO.Path.Combine(Application.StartupPath, "BankingTools\d_down.ico")) = False Then
-                    Dim file_d_skin As New StreamWriter(IO.Path.Combine(Application.StartupPath, "BankingTools\d_down.ico"))
-                    My.Resources.d_down.Save(file_d_skin.BaseStream)
-                    file_d_skin.Close()
+                    Dim icon_datei As New StreamWriter(IO.Path.Combine(Application.StartupPath, "BankingTools\d_down.ico"))
+                    My.Resources.d_down.Save(icon_datei.BaseStream)
+                    icon_datei.Close()
                 End If
 
                 My.Computer.FileSystem.WriteAllBytes(IO.Path.Combine(Application.StartupPath, "BankingTools\db\Banking.mdb"), My.Resources.Banking, False)
@@ -322,9 +322,9 @@ Partial Public Class Form1
                 ' the exception silently ends the search. When bank names repeat, the last match
                 ' wins.
                 For u = 0 To (CType(bei_ekonoauszüge_bankwählen.Edit, DevExpress.XtraEditors.Repository.RepositoryItemComboBox)).Items.Count - 1
-                    Dim dd As FinContact = (CType(bei_ekonoauszüge_bankwählen.Edit, DevExpress.XtraEditors.Repository.RepositoryItemComboBox)).Items(u)
-                    If dd.ContactName = My.Settings.Ausgewählte_bank Then
-                        bei_ekonoauszüge_bankwählen.EditValue = dd
+                    Dim kontakt As FinContact = (CType(bei_ekonoauszüge_bankwählen.Edit, DevExpress.XtraEditors.Repository.RepositoryItemComboBox)).Items(u)
+                    If kontakt.ContactName = My.Settings.Ausgewählte_bank Then
+                        bei_ekonoauszüge_bankwählen.EditValue = kontakt
                         bei_ekonoauszüge_Kontowählen.EditValue = My.Settings.Ausgewähltes_Konto
 
                     End If

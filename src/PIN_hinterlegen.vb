@@ -87,8 +87,8 @@ Public Class PIN_hinterlegen
         Me.Close()
     End Sub
     Private Sub SimpleButton1_Click(sender As Object, e As EventArgs)
-        Dim efba As New SYRINEX_Admin
-        efba.Run()
+        Dim admin As New SYRINEX_Admin
+        admin.Run()
         start()
     End Sub
 End Class

@@ -4,7 +4,7 @@ Imports Subsembly.FinTS
 Public Class SEPA_Eingaben
 
     ''' <summary>
-    ''' Starts as the folder only; Infos_ergenzen appends the per-account file name, so it must run
+    ''' Starts as the folder only; Infos_ergänzen appends the per-account file name, so it must run
     ''' before saving.
     ''' </summary>
     Private pfad As String = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "SYRINEX_Banking")
@@ -32,7 +32,7 @@ Public Class SEPA_Eingaben
 
     End Sub
 
-    Public Sub Infos_ergenzen(ByVal acontact As FinContact, ByVal cn As String)
+    Public Sub Infos_ergänzen(ByVal acontact As FinContact, ByVal cn As String)
 
         tb_bankzugang.Text = acontact.ContactName
         tb_kontonr.Text = cn
