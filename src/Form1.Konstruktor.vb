@@ -44,8 +44,6 @@ Partial Public Class Form1
         t = 0
         count = 0
         TextDrucken = New TextBoxDrucken()
-        ' These three stay Nothing until assigned later, so code that reads them has to allow for
-        ' Nothing.
         kauszüge_drucken = Nothing
         auszüge_geholt = False
         Global_aMT940 = Nothing
@@ -63,7 +61,6 @@ Partial Public Class Form1
         dtaus_command = String.Empty
         only = False
         ini_system = New Ini_System()
-        ' The lists start empty, not Nothing, so they can be filled or iterated at once.
         m_KontenAutoLaden = New List(Of KontenAutoLaden)()
         ' Per-user settings file, e.g.
         ' C:\Users\<user>\AppData\Roaming\SYRINEX_Banking\Einstellungen.sav. The nested Combine

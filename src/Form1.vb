@@ -23,11 +23,6 @@ Partial Public Class Form1
     'Wird vom Windows Form-Designer benötigt.
     Private components As System.ComponentModel.IContainer
 
-    ''' <summary>
-    ''' Every field here is declared WithEvents so that Handles clauses can attach event handlers to
-    ''' it. Renaming or removing a field breaks every Handles clause that names it. Assigning a new
-    ''' object to the field moves those handlers from the old object to the new one.
-    ''' </summary>
     Friend WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
     Friend WithEvents PrintDialog1 As System.Windows.Forms.PrintDialog
     Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
@@ -64,10 +59,6 @@ Partial Public Class Form1
     Friend WithEvents GridView13 As DevExpress.XtraGrid.Views.Grid.GridView
     Friend WithEvents XtraTabPage9 As DevExpress.XtraTab.XtraTabPage
     Friend WithEvents Panel11 As System.Windows.Forms.Panel
-    ''' <summary>
-    ''' A Windows Forms Timer raises Tick on the UI thread, so its handler may touch controls
-    ''' directly, but a long-running handler freezes the whole form while it runs.
-    ''' </summary>
     Friend WithEvents t_dongle As System.Windows.Forms.Timer
     Friend WithEvents XtraTabPage13 As DevExpress.XtraTab.XtraTabPage
     Friend WithEvents XtraTabPage14 As DevExpress.XtraTab.XtraTabPage
@@ -82,20 +73,12 @@ Partial Public Class Form1
     Friend WithEvents XtraTabPage16 As DevExpress.XtraTab.XtraTabPage
     Friend WithEvents gcKontouebersicht As DevExpress.XtraGrid.GridControl
     Friend WithEvents gvKontouebersicht As DevExpress.XtraGrid.Views.Grid.GridView
-    ''' <summary>
-    ''' A GridColumn binds to data through its FieldName, not through this field name, so renaming
-    ''' the field leaves the bound data column unchanged.
-    ''' </summary>
     Friend WithEvents Bankzugang As DevExpress.XtraGrid.Columns.GridColumn
     Friend WithEvents Kontonummer As DevExpress.XtraGrid.Columns.GridColumn
     Friend WithEvents Kontotyp As DevExpress.XtraGrid.Columns.GridColumn
     Friend WithEvents Kontoinhaber As DevExpress.XtraGrid.Columns.GridColumn
     Friend WithEvents Guthaben As DevExpress.XtraGrid.Columns.GridColumn
     Friend WithEvents Saldo_vom As DevExpress.XtraGrid.Columns.GridColumn
-    ''' <summary>
-    ''' A repository item can serve as the in-place editor of several columns at once, so a setting
-    ''' changed on it applies to every column that uses it.
-    ''' </summary>
     Friend WithEvents RepositoryItemDateEdit2 As DevExpress.XtraEditors.Repository.RepositoryItemDateEdit
     Friend WithEvents XtraTabPage17 As DevExpress.XtraTab.XtraTabPage
     Friend WithEvents TableLayoutPanel6 As System.Windows.Forms.TableLayoutPanel
@@ -144,16 +127,8 @@ Partial Public Class Form1
     Friend WithEvents BarButtonItem9 As DevExpress.XtraBars.BarButtonItem
     Friend WithEvents RibbonPageGroup15 As DevExpress.XtraBars.Ribbon.RibbonPageGroup
 
-    ''' <summary>
-    ''' Public fields such as this one can be read and written by other classes. Like every Boolean
-    ''' field here, it starts as False until set.
-    ''' </summary>
     Public lade_fertig As Boolean
     Private beenden_nachüb As Boolean
-    ''' <summary>
-    ''' Class-level Dim fields are Private: they are visible in every partial file of Form1 but not
-    ''' outside it.
-    ''' </summary>
     Dim hcmse2 As HCMSysEntry
     Dim cmApi As Api
     Dim dd As Dongle_Daten
@@ -165,20 +140,12 @@ Partial Public Class Form1
     Public fcf As FinContactFolder
 
 
-    ''' <summary>
-    ''' Starts as Nothing. The = operator treats Nothing and "" as equal for strings, but calling a
-    ''' member such as Length on Nothing throws a NullReferenceException.
-    ''' </summary>
     Dim angemeldeter_mitarbeiter As String
 
     Public settings_ordner As String
     Private Freischaltung As clFreischaltung
     Dim Version As Integer
 
-    ''' <summary>
-    ''' Public and Nothing until a DataTable is assigned, so any reader, here or in another class,
-    ''' has to handle Nothing.
-    ''' </summary>
     Public dt_rechte_angemeldet As DataTable
 
     Private michbeenden As Boolean
@@ -186,18 +153,10 @@ Partial Public Class Form1
 
     'Zählen durch Timer für Erfolg_meldung Routine
     Dim t As Integer
-    ''' <summary>
-    ''' Starts at 0. With integer overflow checks on, counting past 2,147,483,647 throws an
-    ''' OverflowException instead of wrapping.
-    ''' </summary>
     Dim count As Integer
 
     'Drucken TextBox
     Dim TextDrucken As ElviLia.TextBoxDrucken
-    ''' <summary>
-    ''' Both arrays are Nothing until assigned. Reading Length or looping over Nothing throws a
-    ''' NullReferenceException, while an assigned empty array simply yields zero items.
-    ''' </summary>
     Dim kauszüge_drucken() As Swift.Swift9xxBase
     Dim auszüge_geholt As Boolean
     Dim Global_aMT940 As Swift.Swift9xxBase()
@@ -219,11 +178,6 @@ Partial Public Class Form1
     Dim exportart As String
     Dim dt_auswahl As DataTable
     Dim dt_export As DataTable
-    ''' <summary>
-    ''' DoWork of a BackgroundWorker runs on a thread-pool thread and must not touch controls.
-    ''' ProgressChanged and RunWorkerCompleted are raised back on the UI thread when RunWorkerAsync
-    ''' is called from it. WithEvents lets those handlers attach with Handles.
-    ''' </summary>
     Private WithEvents bgw As BackgroundWorker
     Private bgw_fertig As Boolean
     Private FORM_AFSADMIN As SYRINEX_Admin
@@ -233,10 +187,6 @@ Partial Public Class Form1
 
     Dim ini_system As Ini_System
 
-    ''' <summary>
-    ''' These lists are Nothing until created with New, so calling Add or iterating over them before
-    ''' that throws a NullReferenceException.
-    ''' </summary>
     Dim m_KontenAutoLaden As List(Of KontenAutoLaden)
     Dim ini_pfad As String
 
@@ -245,16 +195,9 @@ Partial Public Class Form1
     Dim lo_checked_konten As List(Of String)
     Dim my_ini_Einstellungen As ini_Einstellungen
     Dim boo_einmal As Boolean
-    ''' <summary>
-    ''' A Date field starts as Date.MinValue, 1 January of year 1, never Nothing, so an unset value
-    ''' can only be recognised by comparing it with that.
-    ''' </summary>
     Dim d_last As Date
     Dim zeichenfolge As String
     Dim klick As String
-    ''' <summary>
-    ''' Nothing until a DataTable is assigned, so reading Rows before that throws.
-    ''' </summary>
     Dim db_accounts As DataTable
     Dim soll_settings_speichern As Boolean
 
