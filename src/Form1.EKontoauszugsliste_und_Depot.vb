@@ -11,7 +11,7 @@ Partial Public Class Form1
     ''' Fetches one statement by number and year, writes each returned statement to the configured
     ''' folder, records it in e_Kontoauszug and refreshes the grid.
     ''' </summary>
-    Private Sub SimpleButton10_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles SimpleButton10.ItemClick
+    Private Sub bbi_ekonoauszug_nummer_abrufen_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbi_ekonoauszug_nummer_abrufen.ItemClick
         Dim alleInfo As Boolean = False
         Dim FinContactInfo As FinContact = DirectCast(bei_ekonoauszüge_bankwählen.EditValue, FinContact)
         Dim BankName As String = FinContactInfo?.ContactName

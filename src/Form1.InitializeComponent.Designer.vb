@@ -292,7 +292,7 @@ Partial Public Class Form1
         Me.RepositoryItemTextEdit1 = New DevExpress.XtraEditors.Repository.RepositoryItemTextEdit()
         Me.te_eauszug_jahr = New DevExpress.XtraBars.BarEditItem()
         Me.RepositoryItemTextEdit2 = New DevExpress.XtraEditors.Repository.RepositoryItemTextEdit()
-        Me.SimpleButton10 = New DevExpress.XtraBars.BarButtonItem()
+        Me.bbi_ekonoauszug_nummer_abrufen = New DevExpress.XtraBars.BarButtonItem()
         Me.BarButtonItem5 = New DevExpress.XtraBars.BarButtonItem()
         Me.BarEditItem4 = New DevExpress.XtraBars.BarEditItem()
         Me.RepositoryItemComboBox4 = New DevExpress.XtraEditors.Repository.RepositoryItemComboBox()
@@ -331,7 +331,7 @@ Partial Public Class Form1
         '
         Me.RibbonControl1.ApplicationButtonDropDownControl = Me.appMenu
         Me.RibbonControl1.Dock = System.Windows.Forms.DockStyle.Top
-        Me.RibbonControl1.Items.AddRange(New DevExpress.XtraBars.BarItem() {Me.bbi_übersicht_auswahlaktualisieren, Me.bbi_übersicht_alleAktualisieren, Me.bbiAlleKontenEinerBank, Me.bbi_übersicht_neueÜberweisung, Me.bbi_übersicht_neueLastschrift, Me.bbi_übersicht_kontoauszug, Me.BarButtonItem2, Me.bbi_Kontoauszüge_abrufen, Me.bbi_Kontoauszüge_sepa_daueraufträge, Me.bbi_Kontoauszüge_depot, Me.bbi_Kontoauszüge_drucken, Me.bbi_Kontoauszüge_exportieren, Me.BarButtonItem7, Me.bei_ekonoauszüge_bankwählen, Me.bei_ekonoauszüge_Kontowählen, Me.bei_kontoauszüge_datum_start, Me.bei_kontoauszüge_datum_ende, Me.bci_kontoauszüge_zeitraum, Me.BCI_verwaltung, Me.bbi_ekonoauszüge_abrufen, Me.te_kauszug_nr, Me.te_eauszug_jahr, Me.SimpleButton10, Me.BarButtonItem5, Me.BarEditItem4, Me.bbi_überwei_ausführen, Me.bbi_überwei_neueÜberw, Me.bbi_überwei_Überw_bearbeiten, Me.bbi_überwei_löschen, Me.bbi_überwei_inOffenkopieren, Me.BCI_AbgeschÜberw_anzeigen, Me.BarButtonItem8, Me.bbi_lastschrift_ausführen, Me.bbi_lastschrift_neu, Me.bbi_lastschrift_bearbeiten, Me.bbi_lastschrift_löschen, Me.bbi_lastschrift_inoffnenekopieren, Me.BarButtonItem9, Me.BBI_Einstellungen, Me.BarButtonItem3, Me.BarCheckItem1, Me.BarButtonItem4, Me.BSI_Status})
+        Me.RibbonControl1.Items.AddRange(New DevExpress.XtraBars.BarItem() {Me.bbi_übersicht_auswahlaktualisieren, Me.bbi_übersicht_alleAktualisieren, Me.bbiAlleKontenEinerBank, Me.bbi_übersicht_neueÜberweisung, Me.bbi_übersicht_neueLastschrift, Me.bbi_übersicht_kontoauszug, Me.BarButtonItem2, Me.bbi_Kontoauszüge_abrufen, Me.bbi_Kontoauszüge_sepa_daueraufträge, Me.bbi_Kontoauszüge_depot, Me.bbi_Kontoauszüge_drucken, Me.bbi_Kontoauszüge_exportieren, Me.BarButtonItem7, Me.bei_ekonoauszüge_bankwählen, Me.bei_ekonoauszüge_Kontowählen, Me.bei_kontoauszüge_datum_start, Me.bei_kontoauszüge_datum_ende, Me.bci_kontoauszüge_zeitraum, Me.BCI_verwaltung, Me.bbi_ekonoauszüge_abrufen, Me.te_kauszug_nr, Me.te_eauszug_jahr, Me.bbi_ekonoauszug_nummer_abrufen, Me.BarButtonItem5, Me.BarEditItem4, Me.bbi_überwei_ausführen, Me.bbi_überwei_neueÜberw, Me.bbi_überwei_Überw_bearbeiten, Me.bbi_überwei_löschen, Me.bbi_überwei_inOffenkopieren, Me.BCI_AbgeschÜberw_anzeigen, Me.BarButtonItem8, Me.bbi_lastschrift_ausführen, Me.bbi_lastschrift_neu, Me.bbi_lastschrift_bearbeiten, Me.bbi_lastschrift_löschen, Me.bbi_lastschrift_inoffnenekopieren, Me.BarButtonItem9, Me.BBI_Einstellungen, Me.BarButtonItem3, Me.BarCheckItem1, Me.BarButtonItem4, Me.BSI_Status})
         Me.RibbonControl1.Pages.AddRange(New DevExpress.XtraBars.Ribbon.RibbonPage() {Me.RibbonPage_übersicht, Me.RibbonPage_Kontoauszüge, Me.RibbonPage_EKontoauszüge, Me.RibbonPage_Überweisung, Me.RibbonPage_lastschrift})
         Me.RibbonControl1.RepositoryItems.AddRange(New DevExpress.XtraEditors.Repository.RepositoryItem() {Me.RepositoryItemComboBox1, Me.RepositoryItemComboBox2, Me.RepositoryItemDateEdit5, Me.RepositoryItemDateEdit6, Me.RepositoryItemTextEdit1, Me.RepositoryItemTextEdit2, Me.RepositoryItemComboBox4})
         Me.RibbonControl1.StatusBar = Me.RibbonStatusBar1
@@ -427,7 +427,7 @@ Partial Public Class Form1
         Me.RibbonPageGroup9.Text = "Konto"
         Me.RibbonPageGroup11.ItemLinks.Add(Me.te_kauszug_nr)
         Me.RibbonPageGroup11.ItemLinks.Add(Me.te_eauszug_jahr)
-        Me.RibbonPageGroup11.ItemLinks.Add(Me.SimpleButton10)
+        Me.RibbonPageGroup11.ItemLinks.Add(Me.bbi_ekonoauszug_nummer_abrufen)
         Me.RibbonPageGroup11.Text = "Einzelner Kontoauszug"
         Me.RibbonPageGroup10.ItemLinks.Add(Me.BarButtonItem5)
         Me.RibbonPageGroup10.ItemLinks.Add(Me.BarEditItem4)
@@ -439,7 +439,7 @@ Partial Public Class Form1
         Me.te_eauszug_jahr.Caption = "Jahr"
         Me.te_eauszug_jahr.Edit = Me.RepositoryItemTextEdit2
         Me.te_eauszug_jahr.EditWidth = 60
-        Me.SimpleButton10.Caption = "Kontoauszug abrufen"
+        Me.bbi_ekonoauszug_nummer_abrufen.Caption = "Kontoauszug abrufen"
         Me.BarButtonItem5.Caption = "Speichern unter: …"
         Me.BarEditItem4.Caption = "Format"
         Me.BarEditItem4.Edit = Me.RepositoryItemComboBox4

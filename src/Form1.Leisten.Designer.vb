@@ -21,7 +21,7 @@ Partial Class Form1
     Friend WithEvents RepositoryItemTextEdit1 As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
     Friend WithEvents te_eauszug_jahr As DevExpress.XtraBars.BarEditItem
     Friend WithEvents RepositoryItemTextEdit2 As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
-    Friend WithEvents SimpleButton10 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents bbi_ekonoauszug_nummer_abrufen As DevExpress.XtraBars.BarButtonItem
     Friend WithEvents BarButtonItem5 As DevExpress.XtraBars.BarButtonItem
     Friend WithEvents BarEditItem4 As DevExpress.XtraBars.BarEditItem
     Friend WithEvents RepositoryItemComboBox4 As DevExpress.XtraEditors.Repository.RepositoryItemComboBox

@@ -86,19 +86,19 @@ Public Class Form1HandlerTests
                       ElviLia.My.MySettings.Default.Kontoauszüge_pfad = Directory.CreateDirectory(Path.Combine(HomeOrdner, "Auszüge")).FullName
                       File.WriteAllText(Path.Combine(Bankordner(), Konto & "_2024_3.pdf"), "Auszug A")
                       File.WriteAllText(Path.Combine(Bankordner(), "1234567_2024_3.pdf"), "Auszug B")
-                      f.SimpleButton10.PerformClick()
+                      f.bbi_ekonoauszug_nummer_abrufen.PerformClick()
                       Assert.Contains(Meldungen, Function(m) m.Contains("Keine gültiges Konto ausgewählt"))
                       KontoWählen(f)
                       f.BarEditItem4.EditValue = "PDF"
                       f.te_eauszug_jahr.EditValue = "2024"
                       f.te_kauszug_nr.EditValue = "drei"
-                      f.SimpleButton10.PerformClick()
+                      f.bbi_ekonoauszug_nummer_abrufen.PerformClick()
                       Assert.Equal("Bitte alle relevanten Felder füllen!", f.BSI_Status.Caption)
                       f.te_kauszug_nr.EditValue = "3"
                       For Each konten In {({"Testbank", Konto}), ({"Zweitbank", "1234567"}), ({"Testbank", Konto})}
                           f.bei_ekonoauszüge_bankwählen.EditValue = f.fcf.Cast(Of FinContact).First(Function(c) c.ContactName = konten(0))
                           f.bei_ekonoauszüge_Kontowählen.EditValue = konten(1)
-                          f.SimpleButton10.PerformClick()
+                          f.bbi_ekonoauszug_nummer_abrufen.PerformClick()
                       Next
                       Assert.Equal({"1234567|Auszug B", Konto & "|Auszug A"},
                                    Sql("Select Kontonummer, Pfad from e_Kontoauszug order by ID").Rows.Cast(Of DataRow).Select(Function(r) r(0) & "|" & File.ReadAllText(CStr(r(1)))).ToArray())
